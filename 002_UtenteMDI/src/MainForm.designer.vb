@@ -1,0 +1,55 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents bCascata As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents bVertical As System.Windows.Forms.ToolStripButton
+    Friend WithEvents bHorizontal As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LogoutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bLogout As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents CaricaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bCarica As System.Windows.Forms.ToolStripButton
+    Friend WithEvents lStato As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AzioniNonEseguiteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bAzioni As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LogEventiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bLog As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GestioneMagazzinoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bMagazzino As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GruppiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lGruppi As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MenuAttivazione As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents tsRiepilogo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsAllarmiAttivi As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents UsciteToolStripMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bUscite As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsDatabase As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CNetHelpProvider As System.Windows.Forms.HelpProvider
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents StatoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bStato As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DatabaseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CALRAVELToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents slAllarme As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents RiepilogoIngressiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSinottici As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ButtonSinottici As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SinotticiMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatisticheIngressiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatisticheToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ManutenzioneToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GestioneScadenzeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatoIngressiUsciteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

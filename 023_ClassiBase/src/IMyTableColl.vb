@@ -1,0 +1,6 @@
+Public Interface IMyTableColl(Of T1 As IMyCollObj(Of T2), T2 As IComparable)
+  ''' <summary>
+  ''' A negative result means the item was not inserted, and callers check for it.
+  ''' </summary>
+  Function Inserisci(ByVal p1 As T1) As Integer
+End Interface

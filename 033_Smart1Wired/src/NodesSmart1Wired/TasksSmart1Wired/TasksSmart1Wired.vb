@@ -1,0 +1,68 @@
+Imports CALRAVEL.Nodes.Tasks
+Imports CALRAVEL.Nodes
+Imports CALRAVEL.Nodes.Vars
+Imports CALRAVEL.Nodes.Drivers
+Imports CALRAVEL.Nodes.Devices
+Imports CALRAVEL.Exceptions
+
+Namespace NodesSmart1Wired.TasksSmart1Wired
+Public Class TaskCommandSM1WSimple
+	Inherits TaskCommand
+	Friend Sub New(ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal PollRequest As Boolean)
+		MyBase.New(driver, device, var, PollRequest)
+	End Sub
+End Class
+
+Public Class TaskSM1W
+	Inherits CALRAVEL.Nodes.Tasks.Task
+
+	Private _name As String = String.empty
+
+	Public Overrides ReadOnly Property Name() As String
+		Get
+			' The name is taken from Command.ToString on first use and cached, so later changes to
+			' the command do not show.
+			If _name.Length = 0 Then
+				_name = Me.Command.ToString
+			End If
+			Return _name
+		End Get
+	End Property
+
+	''' <summary>
+	''' This overload passes no arguments, so it cannot be used for WRITE, which copies its
+	''' arguments.
+	''' </summary>
+	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var)
+		MyBase.New(TaskUtils.CommandTaskForAction(action, driver, device, var, Nothing))
+    End Sub
+
+	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal args As ArrayList)
+		MyBase.New(TaskUtils.CommandTaskForAction(action, driver, device, var, args))
+	End Sub
+End Class
+
+Public Class TaskUtils
+	Public Shared Function CommandTaskForAction(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal args As ArrayList) As TaskCommand
+		Dim oTC As CALRAVEL.Nodes.Tasks.TaskCommand
+		Select Case action
+			' Only POLL and READ_DATALOG are marked as poll requests; READ_STORED_VALUE, READ and
+			' WRITE are not.
+			Case TASK_ACTION.POLL, TASK_ACTION.READ_DATALOG
+				oTC = New TaskCommandSM1WSimple(driver, device, var, True)
+			Case TASK_ACTION.READ_STORED_VALUE, TASK_ACTION.READ
+				oTC = New TaskCommandSM1WSimple(driver, device, var, False)
+			Case TASK_ACTION.WRITE
+				oTC = New TaskCommandSM1WSimple(driver, device, var, False)
+				' The driver takes Args(0) as the two command bytes and Args(1), if present, as
+				' the data to send.
+				oTC.Args.AddRange(args.GetRange(0, args.Count))
+			Case Else
+				Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_INVALID_PARAMETER, "Task Action")
+		End Select
+		oTC.Action = action
+		Return oTC
+
+	End Function
+End Class
+End Namespace

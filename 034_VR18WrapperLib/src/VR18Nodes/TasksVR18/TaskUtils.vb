@@ -1,0 +1,40 @@
+Imports CALRAVEL.Nodes.Drivers
+Imports CALRAVEL.Nodes.Devices
+Imports CALRAVEL.Nodes.Vars
+Imports CALRAVEL.Nodes.Tasks
+Imports CALRAVEL.Exceptions
+Imports System.Collections
+
+Namespace VR18Nodes.TasksVR18
+    Public Class TaskUtils
+
+        ''' <summary>
+        ''' Reads get PollRequest True and writes False. Any other action throws a CALRAVELException
+        ''' with code &amp;H800405EB and "Task Action".
+        ''' </summary>
+        Public Shared Function CommandTaskForAction(ByVal action As TASK_ACTION, _
+                            ByVal driver As Driver, _
+                            ByVal device As Device, _
+                            ByVal [var] As Var, _
+                            ByVal args As ArrayList) As TaskCommand
+            Dim ts As TaskCommand
+
+            Select Case (action)
+                Case TASK_ACTION.ACTION_ASYNC_READ
+                    ts = New TaskCommandVR18Simple(driver, device, [var], True)
+                Case TASK_ACTION.ACTION_ASYNC_WRITE
+                    ts = New TaskCommandVR18Simple(driver, device, [var], False)
+                Case Else
+                    Throw New CALRAVELException(CType(&H800405EB, CALRAVEL_ERR), "Task Action")
+            End Select
+
+            ' The action is also stored on the command, so the command alone tells what the task
+            ' does.
+            ts.Action = action
+
+            Return ts
+        End Function
+
+    End Class
+
+End Namespace
