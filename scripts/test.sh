@@ -1,0 +1,7 @@
+#!/usr/bin/env bash
+# Builds the whole solution and runs every test project (under Xvfb: tests open forms).
+set -eo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build UtenteMDI.sln -nologo -v q
+xvfb-run -a dotnet test UtenteMDI.sln --no-build -nologo
