@@ -3,5 +3,6 @@
 set -eo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
+make -s -C stubs/HtmlHelp
 dotnet build UtenteMDI.sln -nologo -v q
 xvfb-run -a dotnet test UtenteMDI.sln --no-build -nologo

@@ -10,12 +10,13 @@ Public Class CHtmlHelp
    Private Const mcstrModuleName As String = "CHtmlHelp"
 
    ''' <summary>
-   ''' All three declarations call the same export, ordinal 14, and differ only in the type of the
-   ''' last argument: integer, string, or search query by reference.
+   ''' All four declarations call the same export, ordinal 14, and differ only in the type of the
+   ''' last argument: integer, string, search query or cookie by reference.
    ''' </summary>
    Private Declare Function HTMLHelp Lib "HHCtrl.ocx" Alias "#14" (ByVal hWndCaller As Integer, ByVal pszFile As String, ByVal uCommand As Integer, ByVal dwData As Integer) As Integer
    Private Declare Function HTMLHelpS Lib "HHCtrl.ocx" Alias "#14" (ByVal hWndCaller As Integer, ByVal pszFile As String, ByVal uCommand As Integer, ByVal dwData As String) As Integer
    Private Declare Function HTMLHelpSearch Lib "HHCtrl.ocx" Alias "#14" (ByVal hWndCaller As Integer, ByVal pszFile As String, ByVal uCommand As Integer, ByRef dwData As HH_FTS_QUERY) As Integer
+   Private Declare Function HTMLHelpCookie Lib "HHCtrl.ocx" Alias "#14" (ByVal hWndCaller As Integer, ByVal pszFile As String, ByVal uCommand As Integer, ByRef dwData As Integer) As Integer
 
    Private Declare Function IsWindow Lib "user32" (ByVal hwnd As Integer) As Integer
    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Integer) As Integer
@@ -221,7 +222,7 @@ Error_Renamed:
    Private Sub Class_Initialize_Renamed()
       mcolHWNDs = New Microsoft.VisualBasic.Collection
       
-      HTMLHelp(0, CStr(0), HH_INITIALIZE, mlngCookie)
+      HTMLHelpCookie(0, CStr(0), HH_INITIALIZE, mlngCookie)
 
       mcolFormsHelpHandlers = New Microsoft.VisualBasic.Collection
    End Sub

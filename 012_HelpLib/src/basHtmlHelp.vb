@@ -43,6 +43,7 @@ Public Module basHtmlHelp
    Private mAppPath As String
    Public Property AppPath() As String
       Get
+         If mAppPath Is Nothing Then mAppPath = AppDomain.CurrentDomain.BaseDirectory
          AppPath = mAppPath
       End Get
       Set(ByVal value As String)
