@@ -370,7 +370,7 @@ Public Class cSms
                 StoredProcedure = "insert_ListaNumeriSms"
                 Parametro = "@Numero"
                 StoredProcedureGruppi = "INSERT_SMSGRUPPI"
-                TipoParametro = SqlDbType.BigInt
+                TipoParametro = TIPO_PARAMETRO.TP_INTEGER
                 myRet = MyBase.SalvaDati()
             End If
         End If

@@ -124,7 +124,7 @@ Partial Class fSmsDlg
         Utente1.GruppoForzato = Nothing
         Utente1.ID = CType(0, Short)
         Utente1.IntervalloScadenza = 0
-        Utente1.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.UTENTE
+        Utente1.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE
         Utente1.ModificaPrima = False
         Utente1.Modificato = False
         Utente1.Nome = Nothing

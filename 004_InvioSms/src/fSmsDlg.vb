@@ -64,7 +64,7 @@ Public Class fSmsDlg
     ''' <summary>
     ''' mNuovo is set before ShowDialog because Load reads it.
     ''' </summary>
-    Public Function MyShowDialog(ByVal iNuovo As Boolean) As System.Windows.Forms.DialogResult
+    Public Function MyShowDialog(ByVal iNuovo As Boolean) As System.Windows.Forms.DialogResult Implements IMyDlgFormGroup(Of cSingleSms, cListaGruppi, cUtente).MyShowDialog
         mNuovo = iNuovo
 
         Return Me.ShowDialog()
@@ -154,7 +154,7 @@ Public Class fSmsDlg
             mSingleSms = value
         End Set
     End Property
-    Public Sub UpdateLanguage(ByVal Lang As cLanguage)
+    Public Sub UpdateLanguage(ByVal Lang As cLanguage) Implements IMyDlgFormGroup(Of cSingleSms, cListaGruppi, cUtente).UpdateLanguage
 
         ' Call this before showing the dialog, since Load uses the title texts. Any missing entry
         ' keeps its current text.

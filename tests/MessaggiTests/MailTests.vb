@@ -1,0 +1,62 @@
+Imports System.IO
+Imports ModuloMail
+Imports Xunit
+
+' Mail through System.Net.Mail to Debian's aiosmtpd on 127.0.0.1, which stores what it gets in a Maildir.
+Public Class MailTests
+    Implements IDisposable
+
+    Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "maildir-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mPort As Integer = PortaLibera()
+    Private ReadOnly mSmtp As Process
+
+    Public Sub New()
+        mSmtp = Avvia("-m", mPort, "aiosmtpd", "-n", "-l", "127.0.0.1:" & mPort, "-c", "aiosmtpd.handlers.Mailbox", mDir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ferma(mSmtp)
+    End Sub
+
+    Private Function Ricevute() As String()
+        Dim d As String = Path.Combine(mDir, "new")
+        Return If(Directory.Exists(d), Directory.GetFiles(d).Select(Function(f) File.ReadAllText(f)).ToArray(), New String() {})
+    End Function
+
+    <Fact>
+    Public Sub AlarmMailReachesTheServerWithSubjectAndBody()
+        Dim m As New cInvioMail With {.ServerSMTP = "127.0.0.1", .ServerPort = mPort, .SenderAccount = "impianto@example.com", .Soggetto = "Allarme Impianto Nord"}
+        m.Inserisci(New cSingleMail With {.ID = 1, .Indirizzo = "turno@example.com"})
+        m.Inserisci(New cSingleMail With {.ID = 2, .Indirizzo = "spento@example.com", .Attivo = False})
+        Assert.True(m.InviaMailAllarme(False, New SortedList, "Ingresso T1, Allarme HI"), m.ExMessage)
+        Dim msg As String = Ricevute().Single()
+        Assert.Contains("Subject: Allarme Impianto Nord", msg)
+        Assert.Contains("To: turno@example.com", msg)
+        Assert.Contains("Ingresso T1, Allarme HI", msg)
+    End Sub
+
+    <Fact>
+    Public Sub SavedSettingsReloadServerAndRecipientsWithThePasswordEncrypted()
+        Dim conn As String = Nothing
+        Dim db As Process = AvviaDb(conn)
+        Try
+            Dim m As New cInvioMail With {.ConnectionString = conn, .ServerSMTP = "127.0.0.1", .ServerPort = mPort, .SenderAccount = "impianto@example.com",
+                .Soggetto = "Allarme Impianto Nord", .AbilitaCredenziali = True, .UserName = "impianto", .Password = "Segreta1", .Domain = ""}
+            m.Inserisci(New cSingleMail With {.ID = 1, .Indirizzo = "turno@example.com", .Nome = "Turno"})
+            Assert.True(m.SalvaDati(), m.ExMessage)
+            Dim salvata As String = ""
+            Assert.Equal(0, New ClassiGen.cGen With {.ConnectionString = conn}.LeggiProprieta("SMTPPassword", salvata))
+            Assert.NotEqual("Segreta1", salvata)
+            Assert.Equal("Segreta1", New ClassiBase.cCrypto("CRYPTO_KEY_PLACEHOLDER").DecryptData(salvata))
+
+            Dim r As New cInvioMail With {.ConnectionString = conn}
+            Assert.True(r.CaricaDati(), r.ExMessage)
+            Assert.Equal({"127.0.0.1", mPort.ToString(), "impianto", "Segreta1"}, {r.ServerSMTP, r.ServerPort.ToString(), r.UserName, r.Password})
+            r.AbilitaCredenziali = False
+            Assert.True(r.InviaMailAllarme(False, New SortedList, "Ingresso T1, Allarme HI"), r.ExMessage)
+            Assert.Contains("To: turno@example.com", Ricevute().Single())
+        Finally
+            Ferma(db)
+        End Try
+    End Sub
+End Class
