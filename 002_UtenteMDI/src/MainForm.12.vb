@@ -13,7 +13,6 @@ Imports System.Web.Mail
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
     Implements ILanguage
-    Private Property ModuloAllarmi() As cGestioneAllarmi
 
 #Region "Private"
 #Region "Web"
@@ -30,13 +29,13 @@ Partial Public Class MainForm
                     Dim iComm As cComando
                     iComm = mGestioneComandi.ComandoAct
                     Select Case iComm.Comando
-                        Case cComando.TIPO_COMANDO.TC_ACC_ALL
+                        Case cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME
                             AccettazioneAllarmeWeb(iComm)
                         Case cComando.TIPO_COMANDO.TC_CAMBIA_STATO
                             CambiaStatoWeb(iComm)
-                        Case cComando.TIPO_COMANDO.TC_REG_INT
+                        Case cComando.TIPO_COMANDO.TC_REGISTRA_INTERVENTO
                             RegistraInterventoWeb(iComm)
-                        Case cComando.TIPO_COMANDO.TC_EXEC_AZ
+                        Case cComando.TIPO_COMANDO.TC_ESEGUI_AZIONE
                             EseguiAzioneWeb(iComm)
                     End Select
                     IDCom = mGestioneComandi.ComandoDaEseguire

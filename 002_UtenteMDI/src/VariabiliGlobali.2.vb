@@ -11,7 +11,7 @@ Imports Microsoft.Win32
 ''' Process-wide state shared by every form and thread. VB module fields are initialized on the
 ''' module's first access, not necessarily at application start.
 ''' </summary>
-Public Module VariabiliGlobali
+Partial Public Module VariabiliGlobali
     Public ListaIngressi As cListaIngressi = New cListaIngressi
 	Public ListaUscite As cConfUscite = New cConfUscite
 	Public ListaPagine As cConfTrend = New cConfTrend

@@ -13,14 +13,11 @@ Partial Public Module VariabiliGlobali
     Public gProductName As String
 
 
-    'Istanza della classe che gestisce i valori nelle tabelle  
-    Public ListaIngressi As cListaIngressi
 
     ''' <summary>
     ''' Second input list held beside ListaIngressi; fTrend reads only ListaIngressi.
     ''' </summary>
     Public ListaIngressiBack As cListaIngressi
-    Public ListaUscite As cListaUscite
     ''' <summary>
     ''' Created on first use of the module, while the lists above stay Nothing until assigned.
     ''' </summary>

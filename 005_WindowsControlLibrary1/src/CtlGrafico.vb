@@ -1050,9 +1050,9 @@ Public Class CtlGrafico
 
         MyIsInt = False
 
-        ' TEX_INT fills records with Single values. Any other type fills string records that can
+        ' EXCEL fills records with Single values. Any other type fills string records that can
         ' show label text.
-        If tiposalva = ClassiBase.cEsporta.TIPO_ESPORTA.TEX_INT Then
+        If tiposalva = ClassiBase.cEsporta.TIPO_ESPORTA.EXCEL Then
             MyIsInt = True
         End If
 

@@ -161,7 +161,7 @@ Public Class cGraphClass
     ''' so with labels this must run before DisegnaGriglia.
     ''' </summary>
     Public Sub DisegnaScala(ByVal g As Graphics)
-        Dim Passo, PassoS As Double
+        Dim Passo As Double, PassoS As Single
             Dim Primo, Secondo As Integer
             Primo = -1
             Secondo = -1
@@ -179,12 +179,12 @@ Public Class cGraphClass
                     Secondo = -1
                     ' Only limits inside the scale range get a tick. The grid offset is stored
                     ' relative to mInizio, because the chart panel has no title bar.
-                    If Not l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OP_NONE AndAlso l.PrimoLimite >= mStato.mScaleBottom And l.PrimoLimite <= mStato.mScaleTop Then
+                    If Not l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OL_NO AndAlso l.PrimoLimite >= mStato.mScaleBottom And l.PrimoLimite <= mStato.mScaleTop Then
                         Primo = mInizio + (mStato.mScaleTop - l.PrimoLimite) * Pass
                         g.DrawLine(Pens.Black, 46, Primo, 56, Primo)
                         mGridList.Add(Primo - mInizio)
                     End If
-                    If Not l.SecondoOperatore = cCustomLabel.OPERATORE_LABEL.OP_NONE AndAlso l.SecondoLimite >= mStato.mScaleBottom And l.SecondoLimite <= mStato.mScaleTop Then
+                    If Not l.SecondoOperatore = cCustomLabel.OPERATORE_LABEL.OL_NO AndAlso l.SecondoLimite >= mStato.mScaleBottom And l.SecondoLimite <= mStato.mScaleTop Then
                         Secondo = mInizio + (mStato.mScaleTop - l.SecondoLimite) * Pass
                         g.DrawLine(Pens.Black, 46, Secondo, 56, Secondo)
                         mGridList.Add(Secondo - mInizio)
@@ -192,13 +192,13 @@ Public Class cGraphClass
 
                     ' With no first operator, the label is centred between the second limit and
                     ' the bottom of the axis.
-                    If l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OP_NONE Then
+                    If l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OL_NO Then
                         If Secondo > -1 Then AddLabel(g, l.Nome, (mPanGraphHeight + mInizio + Secondo) \ 2 - 9)
-                    ElseIf l.SecondoOperatore = cCustomLabel.OPERATORE_LABEL.OP_NONE Then
-                        ' With only a first operator of type OP_MAGGIORE_UGUALE, the label is
+                    ElseIf l.SecondoOperatore = cCustomLabel.OPERATORE_LABEL.OL_NO Then
+                        ' With only a first operator of type OL_MAGGIORE_UGUALE, the label is
                         ' centred on the first limit's tick (7 is about half the 12-pixel label
                         ' box).
-                        If l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OP_MAGGIORE_UGUALE Then
+                        If l.PrimoOperatore = cCustomLabel.OPERATORE_LABEL.OL_MAGGIORE_UGUALE Then
                             If l.SecondoLimite >= mStato.mScaleBottom Then
                                 If Secondo = -1 Then Secondo = mInizio
                                 AddLabel(g, l.Nome, Primo - 7)
@@ -415,7 +415,7 @@ Public Class cGraphClass
                                 mValues(numCh, [double]) = mValues(numCh, [double] - 1)
                             Next
                         End If
-                        g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), SecLavorato - Rapp, Y(0), Unpixel, Y(Unpixel))
+                        g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(0), Unpixel, Y(Unpixel))
                     Else
                         ' The block starts inside the window, so its first sample is drawn as a
                         ' point.
@@ -431,7 +431,7 @@ Public Class cGraphClass
                         Next
                     End If
 
-                    g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), SecLavorato - Rapp, Y(SecLavorato - Rapp), Unpixel, Y(Unpixel))
+                    g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(SecLavorato - Rapp), Unpixel, Y(Unpixel))
                 End If
 
 
@@ -463,7 +463,7 @@ Public Class cGraphClass
                                     mValues(numCh, [double]) = mValues(numCh, [double] - 1)
                                 Next
                             End If
-                            g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), SecLavorato - Rapp, Y(SecLavorato - Rapp), Unpixel, Y(renderd))
+                            g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(SecLavorato - Rapp), Unpixel, Y(renderd))
                             mValues(numCh, renderd) = mValues(numCh, renderd - 1)
                         Catch ex As Exception
                         End Try

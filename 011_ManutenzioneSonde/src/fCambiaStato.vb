@@ -35,7 +35,7 @@ Public Class fCambiaStato
     Private mMsgBoxTitle As String = "Ralravik Telecontrollo"
 
 
-    Public Property ConnectionString() As String Implements ILanguage.ConnectionString
+    Public Property ConnectionString() As String
         Get
             Return mConnectionString
         End Get

@@ -416,7 +416,7 @@ Public Class cAttivazione
                                 If VisFullLicence Then
                                     MyInfo = New fInfoAttivazione(InAct, mNome, mAzienda, mLicenza)
                                 Else
-                                    MyInfo = New fInfoAttivazione(InAct, mNome, mAzienda, mLicenza.Split(";".ToCharArray)(0).Split("+".ToCharArray)(0))
+                                    MyInfo = New fInfoAttivazione(InAct, mNome, mAzienda, If(mLicenza, "").Split(";".ToCharArray)(0).Split("+".ToCharArray)(0))
                                 End If
                                 If Not (mLang Is Nothing) Then
                                     MyInfo.UpdateLanguage(mLang)

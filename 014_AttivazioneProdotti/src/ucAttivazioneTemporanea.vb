@@ -102,7 +102,7 @@ Public Class ucAttivazioneTemporanea
         Dim lAttiva As New cAttivazione
         If Not mLang Is Nothing Then lAttiva.UpdateLanguage(mLang)
         lAttiva.SoftwareKey = mSoftwareKey
-        lAttiva.AttivaProdotto(True, False)
+        If lAttiva.AttivaProdotto(True, False) Then MyStop()
     End Sub
     Public Sub UpdateLanguage(ByVal Lang As ClassiBase.cLanguage) Implements ClassiBase.ILanguage.UpdateLanguage
         mLang = Lang

@@ -280,7 +280,7 @@ Partial Class fStoricoAna
         Me.MyGraph.ScaleTop = 100
         Me.MyGraph.Size = New System.Drawing.Size(968, 572)
         Me.MyGraph.TabIndex = 6
-        Me.MyGraph.TipoCerca = WindowsControlLibrary1.CtlState.TIPO_CERCA.CERCA_VALORE
+        Me.MyGraph.TipoCerca = WindowsControlLibrary1.CtlState.TIPO_CERCA.TC_IDCAN
         Me.MyGraph.TitoloStampa = Nothing
         Me.MyGraph.ValoriEtichette = False
         '

@@ -152,7 +152,7 @@ Public Class fStoricoAna
         'Carica i dati sul grafico
         MyGraph.ConnectionString = mConnStr
         '****************************
-        MyGraph.TipoCerca = TIPO_CERCA.CERCA_VALORE
+        MyGraph.TipoCerca = TIPO_CERCA.TC_IDCAN
         '*****************************
         'Carica opzioni grafico
         MyGraph.ScalaEtichette = True
@@ -208,7 +208,7 @@ Public Class fStoricoAna
         Dim mAbilita As Boolean = False
 
         '****************************
-        MyGraph.TipoCerca = TIPO_CERCA.CERCA_VALORE
+        MyGraph.TipoCerca = TIPO_CERCA.TC_IDCAN
         '*****************************
         MyGraph.NumCanali = 0
         'Carica le combo con i valori di trend (solo se non sono mascherati
@@ -288,7 +288,7 @@ Public Class fStoricoAna
         RaiseEvent UserActive()
 
         ' mTipoEx is read by EsportaDati, so it must be set before the call.
-        mTipoEx = TIPO_ESPORTA.ESPORTA_CORRENTE
+        mTipoEx = TIPO_ESPORTA.TE_VIS
         EsportaDati()
 
     End Sub
@@ -325,7 +325,7 @@ Public Class fStoricoAna
     Private Sub bEsportaTutto_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bEsportaTutto.Click
         RaiseEvent UserActive()
 
-        mTipoEx = TIPO_ESPORTA.ESPORTA_ALL
+        mTipoEx = TIPO_ESPORTA.TE_TUTTO
         EsportaDati()
 
     End Sub
@@ -575,7 +575,7 @@ Public Class fStoricoAna
             'Inizializza il canale correntemente analizzato
             Canale(mCanale) = Nothing
             'Pulisco l'array delle etichette
-            MyGraph.Etichette(mCanale) = New cListaEtichette()
+            MyGraph.Etichette(mCanale) = New cListaLabel()
             ' A slot whose ID equals mNessuno is empty and gets no row.
             If mMyPag.IDIngresso(mCanale) <> mNessuno Then
                 mApp = False
@@ -670,10 +670,10 @@ Public Class fStoricoAna
                         If mIngressiAll.Tipi.Contains(mMyPag.AllarmeIng(mAllarme)) Then
                             Dim mIngAll As cIngresso = mIngressiAll.Tipi(mMyPag.AllarmeIng(mAllarme))
 
-                            ' NORMALE and NON_ATTIVO thresholds get neither a line nor a checklist
+                            ' NONE and Errore_Com (no set point) thresholds get neither a line nor a checklist
                             ' row.
-                            If mIngAll.Allarme(mMyPag.AllarmeIndex(mAllarme) - 1) <> cIngresso.TIPO_ALLARME.NORMALE And _
-                                mIngAll.Allarme(mMyPag.AllarmeIndex(mAllarme) - 1) <> cIngresso.TIPO_ALLARME.NON_ATTIVO Then
+                            If mIngAll.Allarme(mMyPag.AllarmeIndex(mAllarme) - 1) <> cIngresso.TIPO_ALLARME.NONE And _
+                                mIngAll.Allarme(mMyPag.AllarmeIndex(mAllarme) - 1) <> cIngresso.TIPO_ALLARME.Errore_Com Then
                                 'Posso visualizzare l'allarme e la descrizione la prendo tra quella inserita in configurazione 
                                 'e il valore preso dalla configurazione stessa
                                 With Allarme(mAllarme)
@@ -763,7 +763,7 @@ Public Class fStoricoAna
             ' Labels are re-added only for the channels that stay visible, at their new packed
             ' index.
             For I As Integer = 0 To 2
-                MyGraph.Etichette(I) = New cListaEtichette()
+                MyGraph.Etichette(I) = New cListaLabel()
             Next
 
             For J As Integer = 0 To clbTrend.Items.Count - 1
@@ -805,8 +805,8 @@ Public Class fStoricoAna
                                     'Recupero i dati dell'ingresso dalla lista degli ingressi
                                     Dim mIngAll As cIngresso = mIngressiAll.Tipi(mMyPag.AllarmeIng(mCbRel(J)))
 
-                                    If mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NORMALE And _
-                                        mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NON_ATTIVO Then
+                                    If mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NONE And _
+                                        mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.Errore_Com Then
                                         'Posso visualizzare l'allarme e la descrizione la prendo tra quella inserita in configurazione 
                                         'e il valore preso dalla configurazione stessa
                                         With Allarme(mAllCount)
@@ -862,8 +862,8 @@ Public Class fStoricoAna
                                     'Recupero i dati dell'ingresso dalla lista degli ingressi
                                     Dim mIngAll As cIngresso = mIngressiAll.Tipi(mMyPag.AllarmeIng(mCbRel(J)))
 
-                                    If mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NORMALE And _
-                                        mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NON_ATTIVO Then
+                                    If mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.NONE And _
+                                        mIngAll.Allarme(mMyPag.AllarmeIndex(mCbRel(J)) - 1) <> cIngresso.TIPO_ALLARME.Errore_Com Then
                                         'Posso visualizzare l'allarme e la descrizione la prendo tra quella inserita in configurazione 
                                         'e il valore preso dalla configurazione stessa
                                         With Allarme(mAllCount)

@@ -170,7 +170,7 @@ Public Class fLog
             Case "PDF"
                 Ex.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.PDF
             Case "RTF"
-                Ex.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.RichText
+                Ex.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.RTF
         End Select
         Ex.MyReportDocument = ToExp
         Ex.FileName = "Log"

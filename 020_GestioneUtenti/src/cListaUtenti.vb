@@ -296,7 +296,7 @@ Fine:
         DeleteQuery = "delete from Utenti where US_ID>0"
         StoredProcedure = "INSERT_UTENTI"
         Parametro = "@Utente"
-        TipoParametro = TIPO_PARAMETRO.INTEGER
+        TipoParametro = TIPO_PARAMETRO.TP_INTEGER
         StoredProcedureGruppi = "INSERT_UTENTIGRUPPI"
         SalvaDati = MyBase.SalvaDati()
     End Function

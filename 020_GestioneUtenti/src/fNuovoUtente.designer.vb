@@ -20,8 +20,8 @@ Partial Class fNuovoUtente
     <System.Diagnostics.DebuggerStepThrough()> _
   Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(fNuovoUtente))
-        Dim cListaGruppi1 As ClassiGen.cListaGruppi = New ClassiGen.cListaGruppi
-        Dim cUtente1 As ClassiGen.cUtente = New ClassiGen.cUtente
+        Dim cListaGruppi1 As GestioneUtenti.cListaGruppi = New GestioneUtenti.cListaGruppi
+        Dim cUtente1 As GestioneUtenti.cUtente = New GestioneUtenti.cUtente
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
         Me.OK_Button = New System.Windows.Forms.Button
         Me.Cancel_Button = New System.Windows.Forms.Button
@@ -182,7 +182,7 @@ Partial Class fNuovoUtente
         Me.ctlGruppi.CtlUtente = False
         Me.ctlGruppi.Gruppi = CType(resources.GetObject("ctlGruppi.Gruppi"), System.Collections.SortedList)
         cListaGruppi1.AbilitaGruppi = False
-        CType(cListaGruppi1, ClassiBase.cMyTableColl(Of ClassiGen.cGruppo, String)).ConnectionString = Nothing
+        CType(cListaGruppi1, ClassiBase.cMyTableColl(Of GestioneUtenti.cGruppo, String)).ConnectionString = Nothing
         cListaGruppi1.DeleteQuery = Nothing
         cListaGruppi1.SelectQuery = Nothing
         cListaGruppi1.StoredProcedure = Nothing
@@ -198,7 +198,7 @@ Partial Class fNuovoUtente
         cUtente1.GruppoForzato = Nothing
         cUtente1.ID = 0
         cUtente1.IntervalloScadenza = 0
-        cUtente1.Livello = ClassiGen.cUtente.LIVELLO_UTENTE.LU_OPERATORE
+        cUtente1.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE
         cUtente1.ModificaPrima = False
         cUtente1.Modificato = False
         cUtente1.Nome = Nothing

@@ -209,7 +209,7 @@ Public Class ucGruppi
 
 End Class
 
-Module VariabiliGlobali
+Public Module VariabiliGlobali
     Public StringaTipoLivello() As String = {"", "Operatore", "Supervisore", "Amministratore", "Manutentore", "Calibratore", "Manutentore e Calibratore"}
 
     Public Sub UpdateLanguage(ByVal Lang As ClassiBase.cLanguage)

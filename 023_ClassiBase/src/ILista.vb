@@ -1,9 +1,19 @@
 Imports System.Data.SqlClient
 
+''' <summary>
+''' An item of the collections, stored under its Key.
+''' </summary>
+Public Interface IMyCollObj(Of T)
+  Inherits ICloneable
+
+  ReadOnly Property Key() As T
+End Interface
+
 Public Interface IMyCollObjGroup(Of T As IComparable)
   Inherits IMyCollObj(Of T)
 
   Function Appartiene(ByVal igruppi As SortedList) As Boolean
+  Property Gruppi() As SortedList
 End Interface
 
 Public Interface IMyTableCollGroup(Of T1 As IMyCollObj(Of T2), T2 As IComparable)
@@ -14,11 +24,17 @@ Public Interface IMyTableCollGroup(Of T1 As IMyCollObj(Of T2), T2 As IComparable
     TP_STRING = 1
   End Enum
 
+  Property CampoGruppo() As String
+  Property StoredProcedureGruppi() As String
+  Property Parametro() As String
+  Property TipoParametro() As TIPO_PARAMETRO
+
 End Interface
 
 Public Interface IMyTableCollPlus(Of T1 As IMyCollObj(Of T2), T2 As IComparable)
   Inherits IMyTableColl(Of T1, T2)
 
+  ReadOnly Property ExMessage() As String
   Function CaricaDati() As Boolean
   Function SalvaDati() As Boolean
 

@@ -48,6 +48,9 @@ Public MustInherit Class cMyCollObjGroup(Of T As IComparable)
         CloneGruppi = New SortedList(mGruppi)
     End Function
 
-    Public MustOverride Function Clone() As Object Implements ICloneable.Clone
+    Public MustOverride ReadOnly Property Key() As T Implements IMyCollObj(Of T).Key
+
+    ' Subclasses keep a typed Clone of their own; this one serves ICloneable.
+    Public MustOverride Function CloneMe() As Object Implements ICloneable.Clone
 
 End Class

@@ -120,6 +120,26 @@ Partial Public MustInherit Class cMyTableCollGroup(Of T1 As {New, IMyCollObjGrou
         Next
     End Sub
 
+    ' Query that reads the group rows of p, for CaricaGruppi.
+    Protected Overridable Function QueryGruppi(ByVal p As T1) As String
+        Throw New NotSupportedException("QueryGruppi")
+    End Function
+
+    ' Query that deletes the group rows of p, for SalvaGruppi.
+    Protected Overridable Function DeleteQueryGruppi(ByVal p As T1) As String
+        Throw New NotSupportedException("DeleteQueryGruppi")
+    End Function
+
+    ' Value of Parametro for p when TipoParametro is TP_INTEGER: its key as a number.
+    Protected Overridable Function ValoreParametroInt(ByVal p As T1) As Short
+        Return CShort(CObj(p.Key))
+    End Function
+
+    ' Value of Parametro for p when TipoParametro is TP_STRING: its key as text.
+    Protected Overridable Function ValoreParametroStr(ByVal p As T1) As String
+        Return p.Key.ToString
+    End Function
+
     Protected Overrides Sub CompilaParametri(ByVal p As T1, ByVal Comm As SqlClient.SqlCommand)
 
     End Sub

@@ -28,7 +28,7 @@ Public MustInherit Class cMyTableCollPlus(Of T1 As {IMyCollObj(Of T2), New}, T2 
     ''' Only the Catch blocks set this, so after a successful call it still holds the previous error
     ''' message.
     ''' </summary>
-    Public ReadOnly Property ExMessage() As String
+    Public ReadOnly Property ExMessage() As String Implements IMyTableCollPlus(Of T1, T2).ExMessage
         Get
             Return mExMessage
         End Get
@@ -201,6 +201,12 @@ Public MustInherit Class cMyTableCollPlus(Of T1 As {IMyCollObj(Of T2), New}, T2 
     Protected Overridable Sub CaricaGruppi(ByVal cnn As SqlConnection) Implements IMyTableCollPlus(Of T1, T2).CaricaGruppi
 
     End Sub
+
+    ' compila i parametri della Stored Procedure di SALVA con i campi dell'item
+    Protected MustOverride Sub CompilaParametri(ByVal p As T1, ByVal Comm As SqlCommand)
+
+    ' riempie i campi dell'item con quelli della riga letta dalla Select
+    Protected MustOverride Sub RiempiCampi(ByVal p As T1, ByVal myRow As DataRow)
 
 #End Region
 

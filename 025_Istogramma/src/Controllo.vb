@@ -129,6 +129,27 @@ Partial Public Class IstCtl
 
         End If
     End Sub
+    ' Draws one bar of height iH standing on the base line 30 px above the bottom, its value
+    ' caption just above it and its interval caption below the base line.
+    Private Sub DisegnaSingolo(ByVal g As Graphics, ByVal iX As Integer, ByVal iH As Integer, ByVal iW As Integer, ByVal sCapSup As String, ByVal sCapInf As String, ByVal iHeight As Integer)
+        Dim iBase As Integer = iHeight - 30
+        Dim sf As New StringFormat
+        sf.Alignment = StringAlignment.Center
+        sf.LineAlignment = StringAlignment.Center
+
+        If iH > 0 AndAlso iW > 0 Then
+            Using br As New LinearGradientBrush(New Rectangle(iX, iBase - iH, iW, iH), Color.LightSkyBlue, Color.RoyalBlue, LinearGradientMode.Horizontal)
+                g.FillRectangle(br, iX, iBase - iH, iW, iH)
+            End Using
+            g.DrawRectangle(Pens.Navy, iX, iBase - iH, iW, iH)
+        End If
+        g.DrawLine(Pens.Black, iX - 3, iBase, iX + iW + 4, iBase)
+        Using f As New Font("Tahoma", 7)
+            g.DrawString(sCapSup, f, Brushes.Black, New RectangleF(iX - 3, iBase - iH - 16, iW + 7, 15), sf)
+            g.DrawString(sCapInf, f, Brushes.Black, New RectangleF(iX - 3, iBase + 2, iW + 7, 26), sf)
+        End Using
+    End Sub
+
     Private Sub IstCtl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Disegna()
     End Sub

@@ -93,6 +93,6 @@ Partial Class fImpostaArchivio
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents OK_Button As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
-    Friend WithEvents cbArch As System.Windows.Forms.ComboBox
+    Public WithEvents cbArch As System.Windows.Forms.ComboBox
 
 End Class

@@ -128,9 +128,9 @@ Partial Class fImpostaIntervallo
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents OK_Button As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
-    Friend WithEvents dtpFine As System.Windows.Forms.DateTimePicker
+    Public WithEvents dtpFine As System.Windows.Forms.DateTimePicker
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents dtpInizio As System.Windows.Forms.DateTimePicker
+    Public WithEvents dtpInizio As System.Windows.Forms.DateTimePicker
 
 End Class

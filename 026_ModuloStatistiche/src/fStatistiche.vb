@@ -485,9 +485,9 @@ Public Class fStatistiche
     Private Function Esporta(ByVal InitialDir As String, ByVal tiposalva As cEsporta.TIPO_ESPORTA, ByVal NomeUtente As String) As Boolean
         Dim Result As Boolean = True
         Dim iIsNum As Boolean = False
-        ' Only XLS uses the numeric record (cStatRep), so the spreadsheet gets numbers. The other
+        ' Only EXCEL uses the numeric record (cStatRep), so the spreadsheet gets numbers. The other
         ' formats get the label text exactly as displayed, with units.
-        If tiposalva = cEsporta.TIPO_ESPORTA.XLS Then iIsNum = True
+        If tiposalva = cEsporta.TIPO_ESPORTA.EXCEL Then iIsNum = True
         Dim nEsporta As New cEsporta
         Dim crAll As New crStatistiche
         With crAll
@@ -587,13 +587,13 @@ Public Class fStatistiche
         Dim tiposalva As cEsporta.TIPO_ESPORTA
         Select Case cbExp.SelectedIndex
             Case 0
-                tiposalva = cEsporta.TIPO_ESPORTA.XLS
+                tiposalva = cEsporta.TIPO_ESPORTA.EXCEL
             Case 1
-                tiposalva = cEsporta.TIPO_ESPORTA.DOC
+                tiposalva = cEsporta.TIPO_ESPORTA.WORD
             Case 2
-                tiposalva = cEsporta.TIPO_ESPORTA.RTF
-            Case 3
                 tiposalva = cEsporta.TIPO_ESPORTA.PDF
+            Case 3
+                tiposalva = cEsporta.TIPO_ESPORTA.RTF
         End Select
         Esporta(ExportDir, tiposalva, mUtente.Nome)
     End Sub

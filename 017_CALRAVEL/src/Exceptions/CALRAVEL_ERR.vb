@@ -10,8 +10,9 @@ Namespace Exceptions
 
 #Region "Errori - Enumeratore"
     ''' <summary>
-    ''' Error codes are consecutive, so ERR_LAST_ITEM becomes &amp;H800405F6. A code is a real error
-    ''' when it lies strictly between ERR_FIRST_ITEM and ERR_LAST_ITEM.
+    ''' Error codes are consecutive, so ERR_LAST_ITEM becomes &amp;H800405FE. A code is a real error
+    ''' when it lies strictly between ERR_FIRST_ITEM and ERR_LAST_ITEM. The names after
+    ''' ERR_LAST_ITEM are other names of codes above.
     ''' </summary>
     Public Enum CALRAVEL_ERR As Long
         'Success
@@ -39,10 +40,27 @@ Namespace Exceptions
         ERR_DRIVER_TIMEOUT = &H800405F3    'Timeout del driver
         ERR_DRIVER_RECEIVE = &H800405F4    'Errore durante la lettura di dati
         ERR_NETWORK = &H800405F5    'Errore durante la connessione alla rete
+        ERR_SOCK_SEND_DATA          'Errore durante l'invio dei dati
+        ERR_SOCK_SEND_DATA_ECHO     'Eco dei dati inviati errata
+        ERR_SOCK_CONNECTION_BROKEN  'Connessione interrotta
+        ERR_SOCK_READ_DATA          'Errore durante la lettura dei dati
+        CALRAVEL_VAR_DATALOGGERNOTSUPPORTED 'Datalogger non supportato dalla variabile
+        ERR_TASK_CANCELED           'Task annullato
+        ERR_NOT_IMPLEMENTED         'Funzione non implementata
+        ERR_NOT_FOUND               'Elemento non trovato
         ''' <summary>
         ''' Keep this last. New codes must go above it, or the range check breaks.
         ''' </summary>
         ERR_LAST_ITEM
+
+        ERR_CODE = ERR_DOTNET
+        ERR_COMM_CONNECTION_TIMEOUT = ERR_DRIVER_TIMEOUT
+        ERR_COMM_DEATH_DEVICE = ERR_UNSUPPORTED_DEVICE
+        ERR_COMM_DEATH_NODE = ERR_UNSUPPORTED_NODE
+        ERR_COMM_DEATH_DRIVER = ERR_UNSUPPORTED_DRIVER
+        ERR_COMM_DEATH_VAR = ERR_UNSUPPORTED_VAR
+        ERR_COMM_INVALID_ARGUMENT = ERR_INVALID_FIELD_VAL
+        ERR_COMM_DISCONNECTED = ERR_DEVICE_DISCONNECTED
 
     End Enum
 #End Region

@@ -225,9 +225,11 @@ Public MustInherit Class Node
         Catch ex As CALRAVELException
             _socketError = True
             Tracer.Trace(t.CoreMainThread, TraceLevel.Error, _name & " MainWork: " & ex.Message)
+            _parent.OnInfoError.Invoke(Me, New InfoErrorEventArgs(ex))
         Catch ex As Exception
             _socketError = True
             Tracer.Trace(t.CoreMainThread, TraceLevel.Error, _name & " MainWork: " & ex.Message)
+            _parent.OnInfoError.Invoke(Me, New InfoErrorEventArgs(ex))
         Finally
             If _socketError Then
                 RequestComm(True)
@@ -422,6 +424,7 @@ Public MustInherit Class Node
                 'CHECK IF TIMEDOUT
                 If _driverConnected Then
                     Tracer.Trace(t.CoreConnectionStatus, TraceLevel.Info, _name & " SOCKET CONNECTED")
+                    _parent.OnInfo.Invoke(Me, New InfoNodeEventArgs(_name & " CONNECTED"))
                     _tmrWaitConnection.Enabled = False
                     'ASK NEXT TICK
                     RequestComm(True)
@@ -767,6 +770,8 @@ Public MustInherit Class Node
         _name = "Node " & Lang.NodeGetFriendlyAddress(TheNetConfig)
         _settings = New XMLSettings(_address & ".xml", True)
         _vars = New Vars.Vars
+        ' A simulating node without its own simulator gets the base one, which drives its SimVars.
+        If TheSimulator Is Nothing AndAlso TheNetConfig.Simulating Then TheSimulator = New NodeSimulator
         _simulator = TheSimulator
         If Not _simulator Is Nothing Then
             _simulator.Init(Me)

@@ -221,3 +221,20 @@ Namespace Simulate
         End Sub
     End Class
 End Namespace
+
+Namespace Simulate
+    ''' <summary>
+    ''' The simulator of a simulating node that brings none of its own: it runs the base
+    ''' Simulate pass over the node's SimVars.
+    ''' </summary>
+    Friend Class NodeSimulator
+        Inherits Simulator
+
+        Public Overrides Sub Init(ByVal TheParent As Node)
+            InitBase(TheParent)
+        End Sub
+
+        Protected Overrides Sub Terminate()
+        End Sub
+    End Class
+End Namespace

@@ -40,7 +40,7 @@ namespace Peldedor.Calcara.Threading.Tasks
 
 	public class EmbeddedCommandTask : Task
 	{
-		public class EmbeddedTaskCommand : Task.TaskCommand
+		public class EmbeddedTaskCommand : TaskCommand
 		{
 			protected internal d_TaskDoWork DoWork;
 			private bool _success = false;

@@ -34,7 +34,7 @@ Namespace Nodes.Tasks
 			Using _oLock.WaitToWrite
 				_cmd.SetExceptionEx(ex)
 			End Using
-			MyBase.Cancel()
+			Return MyBase.Cancel()
 		End Function
 
 		Public Sub ReadLinkedResult(ByVal task As Task)
