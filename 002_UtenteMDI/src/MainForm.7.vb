@@ -4,8 +4,8 @@ Partial Public Class MainForm
     Implements ClassiBase.ILanguage
 
     Private Sub SalvaVis()
-        Dim MyVis As New ClassiBase.cVis
-        Dim cEl As ClassiBase.cElVis
+        Dim MyVis As New cVis
+        Dim cEl As cElVis
         Dim i As Integer
 
         ' Saving the layout counts as user activity and restarts the automatic logout countdown.
@@ -15,7 +15,7 @@ Partial Public Class MainForm
         MyVis.AbilitaVisPers = mAbVisPers
 
         If ToolBarToolStripMenuItem.Checked Then
-            cEl = New ClassiBase.cElVis
+            cEl = New cElVis
             With cEl
                 .ID = "ToolBar"
                 ' Only the presence of this entry matters, because CaricaVis shows the bar when
@@ -29,7 +29,7 @@ Partial Public Class MainForm
         End If
 
         If StatusBarToolStripMenuItem.Checked Then
-            cEl = New ClassiBase.cElVis
+            cEl = New cElVis
             With cEl
                 .ID = "StatusBar"
                 .Width = 0
@@ -41,7 +41,7 @@ Partial Public Class MainForm
         End If
 
         If AllarmiAttiviToolStripMenuItem.Checked Then
-            cEl = New ClassiBase.cElVis
+            cEl = New cElVis
             With cEl
                 .ID = "AllarmiAttivi"
                 .Width = MyAllarmForm.Size.Width
@@ -55,7 +55,7 @@ Partial Public Class MainForm
         End If
 
         If RiepilogoIngressiToolStripMenuItem.Checked Then
-            cEl = New ClassiBase.cElVis
+            cEl = New cElVis
             With cEl
                 .ID = "RiepilogoIngressi"
                 .Width = MyRiepilogo.Size.Width
@@ -72,7 +72,7 @@ Partial Public Class MainForm
             For i = 0 To MyTSI.Length - 1
                 If MyTSI(i) IsNot Nothing Then
                     If MyTSI(i).Checked Then
-                        cEl = New ClassiBase.cElVis
+                        cEl = New cElVis
                         With cEl
                             ' The prefixes "IA" and "FSIN" must match the Substring(2) and
                             ' Substring(4) calls in CaricaVis. The saved text is not trimmed, but
@@ -97,7 +97,7 @@ Partial Public Class MainForm
             For i = 0 To MySinTSI.Length - 1
                 If MySinTSI(i) IsNot Nothing Then
                     If MySinTSI(i).Checked Then
-                        cEl = New ClassiBase.cElVis
+                        cEl = New cElVis
                         With cEl
                             .ID = "FSIN" & MySinTSI(i).Text
                             .Width = MySinForm(i).Size.Width
@@ -120,11 +120,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub CaricaVis()
-        Dim cEl As ClassiBase.cElVis
-        Dim MyVis As New ClassiBase.cVis
+        Dim cEl As cElVis
+        Dim MyVis As New cVis
         Dim i As Integer
         Dim MyForm As Form
-        Dim ElFoc As ClassiBase.cElVis
+        Dim ElFoc As cElVis
         Dim mGr As String
 
         CaricaDir()

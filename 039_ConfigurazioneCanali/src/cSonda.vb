@@ -18,7 +18,7 @@ Public MustInherit Class cSonda
     Private mOgniNotifica As Integer = 24
     Private mMTBM As Integer = 365
 
-    Public Property ID() As String
+    Public Property ID() As String Implements IManutenzione.ID
         Get
             Return mID
         End Get
@@ -26,7 +26,7 @@ Public MustInherit Class cSonda
             mID = value
         End Set
     End Property
-    Public Property Descrizione() As String
+    Public Property Descrizione() As String Implements IManutenzione.Descrizione
         Get
             Return mDescrizione
         End Get
@@ -34,7 +34,7 @@ Public MustInherit Class cSonda
             mDescrizione = value
         End Set
     End Property
-    Public Property Abilitato() As Boolean
+    Public Property Abilitato() As Boolean Implements IManutenzione.Abilitato
         Get
             Return mAbilitato
         End Get
@@ -73,7 +73,7 @@ Public MustInherit Class cSonda
             mFullAddress = value
         End Set
     End Property
-    Public Property AbilitaManutenzione() As Boolean
+    Public Property AbilitaManutenzione() As Boolean Implements IManutenzione.AbilitaManutenzione
         Get
             Return mAbManut
         End Get
@@ -81,7 +81,7 @@ Public MustInherit Class cSonda
             mAbManut = value
         End Set
     End Property
-    Public Property AbilitaCalibrazione() As Boolean
+    Public Property AbilitaCalibrazione() As Boolean Implements IManutenzione.AbilitaCalibrazione
         Get
             Return mAbCalibr
         End Get
@@ -89,7 +89,7 @@ Public MustInherit Class cSonda
             mAbCalibr = value
         End Set
     End Property
-    Public Property PrimaNotificaManutenzione() As Integer
+    Public Property PrimaNotificaManutenzione() As Integer Implements IManutenzione.PrimaNotificaManutenzione
         Get
             Return mPrimaNotifica
         End Get
@@ -97,7 +97,7 @@ Public MustInherit Class cSonda
             mPrimaNotifica = value
         End Set
     End Property
-    Public Property OgniNotificaManutenzione() As Integer
+    Public Property OgniNotificaManutenzione() As Integer Implements IManutenzione.OgniNotificaManutenzione
         Get
             Return mOgniNotifica
         End Get
@@ -105,7 +105,7 @@ Public MustInherit Class cSonda
             mOgniNotifica = value
         End Set
     End Property
-    Public Property InviaMailManutenzione() As Boolean
+    Public Property InviaMailManutenzione() As Boolean Implements IManutenzione.InviaMailManutenzione
         Get
             Return mMailManut
         End Get
@@ -113,7 +113,7 @@ Public MustInherit Class cSonda
             mMailManut = value
         End Set
     End Property
-    Public Property InviaSmsManutenzione() As Boolean
+    Public Property InviaSmsManutenzione() As Boolean Implements IManutenzione.InviaSmsManutenzione
         Get
             Return mSmsManut
         End Get
@@ -121,7 +121,7 @@ Public MustInherit Class cSonda
             mSmsManut = value
         End Set
     End Property
-    Public Property InManutenzione() As Boolean
+    Public Property InManutenzione() As Boolean Implements IManutenzione.InManutenzione
         Get
             Return mInManut
         End Get
@@ -129,7 +129,7 @@ Public MustInherit Class cSonda
             mInManut = value
         End Set
     End Property
-    Public Property InCalibrazione() As Boolean
+    Public Property InCalibrazione() As Boolean Implements IManutenzione.InCalibrazione
         Get
             Return mInCalibr
         End Get
@@ -137,7 +137,7 @@ Public MustInherit Class cSonda
             mInCalibr = value
         End Set
     End Property
-    Public Property MTBM() As Integer
+    Public Property MTBM() As Integer Implements IManutenzione.MTBM
         Get
             Return mMTBM
         End Get
@@ -152,72 +152,11 @@ Public MustInherit Class cSonda
         End Get
     End Property
 
-    Private ReadOnly Property IM_ID() As String Implements IManutenzione.ID
-        Get
-            Return mID
-        End Get
-    End Property
-    Private ReadOnly Property IM_Descrizione() As String Implements IManutenzione.Descrizione
-        Get
-            Return mDescrizione
-        End Get
-    End Property
-    Private ReadOnly Property IM_Abilitato() As Boolean Implements IManutenzione.Abilitato
-        Get
-            Return mAbilitato
-        End Get
-    End Property
     Private ReadOnly Property IM_Gruppi() As SortedList Implements IManutenzione.Gruppi
         Get
             Return mGruppi
         End Get
     End Property
-    Private ReadOnly Property IM_AbilitaManutenzione() As Boolean Implements IManutenzione.AbilitaManutenzione
-        Get
-            Return mAbManut
-        End Get
-    End Property
-    Private ReadOnly Property IM_AbilitaCalibrazione() As Boolean Implements IManutenzione.AbilitaCalibrazione
-        Get
-            Return mAbCalibr
-        End Get
-    End Property
-    Private ReadOnly Property IM_Prima() As Integer Implements IManutenzione.PrimaNotificaManutenzione
-        Get
-            Return mPrimaNotifica
-        End Get
-    End Property
-    Private ReadOnly Property IM_Ogni() As Integer Implements IManutenzione.OgniNotificaManutenzione
-        Get
-            Return mOgniNotifica
-        End Get
-    End Property
-    Private ReadOnly Property IM_Mail() As Boolean Implements IManutenzione.InviaMailManutenzione
-        Get
-            Return mMailManut
-        End Get
-    End Property
-    Private ReadOnly Property IM_Sms() As Boolean Implements IManutenzione.InviaSmsManutenzione
-        Get
-            Return mSmsManut
-        End Get
-    End Property
-    Private ReadOnly Property IM_InManut() As Boolean Implements IManutenzione.InManutenzione
-        Get
-            Return mInManut
-        End Get
-    End Property
-    Private ReadOnly Property IM_InCalibr() As Boolean Implements IManutenzione.InCalibrazione
-        Get
-            Return mInCalibr
-        End Get
-    End Property
-    Private ReadOnly Property IM_MTBM() As Integer Implements IManutenzione.MTBM
-        Get
-            Return mMTBM
-        End Get
-    End Property
-
     ''' <summary>
     ''' Fields shared by ConfCanali (prefix CC) and ConfUscite (prefix CU).
     ''' </summary>

@@ -76,6 +76,37 @@ Public Class DbTests
     End Sub
 
     <Fact>
+    Public Sub PaginaTrend_ConfigurataSalvataERicaricata()
+        Dim cls As New fConfTrendClass With {.StatusLabel = New ToolStripStatusLabel}
+        cls.ConnectionString = mDb.ConnStr
+        Assert.True(cls.CaricaDati())
+        Using dlg As New fPaginaDlg
+            dlg.CustomObj = New cPaginaTrend
+            dlg.Show()
+            Ctl(Of TextBox)(dlg, "tbDescrizione").Text = "Celle frigo"
+            With Ctl(Of DataGridView)(dlg, "dgwAllarmiPag").Rows(1)
+                .Cells(1).Value = "T9" : .Cells(2).Value = "2" : .Cells(3).Value = "Orange"
+            End With
+            Ctl(Of NumericUpDown)(dlg, "nudLimiteBasso").Value = -30
+            Ctl(Of Button)(dlg, "OK_Button").PerformClick()
+            Assert.Equal(DialogResult.OK, dlg.DialogResult)
+            cls.MyTableCollection.Inserisci(dlg.CustomObj)
+        End Using
+        cls.Salva(EventArgs.Empty)
+        Assert.Equal("Elementi Salvati", cls.StatusLabel.Text)
+
+        Dim l As New cConfTrend With {.ConnectionString = mDb.ConnStr}
+        Assert.True(l.CaricaDati(), l.ExMessage)
+        Dim pag As cPaginaTrend = l.Tipi("Celle frigo")
+        Assert.Equal("T9", pag.AllarmeIng(1))
+        Assert.Equal(2, pag.AllarmeIndex(1))
+        Assert.Equal(Drawing.Color.Orange.ToArgb, pag.AllarmeColore(1))
+        Assert.Equal(Drawing.Color.Blue.ToArgb, pag.IntToPen(pag.Colore(0)).Color.ToArgb)
+        Assert.Equal(-30.0F, pag.LimiteBasso)
+        Assert.Equal(100.0F, pag.LimiteAlto)
+    End Sub
+
+    <Fact>
     Public Sub Licenza_LimitaIngressiEDispositivi()
         Dim c As New cConfCanali With {.ConnectionString = mDb.ConnStr}
         Assert.True(c.CaricaDati(), c.ExMessage)
