@@ -285,17 +285,17 @@ Partial Public Class MainForm
                     MyRec.MinValueDescr = ""
 
                     If Carica Then
-                        ' All four alarm slots are scanned. If several slots are ALTO or
-                        ' BASSO, the last one wins. Other alarm types give no published limit.
+                        ' All four alarm slots are scanned. If several slots are Hi_Pre or
+                        ' Lo_Pre, the last one wins. Other alarm types give no published limit.
                         For I As Integer = 0 To 3
                             Select Case MyInOld.Allarme(I)
-                                Case cIngresso.TIPO_ALLARME.ALTO
+                                Case cIngresso.TIPO_ALLARME.Hi_Pre
                                     MyRec.MaxValueEnabled = True
                                     MyRec.MaxValue = MyInOld.SetPoint(I)
                                     MyRec.MaxValueDelay = MyInOld.Ritardo(I)
                                     MyRec.MaxValueDescr = "High Alarm"
                                     Exit Select
-                                Case cIngresso.TIPO_ALLARME.BASSO
+                                Case cIngresso.TIPO_ALLARME.Lo_Pre
                                     MyRec.MinValueEnabled = True
                                     MyRec.MinValue = MyInOld.SetPoint(I)
                                     MyRec.MinValueDelay = MyInOld.Ritardo(I)
@@ -390,19 +390,19 @@ Partial Public Class MainForm
             myAl.AlDescr = iCoAll.Ingresso
 
             Select Case iCoAll.TipoAllarme
-                Case cIngresso.TIPO_ALLARME.DISCONNECT
+                Case cIngresso.TIPO_ALLARME.Errore_Com
                     myAl.AlDescr = myAl.AlDescr + " Communication Alarm"
                     Exit Select
-                Case cIngresso.TIPO_ALLARME.ALTO
+                Case cIngresso.TIPO_ALLARME.Hi_Pre
                     myAl.AlDescr = myAl.AlDescr + " High Pre-Alarm"
                     Exit Select
-                Case cIngresso.TIPO_ALLARME.ALTOALTO
+                Case cIngresso.TIPO_ALLARME.HI
                     myAl.AlDescr = myAl.AlDescr + " High Alarm"
                     Exit Select
-                Case cIngresso.TIPO_ALLARME.BASSO
+                Case cIngresso.TIPO_ALLARME.Lo_Pre
                     myAl.AlDescr = myAl.AlDescr + " Low Pre-Alarm"
                     Exit Select
-                Case cIngresso.TIPO_ALLARME.BASSOBASSO
+                Case cIngresso.TIPO_ALLARME.LO
                     myAl.AlDescr = myAl.AlDescr + " Low Alarm"
                     Exit Select
             End Select
@@ -513,7 +513,7 @@ Partial Public Class MainForm
         MtSText = MtSText.Replace("%d", MyIng.Descrizione)
         MtSText = MtSText.Replace("%a", StringaTipoAllarme(Az.Allarme))
         MtSText = MtSText.Replace("%i", Az.IDIng)
-        If Az.Allarme = cIngresso.TIPO_ALLARME.DISCONNECT Then
+        If Az.Allarme = cIngresso.TIPO_ALLARME.Errore_Com Then
             MtSText = MtSText.Replace("%u", Az.Descrizione)
             MtSText = MtSText.Replace("%v", Az.Valore.ToString())
         Else

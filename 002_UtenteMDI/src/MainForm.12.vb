@@ -317,7 +317,7 @@ Partial Public Class MainForm
                                         End If
                                         EA.Tempo = Now
                                         EA.IDUscita = azione.IDUscita
-                                        EA.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.TA_EMAIL_F
+                                        EA.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.MAIL_USCITA
                                         Dim d As New AzioneDelegate(AddressOf EseguiAzione)
                                         d.BeginInvoke(0, EA, Nothing, Nothing)
                                     End If
@@ -327,7 +327,7 @@ Partial Public Class MainForm
                                         EA.Descrizione = Now.ToString(mDateFormat & " HH:mm:ss") & ": " & mComFal & azione.IDUscita & ", " & StringaTipoAttività(azione.Azione) & ". "
                                         EA.Tempo = Now
                                         EA.IDUscita = azione.IDUscita
-                                        EA.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.TA_SMS_F
+                                        EA.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.SMS_USCITA
                                         Dim d As New AzioneDelegate(AddressOf EseguiAzione)
                                         d.BeginInvoke(0, EA, Nothing, Nothing)
                                     End If
@@ -402,13 +402,13 @@ Partial Public Class MainForm
                 If MyStato.Mail Then
                     Dim id As New AzioneDelegate(AddressOf EseguiAzione)
                     Dim d As New cEventoAzione
-                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.TA_EMAIL
+                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.INVIO_STATO_EMAIL
                     id.BeginInvoke(0, d, Nothing, Nothing)
                 End If
                 If MyStato.Sms Then
                     Dim id As New AzioneDelegate(AddressOf EseguiAzione)
                     Dim d As New cEventoAzione
-                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.TA_SMS
+                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.INVIO_STATO_SMS
                     id.BeginInvoke(0, d, Nothing, Nothing)
                 End If
                 ' The last-send time is updated right after the sends are queued. It does not wait
@@ -427,7 +427,7 @@ Partial Public Class MainForm
                 If MyStato.ScadutoBlog Then
                     Dim id As New AzioneDelegate(AddressOf EseguiAzione)
                     Dim d As New cEventoAzione
-                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.TA_BLOG
+                    d.Azione = ConfigurazioneCanali.cIngresso.TIPO_ATTIVITA.INVIO_STATO_BLOG
                     d.Descrizione = MyStato.IDBlog.ToString
                     ' On the first blog send, the start time is BlogIntervallo minutes ago. For
                     ' example, with an interval of 60 the report covers the last hour. Later sends

@@ -66,7 +66,7 @@ Partial Public Class MainForm
         If MySonda.InviaMailManutenzione Then
             Dim Az As New AzioneDelegate(AddressOf EseguiAzione)
             Dim ev As New cEventoAzione()
-            ev.Azione = cIngresso.TIPO_ATTIVITA.INVIA_MAIL_MANUT
+            ev.Azione = cIngresso.TIPO_ATTIVITA.AVVISO_MANUTENZIONE_MAIL
             ev.Descrizione = Mess
             ev.Tipo = TipoTesto
             Select Case MyScad.TipoSonda
@@ -85,7 +85,7 @@ Partial Public Class MainForm
         If MySonda.InviaSmsManutenzione Then
             Dim Az As New AzioneDelegate(AddressOf EseguiAzione)
             Dim ev As New cEventoAzione()
-            ev.Azione = cIngresso.TIPO_ATTIVITA.INVIA_SMS_MANUT
+            ev.Azione = cIngresso.TIPO_ATTIVITA.AVVISO_MANUTENZIONE_SMS
             ev.Descrizione = Mess
             ev.Tipo = TipoTesto
             Select Case MyScad.TipoSonda

@@ -443,7 +443,7 @@ Partial Public Class MainForm
 
             ' Index 0 selects the first webcam of the channel, and index 1 the second in
             ' ApriWebCam2.
-            If Ingr.WebCamStato(0) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.DISABILITATA Then
+            If Ingr.WebCamStato(0) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.NO_WEBCAM Then
                 MsgBox(mWebCam1NonConf, MsgBoxStyle.Information, mMsgBoxTitle)
                 Exit Sub
             End If
@@ -455,7 +455,7 @@ Partial Public Class MainForm
             WebC.ExportDir = UserDir
             WebC.Show()
 
-            If Ingr.WebCamStato(0) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.LOCALE Then
+            If Ingr.WebCamStato(0) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.WEBCAM_LOCALE Then
                 Dim Cam As New WebCam.cWebCam
                 Cam.GetDevices()
 
@@ -472,7 +472,7 @@ Partial Public Class MainForm
                     End If
                 Next
             Else
-                ' Any state other than DISABILITATA or LOCALE is treated as a network camera.
+                ' Any state other than NO_WEBCAM or WEBCAM_LOCALE is treated as a network camera.
                 WebC.StartNetwork(Ingr.WebCamImageUri(0), Ingr.WebCamRate(0), Ingr.WebCamAbilitaCredenziali(0), Ingr.WebCamUserName(0), Ingr.WebCamPassword(0), Ingr.WebCamDomain(0))
             End If
         End If
@@ -486,7 +486,7 @@ Partial Public Class MainForm
         If VariabiliGlobali.ListaIngressi.Tipi.Contains(ID) Then
             Ingr = VariabiliGlobali.ListaIngressi.Tipi(ID)
 
-            If Ingr.WebCamStato(1) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.DISABILITATA Then
+            If Ingr.WebCamStato(1) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.NO_WEBCAM Then
                 MsgBox(mWebCam2NonConf, MsgBoxStyle.Information, mMsgBoxTitle)
                 Exit Sub
             End If
@@ -496,7 +496,7 @@ Partial Public Class MainForm
             WebC.ExportDir = UserDir
             WebC.Show()
 
-            If Ingr.WebCamStato(1) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.LOCALE Then
+            If Ingr.WebCamStato(1) = ConfigurazioneCanali.VariabiliGlobali.TIPO_WEBCAM.WEBCAM_LOCALE Then
                 Dim Cam As New WebCam.cWebCam
                 Cam.GetDevices()
 

@@ -119,13 +119,13 @@ Public Class cDemoCan
             If Now >= mUltimaGen.AddSeconds(mTempoCampionamento) Then
 
                 Select Case mTipo
-                    Case ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.IN_ANALOG
+                    Case ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.ANALOGICO
                         ' A sine of amplitude 15 with a period of about 126 samples, shifted by
                         ' Fase in radians. For example, MyTempInt 10 and Fase 0 give 15 × sin(0.5)
                         ' = 7.19.
                         mAnalogValue = CSng(FormatNumber(Math.Sin((MyTempInt / 20) + mFase) * 15, 2))
 
-                    Case ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.IN_DIGITAL
+                    Case ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIGITALE
                         ' The digital value is redrawn as 0 or 1 every fifth sample and held in
                         ' between.
                         If MyTempInt Mod 5 = 0 Then
@@ -168,7 +168,7 @@ Public Class cDemoCan
                         ' grid.
                         mUltimoDown = mUltimoDown.AddMinutes(mTempoDownload)
                     End If
-                ElseIf mTipo = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.IN_ANALOG Or mTipo = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.IN_DIGITAL Then
+                ElseIf mTipo = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.ANALOGICO Or mTipo = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIGITALE Then
                     Randomize(Now.Millisecond)
                     Dim Tmp As Integer = CInt(Int((100 * Rnd()) + 1) - 2)
                     If Tmp > 0 Then Tmp = 0

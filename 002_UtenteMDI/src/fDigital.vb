@@ -13,7 +13,7 @@ Public Class fDigital
         dgwDig.Rows.Clear()
         ' One row per digital input; only the rows added here are refreshed later.
         For Each MyI As ConfigurazioneCanali.cMainIngresso In ListaIngressi.Tipi.Values
-            If MyI.TipoIngresso = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIG Then
+            If MyI.TipoIngresso = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIGITALE Then
                 dgwDig.Rows.Add(MyI.ID, Ingr2Dig(MyI))
             End If
         Next
@@ -51,7 +51,7 @@ Public Class fDigital
 
     Private Sub Aggiorna()
         For Each MyI As ConfigurazioneCanali.cMainIngresso In ListaIngressi.Tipi.Values
-            If MyI.TipoIngresso = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIG Then
+            If MyI.TipoIngresso = ConfigurazioneCanali.cIngresso.TIPO_INGRESSO.DIGITALE Then
                 For Each R As DataGridViewRow In dgwDig.Rows
                     ' Rows are matched by the ID stored in column 0 during Load.
                     If R.Cells(0).Value.ToString = MyI.ID Then

@@ -143,8 +143,8 @@ Partial Public Class fTrend
                         If mListaIng.Tipi.Contains(mPagina.AllarmeIng(Nr)) Then
                             With DirectCast(mListaIng.Tipi.Item(mPagina.AllarmeIng(Nr)), cIngresso)
                                 'Verifico che il tipo di allarme out
-                                If Not .Allarme(mPagina.AllarmeIndex(Nr) - 1) = cIngresso.TIPO_ALLARME.AL And
-                                   Not .Allarme(mPagina.AllarmeIndex(Nr) - 1) = cIngresso.TIPO_ALLARME.NESSUNO Then
+                                If Not .Allarme(mPagina.AllarmeIndex(Nr) - 1) = cIngresso.TIPO_ALLARME.Errore_Com And
+                                   Not .Allarme(mPagina.AllarmeIndex(Nr) - 1) = cIngresso.TIPO_ALLARME.NONE Then
                                     ' Thresholds of type AL or NESSUNO draw no line.
                                     Allarme(Nr).Valore = .SetPoint(mPagina.AllarmeIndex(Nr) - 1)
                                     ' Type text, set point and input ID, separated by spaces.

@@ -378,8 +378,14 @@ CREATE TEMP TABLE sys_database_files(file_id INTEGER, name TEXT, physical_name T
                 case "select":
                     if (s.T.Count > 2 && s.T[1].K == 'v' && s.T[2].Is("=")) return SelectAssign(s.T, sc);
                     break;
+                case "delete": case "insert":   // DELETE t / INSERT t: SQLite wants FROM / INTO
+                    if (s.T.Count > 1 && !s.T[1].Is("FROM") && !s.T[1].Is("INTO")) s = new St { Kind = s.Kind, T = new List<Tok>(s.T) { [0] = new Tok('w', s.Kind == "delete" ? "DELETE FROM" : "INSERT INTO") } };
+                    break;
+                case "truncate":
+                    s = new St { Kind = "delete", T = new List<Tok> { new Tok('w', "DELETE FROM") }.Concat(s.T.Skip(2)).ToList() };
+                    break;
             }
-            Query(TSql.Translate(s.T), sc, o, s.Kind == "select" || s.Kind == "sql" && s.T.Any(x => x.Is("SELECT")));
+            Query(TSql.Translate(s.T), sc, o, s.Kind == "insert" || s.Kind == "update" || s.Kind == "delete");
             return 0;
         }
 
@@ -501,7 +507,7 @@ CREATE TEMP TABLE sys_database_files(file_id INTEGER, name TEXT, physical_name T
             using (var cmd = conn.CreateCommand())
             {
                 cmd.CommandText = sql;
-                foreach (Match m in Regex.Matches(sql, @"@[\w@#$]+"))
+                foreach (Match m in Regex.Matches(Regex.Replace(sql, "'(?:[^']|'')*'", ""), @"@[\w@#$]+"))
                 {
                     var n = m.Value.ToLowerInvariant();
                     if (cmd.Parameters.Contains(n)) continue;
@@ -519,7 +525,7 @@ CREATE TEMP TABLE sys_database_files(file_id INTEGER, name TEXT, physical_name T
             }
         }
 
-        void Query(string sql, Scope sc, TdsOut o, bool isSelect)
+        void Query(string sql, Scope sc, TdsOut o, bool dml)
         {
             long count = 0; bool rows = false;
             Exec(sql, sc, rd =>
@@ -538,13 +544,15 @@ CREATE TEMP TABLE sys_database_files(file_id INTEGER, name TEXT, physical_name T
                     if (Regex.IsMatch(c.Name, @"^['\d]|[ (]") && !sql.Contains("AS \"" + c.Name + "\"")) c.Name = "";
                     cols.Add(c);
                 }
-                o.ColMeta(cols);
-                foreach (var a in data) o.Row(cols, a);
+                var part = new TdsOut();   // a value that fails to convert leaves the stream whole
+                part.ColMeta(cols);
+                foreach (var a in data) part.Row(cols, a);
+                part.Ms.WriteTo(o.Ms);
                 count = data.Count;
             });
             sc.Vars["@__rowcount"] = count;
-            int status = (sc.NoCount ? 0 : 0x10) | (sc.InProc ? 0 : 1);
-            if (rows || !isSelect) o.Done(sc.InProc ? 0xFF : 0xFD, status, rows ? 0xC1 : 0xC5, count);
+            int status = (sc.NoCount || !rows && !dml ? 0 : 0x10) | 1;
+            o.Done(sc.InProc ? 0xFF : 0xFD, status, rows ? 0xC1 : 0xC5, count);
         }
 
         static Col ColOf(string decl, List<object[]> data, int i)

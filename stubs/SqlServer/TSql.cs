@@ -264,16 +264,21 @@ namespace SqlServerStandIn
             int close = Match(t, open);
             var parts = Split(t, open + 1, close);
             var ident = parts.FirstOrDefault(p => p.Any(x => x.Is("IDENTITY")));
-            if (ident == null) return t;
-            var name = ident[0];
+            var name = ident?[0];
             var res = t.GetRange(0, open + 1);
             for (int x = 0; x < parts.Count; x++)
             {
                 var p = parts[x];
                 if (x > 0) res.Add(new Tok('o', ","));
                 if (p == ident) { res.Add(name); res.AddRange(Lex("INTEGER PRIMARY KEY AUTOINCREMENT")); continue; }
+                // text compares without regard to case, as under SQL Server's default collation
+                if (p.Count > 1 && p[0].IsName && p[1].IsName && !Regex.IsMatch(p[0].U, "^(CONSTRAINT|PRIMARY|UNIQUE|FOREIGN|CHECK|INDEX)$") && Regex.IsMatch(p[1].T, "char|text", RegexOptions.IgnoreCase) && !p.Any(y => y.Is("COLLATE")))
+                {
+                    p = new List<Tok>(p); int at = p.Count > 2 && p[2].Is("(") ? Match(p, 2) + 1 : 2;
+                    p.InsertRange(at, Lex("COLLATE NOCASE"));
+                }
                 int pk = p.FindIndex(y => y.Is("PRIMARY"));
-                if (pk >= 0 && pk + 1 < p.Count && p[pk + 1].Is("KEY"))
+                if (ident != null && pk >= 0 && pk + 1 < p.Count && p[pk + 1].Is("KEY"))
                 {
                     bool tableLevel = p[0].Is("CONSTRAINT") || p[0].Is("PRIMARY");
                     if (tableLevel && pk + 2 < p.Count && p[pk + 2].Is("("))
