@@ -50,12 +50,12 @@ Public Class NodePowerMeter
                 For Each theVar In devPowerMeter.Vars
                     ' ReadRequested stops a second task being queued for a variable whose read is
                     ' still pending.
-                    If theVar.VarMon = VAR_MON.COMPLETE_MON AndAlso _
+                    If theVar.VarMon = VAR_MON.VM_CHANGED AndAlso _
                    theVar.PolledValueIsOld AndAlso Not theVar.ReadRequested Then
 
-                        Dim T As New TaskPowerMeter(TASK_ACTION.READ, Driver, _
+                        Dim T As New TaskPowerMeter(TASK_ACTION.TA_POLL_VAR, Driver, _
                             devPowerMeter, theVar)
-                        MyBase.TaskAdd(T)
+                        MyBase.TaskAdd(T, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
                     End If
                 Next
             End If
@@ -74,7 +74,7 @@ Public Class NodePowerMeter
 
         Try
             If t.Command.Success Then
-                NetTrace.Tracer.Trace(NET_TRACE_CATEGORY.PowerMeterTask, TraceLevel.Info, _
+                NetTrace.Tracer.Trace(Global.PowerMeterWrapperLib.t.PowerMeterTask, TraceLevel.Info, _
                      "Task executed: {0} - Result: success", t.Name)
                 Exit Try
             End If
@@ -82,7 +82,7 @@ Public Class NodePowerMeter
             ' A failed command that carries no exception is neither traced nor handled.
             If Not t.Command.Exception Is Nothing Then
 
-                NetTrace.Tracer.Trace(NET_TRACE_CATEGORY.PowerMeterTask, TraceLevel.Info, _
+                NetTrace.Tracer.Trace(Global.PowerMeterWrapperLib.t.PowerMeterTask, TraceLevel.Info, _
                        "Task executed: {0} - Result: {1}", t.Name, t.Command.Exception.Message)
 
                 ProcessDefaultTaskError(te)
@@ -95,7 +95,7 @@ Public Class NodePowerMeter
             err = New CALRAVELException(Ex)
         Finally
             If Not err Is Nothing Then
-                NetTrace.Tracer.Trace(NET_TRACE_CATEGORY.PowerMeterTask, TraceLevel.Error, _
+                NetTrace.Tracer.Trace(Global.PowerMeterWrapperLib.t.PowerMeterTask, TraceLevel.Error, _
                        "Task executed: {0} {1}", Me._name, err.Message)
                 If Not t Is Nothing Then
                     t.Command.Exception = err

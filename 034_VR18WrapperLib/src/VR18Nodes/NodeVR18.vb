@@ -77,11 +77,11 @@ Namespace VR18Nodes
                 ' Se il device è monitorizzabile e ( contiene almeno una variabile monitorizzabile )
                 If (tDevice.Monitor) And (tDevice.Connected Or Not _netConfig.Monitor.MonitorNet) Then
                     For Each var As Var In tDevice.Vars
-                        If (var.VarMon = VAR_MON.TYPE_ONCE_DEVICE) Then
+                        If (var.VarMon = VAR_MON.VM_CHANGED) Then
                             ' Variables with a read already pending are skipped, so a slow unit
                             ' does not get the same read queued twice.
                             If (var.PolledValueIsOld AndAlso Not var.ReadRequested) Then
-                                Dim taskToAdd As New TaskVR18(TASK_ACTION.ACTION_ASYNC_READ, _
+                                Dim taskToAdd As New TaskVR18(TASK_ACTION.TA_POLL_VAR, _
                                                                    Driver, _
                                                                    tDevice, _
                                                                    var)

@@ -65,9 +65,9 @@ Public Class DeviceAnalogPowerMeter
         ' Only the action is checked at this level. The var IDs are compared only once both
         ' actions are known to be reads.
         Select Case task1.Command.Action
-            Case TASK_ACTION.REQUEST_POSTPONED, TASK_ACTION.REQUEST_IMMEDIATE
+            Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_GET_VAR
                 Select Case task2.Command.Action
-                    Case TASK_ACTION.REQUEST_POSTPONED, TASK_ACTION.REQUEST_IMMEDIATE
+                    Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_GET_VAR
                         Dim id1 As VARS_POWERMETER = task1.Command.Var.Address.EnumID
                         Dim id2 As VARS_POWERMETER = task2.Command.Var.Address.EnumID
                         Return id1 <> id2 OrElse True
@@ -110,15 +110,15 @@ Public Class DeviceAnalogPowerMeter
                     VARS_POWERMETER.VAR_CURRENTPHASEANGLE_IN2, _
                     VARS_POWERMETER.VAR_CURRENTPHASEANGLE_IN3
                 Dim task As TaskPowerMeter
-                ' Every read is queued as REQUEST_IMMEDIATE, whatever the caller wanted. The
+                ' Every read is queued as TA_GET_VAR, whatever the caller wanted. The
                 ' driver comes from the grandparent node.
-                task = New TaskPowerMeter(CALRAVEL.Nodes.Tasks.TASK_ACTION.REQUEST_IMMEDIATE, _parent.Parent.Driver, Me, var, args)
+                task = New TaskPowerMeter(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, var, args)
                 ' High priority puts these reads ahead of lower-priority tasks in the queue.
-                asyncResult = TaskAdd(task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.HIGH_PRIORITY)
+                asyncResult = TaskAdd(task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_HIGH)
             Case Else
                 ' An ID outside the 36 readings throws before anything is queued. asyncResult is
                 ' therefore set on every path that reaches the Return.
-                Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNDEFINED_VAR, "ReadVar undefined Var")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "ReadVar undefined Var")
         End Select
         Return asyncResult
     End Function
@@ -133,14 +133,14 @@ Public Class DeviceAnalogPowerMeter
 
     ''' <summary>
     ''' Handles only the two read actions. Any other action, writes included, is rejected with
-    ''' ERR_UNDEFINED_VAR.
+    ''' ERR_UNSUPPORTED_VAR.
     ''' </summary>
     Protected Overrides Sub NetRequest(ByVal args As Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs)
 
         Dim cmd As CALRAVEL.Nodes.Tasks.TaskCommand = args.Command
 
         Select Case cmd.Action
-            Case TASK_ACTION.REQUEST_POSTPONED, TASK_ACTION.REQUEST_IMMEDIATE
+            Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_GET_VAR
                 ' This is the same set of 36 IDs that ReadVar accepts. Adding a reading means
                 ' extending ReadVar, this list, the publish block below and both branches of
                 ' CreateVars.
@@ -168,7 +168,7 @@ Public Class DeviceAnalogPowerMeter
                          VARS_POWERMETER.VAR_CURRENTPHASEANGLE_IN2, _
                          VARS_POWERMETER.VAR_CURRENTPHASEANGLE_IN3
                         ' reading POWERMETER variables
-                        Dim isreading As Boolean = (cmd.Action = TASK_ACTION.REQUEST_POSTPONED)
+                        Dim isreading As Boolean = (cmd.Action = TASK_ACTION.TA_POLL_VAR)
                         Dim inputs() As Single = Nothing
                         ' This call rewrites cmd.ProtocolConfig and cmd.Args through
                         ' SimpleReadRequest. After it returns, the task no longer holds the args
@@ -217,12 +217,12 @@ Public Class DeviceAnalogPowerMeter
                     Case Else
                         ' A read action for an ID that is not one of the 36 readings is rejected
                         ' before any request is sent.
-                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNDEFINED_VAR, "undefined Var")
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Var")
                 End Select
             Case Else
-                ' Actions other than REQUEST_POSTPONED and REQUEST_IMMEDIATE end here, with the
+                ' Actions other than TA_POLL_VAR and TA_GET_VAR end here, with the
                 ' same error code as an unknown var.
-                Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNDEFINED_VAR, "undefined Action")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Action")
 
         End Select
 
@@ -252,7 +252,7 @@ Public Class DeviceAnalogPowerMeter
         For i As Integer = 0 To 35
             ' The trace label is i + 1, so the value at index 0 is logged as "VoltCurrPow value 1"
             ' and index 35 as "value 36".
-            Trace(t.PowerMeterVoltCurrPow, TraceLevel.Info, "VoltCurrPow value " & i + 1 & ": {0}", inputs(i))
+            Tracer.Trace(t.PowerMeterVoltCurrPow, TraceLevel.Info, "VoltCurrPow value " & i + 1 & ": {0}", inputs(i))
         Next
 
     End Sub
@@ -304,7 +304,7 @@ Public Class DeviceAnalogPowerMeter
     ''' </summary>
     Public Overrides ReadOnly Property DeviceType() As CALRAVEL.Nodes.Devices.DEVICE_TYPE
         Get
-            Return CALRAVEL.Nodes.Devices.DEVICE_TYPE.DEVICE_ANALOG
+            Return CALRAVEL.Nodes.Devices.DEVICE_TYPE.DEVICE_TYPE_ANALOG
         End Get
     End Property
     Public Overrides ReadOnly Property DeviceModel() As String

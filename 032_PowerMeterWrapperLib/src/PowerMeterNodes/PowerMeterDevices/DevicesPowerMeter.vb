@@ -19,14 +19,14 @@ Public Class DevicesPowerMeter
             Dim model As DEVICE_MODEL_POWERMETER
 
             ' The configured model string selects the device class; any model other than
-            ' DM_POWERMETER raises E_INVALID_MODEL and nothing is added.
+            ' DM_POWERMETER raises ERR_UNSUPPORTED_DEVICE and nothing is added.
             model = CType(Peldedor.Adranon.ValueTypes.EnumsEx.Value.StringToEnumItem(TheVarAddress.DeviceModel, model), _
                 DEVICE_MODEL_POWERMETER)
             Select Case model
                 Case DEVICE_MODEL_POWERMETER.DM_POWERMETER
                     d = New PowerMeterDevice.DeviceAnalogPowerMeter
                 Case Else
-                    Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.E_INVALID_MODEL)
+                    Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_UNSUPPORTED_DEVICE)
             End Select
 
             ' The device is initialised before being added to the collection.

@@ -56,17 +56,17 @@ Public Class DriverPowerMeter
                         ' together as a single array.
                         ReDim Preserve FanModule(35)
                         For iData = 0 To 35
-                            FanModule(iData) = .Item(iData)
+                            FanModule(iData) = .MainProcessValue(iData)
                         Next
                     Else
                         'errore
-                        _errNumber = CALRAVEL_ERR.E_GENERIC_ERROR
+                        _errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
 
                         ' The meter's message is kept in _errDescr before the exception is thrown,
                         ' so the cause survives for tracing.
                         _errDescr = .ExMessage
 
-                        Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.E_GENERIC_ERROR)
+                        Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
                     End If
             End Select
             ' Cleared first so the command carries only this request's result.
@@ -90,9 +90,9 @@ Public Class DriverPowerMeter
             _netWorking = False
             bRet = True
         Catch ex As Exception
-            NetTrace.Tracer.Trace(NET_TRACE_CATEGORY.PowerMeterDriver, TraceLevel.Error, _
+            NetTrace.Tracer.Trace(t.PowerMeterDriver, TraceLevel.Error, _
                 ex.Message)
-            _errNumber = CALRAVEL_ERR.E_GENERIC_ERROR
+            _errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION
             _errDescr = ex.Message
             Me.Disconnect()
             bRet = False

@@ -16,17 +16,17 @@ Public Class TaskUtils
 
         Dim tmp As TaskCommand
 
-        ' Only AC_READ and AC_WRITE are accepted. Any other action throws BADPROPERTYVALUE before
+        ' Only reads and TA_SET_VAR are accepted. Any other action throws ERR_INVALID_FIELD_VAL before
         ' a command exists.
         Select Case action
-            Case TASK_ACTION.AC_READ
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 tmp = New TaskCommandPowerMeterSimple(driver, device, var, True)
 
-            Case TASK_ACTION.AC_WRITE
+            Case TASK_ACTION.TA_SET_VAR
                 tmp = New TaskCommandPowerMeterSimple(driver, device, var, False)
 
             Case Else
-                Throw New CALRAVELException(CALRAVEL_ERR.BADPROPERTYVALUE, "Task Action")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "Task Action")
         End Select
 
 

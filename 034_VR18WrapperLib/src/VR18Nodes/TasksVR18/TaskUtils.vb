@@ -20,9 +20,9 @@ Namespace VR18Nodes.TasksVR18
             Dim ts As TaskCommand
 
             Select Case (action)
-                Case TASK_ACTION.ACTION_ASYNC_READ
+                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                     ts = New TaskCommandVR18Simple(driver, device, [var], True)
-                Case TASK_ACTION.ACTION_ASYNC_WRITE
+                Case TASK_ACTION.TA_SET_VAR
                     ts = New TaskCommandVR18Simple(driver, device, [var], False)
                 Case Else
                     Throw New CALRAVELException(CType(&H800405EB, CALRAVEL_ERR), "Task Action")

@@ -13,13 +13,13 @@ Partial Public Class DeviceAnalogVR18
     Protected Overrides Function ReadTasksAreLinked(task1 As Task, task2 As Task) As Boolean
         Dim action1 = task1.Command.Action
         Select Case action1
-            ' Either action may pair with either action, so READALL on one task and
-            ' READCHANGEDSINCELASTPACKAGE on the other still link. Any other action on either task
+            ' Either action may pair with either action, so TA_GET_VAR on one task and
+            ' TA_POLL_VAR on the other still link. Any other action on either task
             ' gives False.
-            Case TASK_ACTION.READALL, TASK_ACTION.READCHANGEDSINCELASTPACKAGE
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 Select Case task2.Command.Action
 
-                    Case TASK_ACTION.READALL, TASK_ACTION.READCHANGEDSINCELASTPACKAGE
+                    Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
 
                         ' EnumID is read as a VARS_VR18 value. A value outside the listed members
                         ' is not rejected here. It links only when it equals the other task's id.

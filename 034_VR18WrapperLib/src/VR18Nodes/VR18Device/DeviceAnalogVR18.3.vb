@@ -41,10 +41,10 @@ Namespace VR18Nodes.VR18Device
 					VARS_VR18.VAR_COUNTER_1, VARS_VR18.VAR_COUNTER_2, VARS_VR18.VAR_COUNTER_3, VARS_VR18.VAR_COUNTER_4, VARS_VR18.VAR_COUNTER_5, VARS_VR18.VAR_COUNTER_6
 					' The driver is taken from the grandparent node, and the caller's args are
 					' passed to the task unchanged.
-					t = New TaskVR18(TASK_ACTION.READ, Me._parent.Parent.Driver, Me, var, args)
+					t = New TaskVR18(TASK_ACTION.TA_GET_VAR, Me._parent.Parent.Driver, Me, var, args)
 					' The read is only queued here; the returned result completes when the task
 					' runs.
-					tRes = MyBase.TaskAdd(t, TASK_PRIORITY.NORMAL)
+					tRes = MyBase.TaskAdd(t, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 				Case Else
 					' Any VARS_VR18 member not listed above, including any member added to the
 					' enum later, ends up here, so a new readable channel must also be added to

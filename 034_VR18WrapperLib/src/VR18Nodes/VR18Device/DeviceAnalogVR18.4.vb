@@ -28,11 +28,11 @@ Partial Public Class DeviceAnalogVR18
     ''' </summary>
     Protected Overrides Sub NetRequest(ByVal args As Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs)
 
-        Dim cmd As TaskCommand = args.Command
+        Dim cmd As CALRAVEL.Nodes.Tasks.TaskCommand = args.Command
         ' Only the two read actions are handled; any other action, including a write, ends in the
         ' NOT_IMPLEMENTED exception at the bottom.
         Select Case cmd.Action
-            Case TASK_ACTION.DEVICE_REQUESTS_READ_VARS, TASK_ACTION.DEVICE_REQUESTS_READFOR_REFERENCE
+            Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_GET_VAR
 
                 ' The group is chosen from the enum ID of the requested variable's address. An
                 ' enum value not listed in one of these Case lists falls through to the undefined
@@ -50,7 +50,7 @@ Partial Public Class DeviceAnalogVR18
                              VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_13, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_14, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_15, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_16, _
                              VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_17, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_MATH_18
 
-                        Dim fLock As Boolean = cmd.Action = TASK_ACTION.DEVICE_REQUESTS_READFOR_REFERENCE
+                        Dim fLock As Boolean = cmd.Action = TASK_ACTION.TA_GET_VAR
                         Dim inputs As Single() = Nothing
                         ' The returned array must hold at least 36 entries. A shorter array throws
                         ' IndexOutOfRangeException partway through the assignments below, after
@@ -116,7 +116,7 @@ Partial Public Class DeviceAnalogVR18
                     VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_29, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_30, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_31, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_32, _
                     VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_33, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_34, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_35, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALOUTPUT_36
 
-                        Dim lockflag As Boolean = cmd.Action = TASK_ACTION.DEVICE_REQUESTS_READFOR_REFERENCE
+                        Dim lockflag As Boolean = cmd.Action = TASK_ACTION.TA_GET_VAR
                         Dim inputs As UInt16() = Nothing
                         ' The returned array must hold at least 72 entries. ReadDigitals traces
                         ' all 72 before returning, so a shorter array throws inside its trace loop
@@ -206,7 +206,7 @@ Partial Public Class DeviceAnalogVR18
                         VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_7, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_8, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_9, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_10, _
                         VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_11, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_12, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_13, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_14, _
                         VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_15, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_16, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_17, VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_18
-                        Dim lockflag As Boolean = cmd.Action = TASK_ACTION.DEVICE_REQUESTS_READFOR_REFERENCE
+                        Dim lockflag As Boolean = cmd.Action = TASK_ACTION.TA_GET_VAR
                         Dim inputs As Single() = Nothing
                         ' The returned array must hold at least 24 entries. ReadTotAndCount traces
                         ' only entries 0 to 17, so an array shorter than 18 throws there before
@@ -243,12 +243,12 @@ Partial Public Class DeviceAnalogVR18
 
                     ' Any variable outside the three groups is rejected here.
                     Case Else
-                        Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_NOT_IMPLEMENTED, New String() {"undefined Var"})
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_NOT_IMPLEMENTED, New String() {"undefined Var"})
 
                 End Select
 
             Case Else
-                Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_NOT_IMPLEMENTED, New String() {"undefined Action"})
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_NOT_IMPLEMENTED, New String() {"undefined Action"})
 
         End Select
     End Sub
@@ -262,7 +262,7 @@ Partial Public Class DeviceAnalogVR18
     ''' the group was requested, because that one ID fetches the whole group. The result is taken
     ''' from cmd.RtnArgs(0) and has to be a Single array.
     ''' </summary>
-    Private Sub ReadAnalogs(ByVal cmd As TaskCommand, ByRef inputs As Single())
+    Private Sub ReadAnalogs(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, ByRef inputs As Single())
         SimpleReadRequest(VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_ANALOGINPUT_1, cmd)
         Dim agRes As Single() = cmd.RtnArgs(0)
         inputs = agRes
@@ -271,7 +271,7 @@ Partial Public Class DeviceAnalogVR18
     ''' Reads the counter and totalizer group by always asking for VAR_TOTALIZER_1, even when a
     ''' counter variable was requested. The result has to be a Single array.
     ''' </summary>
-    Private Sub ReadTotAndCount(ByVal cmd As TaskCommand, ByRef inputs As Single())
+    Private Sub ReadTotAndCount(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, ByRef inputs As Single())
         SimpleReadRequest(VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_TOTALIZER_1, cmd)
         Dim agRes As Single() = cmd.RtnArgs(0)
         inputs = agRes
@@ -281,14 +281,14 @@ Partial Public Class DeviceAnalogVR18
             ' k + 1 is evaluated before the & joins the text, so k = 0 gives the format "Totalizer
             ' 1: {0}" and the value fills {0}. This trace call runs whatever the Tracing property
             ' is set to.
-            t.Vr18TotAndCount.Trace(TraceLevel.Info, "Totalizer " & k + 1 & ": {0}", inputs(k))
+            Tracer.Trace(t.Vr18TotAndCount, TraceLevel.Info, "Totalizer " & k + 1 & ": {0}", inputs(k))
         Next
     End Sub
     ''' <summary>
     ''' Reads the digital group, inputs and outputs together, by always asking for
     ''' VAR_DIGITALINPUT_1. The result has to be a UInt16 array.
     ''' </summary>
-    Private Sub ReadDigitals(ByVal cmd As TaskCommand, ByRef inputs As UInt16())
+    Private Sub ReadDigitals(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, ByRef inputs As UInt16())
         SimpleReadRequest(VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18.VAR_DIGITALINPUT_1, cmd)
         Dim agRes As UInt16() = cmd.RtnArgs(0)
         inputs = agRes
@@ -296,7 +296,7 @@ Partial Public Class DeviceAnalogVR18
             ' All 72 entries are traced, labelled "Digital value 1" to "Digital value 72" with no
             ' input or output distinction in the label. This runs whatever the Tracing property is
             ' set to.
-            t.Vr18Digital36InOut.Trace(TraceLevel.Info, "Digital value " & k + 1 & ": {0}", inputs(k))
+            Tracer.Trace(t.Vr18Digital36InOut, TraceLevel.Info, "Digital value " & k + 1 & ": {0}", inputs(k))
         Next
 
     End Sub
@@ -305,7 +305,7 @@ Partial Public Class DeviceAnalogVR18
     ''' overwrites the command's ProtocolConfig and Args, so afterwards cmd no longer carries what
     ''' it held on entry. The result is expected in cmd.RtnArgs(0).
     ''' </summary>
-    Protected Sub SimpleReadRequest(ByVal varID As VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18, ByVal cmd As TaskCommand)
+    Protected Sub SimpleReadRequest(ByVal varID As VR18WrapperLib.VR18Nodes.VR18Devices.VARS_VR18, ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand)
         ' The protocol settings come from the requested group variable, not from the variable that
         ' triggered the request.
         cmd.ProtocolConfig = _vars.ItemFromID(varID).ProtocolConfig
@@ -314,8 +314,6 @@ Partial Public Class DeviceAnalogVR18
         cmd.Args.Clear()
         cmd.Args.Add(varID)
         cmd.DriverRequest(New Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs(cmd))
-        ' Called after the driver request returns and before the callers read RtnArgs(0).
-        cmd.tgGotResult()
     End Sub
 #End Region
 
@@ -325,7 +323,7 @@ Partial Public Class DeviceAnalogVR18
     ''' <summary>
     ''' This device has no device window.
     ''' </summary>
-    Protected Overrides ReadOnly Property DeviceWindowInstance() As Nodes.Devices.iDeviceWindow
+    Protected Overrides ReadOnly Property DeviceWindowInstance() As iDeviceWindow
         Get
             Return Nothing
         End Get
@@ -345,7 +343,7 @@ Partial Public Class DeviceAnalogVR18
 
     Public Overrides ReadOnly Property DeviceType() As CALRAVEL.Nodes.Devices.DEVICE_TYPE
         Get
-            Return Nodes.Devices.DEVICE_TYPE.PHYSICAL_CAN_DEVICE_MELEM
+            Return DEVICE_TYPE.DEVICE_TYPE_ANALOG
         End Get
     End Property
     Public Overrides ReadOnly Property DeviceModel() As String

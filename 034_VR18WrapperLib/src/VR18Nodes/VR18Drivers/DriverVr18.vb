@@ -111,7 +111,7 @@ Namespace VR18Nodes.VR18Drivers
                         ReDim Val_Float(35)
                         Dim app As Integer
                         For app = 0 To 35
-                            Val_Float(app) = VR18Counter.Mux(app)
+                            Val_Float(app) = VR18Counter.ActValue(app)
                         Next
 
                     Else
@@ -120,7 +120,7 @@ Namespace VR18Nodes.VR18Drivers
                         _errNumber = &H800405F3
                         _errDescr = VR18Counter.ExMessage
 
-                        Throw New CALRAVEL.Exceptions.CALRAVELException(&H800405F3)
+                        Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
                         ' CW_SDAC_ERR_DRIVER_COMMUNICATION_FAILURE 
                     End If
 
@@ -144,7 +144,7 @@ Namespace VR18Nodes.VR18Drivers
                         _errNumber = &H800405F3
                         _errDescr = VR18Counter.ExMessage
 
-                        Throw New CALRAVEL.Exceptions.CALRAVELException(&H800405F3)
+                        Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
                         ' CW_SDAC_ERR_DRIVER_COMMUNICATION_FAILURE 
                     End If
 
@@ -166,7 +166,7 @@ Namespace VR18Nodes.VR18Drivers
                         _errNumber = &H800405F3
                         _errDescr = VR18Counter.ExMessage
                         ' CW_SDAC_ERR_DRIVER_COMMUNICATION_FAILURE 
-                        Throw New CALRAVEL.Exceptions.CALRAVELException(&H800405F3)
+                        Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
                     End If
 
             End Select
