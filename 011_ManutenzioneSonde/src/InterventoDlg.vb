@@ -74,12 +74,12 @@ Public Class InterventoDlg
                 ' StringaTipoSonda entry in array order.
                 Me.mManut.TipoSonda = CType(Me.cbTipoVar.SelectedIndex, VariabiliGlobali.TIPO_SONDA)
                 Select Case Me.mUtente.Livello
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_TECN, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_GEST, _
-                        GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_ADM
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, _
+                        GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
                         ' Direct cast: assumes the combo index equals the TIPO_INTERVENTO value of
                         ' the entry Load put at that position.
                         Me.mManut.TipoIntervento = CType(Me.cbTipoIntervento.SelectedIndex, cManut.TIPO_INTERVENTO)
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUT_PROG
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
                         ' This level sees a reduced list, so the index is remapped. Positions 0, 1
                         ' and 2 hold entries 0, 2 and 4 of StringaTipoIntervento, in the order
                         ' Load adds them.
@@ -91,7 +91,7 @@ Public Class InterventoDlg
                             Case 2
                                 Me.mManut.TipoIntervento = cManut.TIPO_INTERVENTO.TI_RIPAR
                         End Select
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBR_PROG
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBRATORE
                         ' Positions 0 and 1 hold entries 1 and 3 of StringaTipoIntervento, as
                         ' added in Load.
                         Select Case Me.cbTipoIntervento.SelectedIndex
@@ -155,17 +155,17 @@ Public Class InterventoDlg
         Me.mListaUscite.CaricaDati()
         Me.cbTipoIntervento.Items.Clear()
         Select Case Me.mUtente.Livello
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_TECN, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_GEST, _
-                GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_ADM
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, _
+                GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
                 For i = 0 To VariabiliGlobali.StringaTipoIntervento.Length - 1
                     If VariabiliGlobali.StringaTipoIntervento(i) <> "" Then _
                         Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(i))
                 Next
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUT_PROG
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
                 Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(0))
                 Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(2))
                 Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(4))
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBR_PROG
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBRATORE
                 Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(1))
                 Me.cbTipoIntervento.Items.Add(VariabiliGlobali.StringaTipoIntervento(3))
         End Select
@@ -186,10 +186,10 @@ Public Class InterventoDlg
         Dim mUscita As ConfigurazioneCanali.cUscita
 
         Me.cbID.Items.Clear()
-        ' Only autoritrative inputs (TS_AUTORIT) and outputs (TS_PUNT) supply IDs. Any other kind
+        ' Only inputs (TS_INPUT) and outputs (TS_OUTPUT) supply IDs. Any other kind
         ' leaves cbID empty.
         Select Case Me.cbTipoVar.SelectedIndex
-            Case TIPO_SONDA.TS_AUTORIT
+            Case TIPO_SONDA.TS_INPUT
                 For Each mIngresso In Me.mListaIngressi.Tipi.Values
                     ' The group filter applies only when AbilitaGruppi is set. Otherwise every
                     ' channel is listed.
@@ -200,7 +200,7 @@ Public Class InterventoDlg
                         Me.cbID.Items.Add(mIngresso.ID)
                     End If
                 Next
-            Case TIPO_SONDA.TS_PUNT
+            Case TIPO_SONDA.TS_OUTPUT
                 For Each mUscita In Me.mListaUscite.Tipi.Values
                     If Me.mAbilitaGruppi Then
                         If Me.mUtente.AppartieneForza(mUscita.Gruppi) Then _
@@ -252,8 +252,8 @@ Public Class InterventoDlg
     ''' </summary>
     Private Sub cbTipoIntervento_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbTipoIntervento.SelectedIndexChanged
         Select Case Me.mUtente.Livello
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_TECN, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_GEST, _
-                GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_ADM
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, _
+                GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
                 Select Case Me.cbTipoIntervento.SelectedIndex
                     Case 0, 2, 4
                         Me.cbCal.Enabled = True
@@ -263,10 +263,10 @@ Public Class InterventoDlg
                         Me.cbCal.Checked = False
                         Me.nudValCal.Enabled = True
                 End Select
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUT_PROG
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
                 Me.cbCal.Enabled = True
                 Me.nudValCal.Enabled = False
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBR_PROG
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBRATORE
                 Me.cbCal.Enabled = False
                 Me.cbCal.Checked = False
                 Me.nudValCal.Enabled = True

@@ -180,19 +180,19 @@ Public Class fCambiaStato
         If Ab Then
             Select Case mUtente.Livello
 
-                Case cUtente.LIVELLO_UTENTE.UL_SUPERVISOR, _
-                cUtente.LIVELLO_UTENTE.UL_SYSTEM, _
-                cUtente.LIVELLO_UTENTE.UL_TECNI_PLUS
+                Case cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, _
+                cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE, _
+                cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE
 
                     cbManut.Enabled = True
                     cbCalibr.Enabled = True
 
-                Case cUtente.LIVELLO_UTENTE.UL_TECNI_MANU
+                Case cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
 
                     cbManut.Enabled = True
                     cbCalibr.Enabled = False
 
-                Case cUtente.LIVELLO_UTENTE.UL_TECNI_CALI
+                Case cUtente.LIVELLO_UTENTE.LU_CALIBRATORE
 
                     cbManut.Enabled = False
                     cbCalibr.Enabled = True

@@ -313,13 +313,13 @@ Public Class fManutenzione
         ' those items, so the match still holds after a language change.
         Select Case cbEsporta.Text
             Case "Excel"
-                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.ESP_EXCEL
+                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.EXCEL
             Case "Word"
-                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.ESP_WORD
+                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.WORD
             Case "PDF"
-                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.ESP_PDF
+                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.PDF
             Case "RTF"
-                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.ESP_RTF
+                MyRep.TipoEsporta = cEsporta.TIPO_ESPORTA.RTF
         End Select
 
         MyRep.MyReportDocument = MyRepDoc
@@ -462,8 +462,8 @@ Public Class fManutenzione
         mListaManutenzione.Utente = mUtente
 
         mListaManutenzione.ConnectionString = mConnectionString
-        ' Only users above LU_LETTORE can record new work.
-        If mUtente.Livello > LIVELLI_UTENTE.LU_LETTORE Then
+        ' Only users above LU_OPERATORE can record new work.
+        If mUtente.Livello > cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
             bIntervento.Enabled = True
         Else
             bIntervento.Enabled = False

@@ -306,7 +306,7 @@ Public Class fStato
             Case "Word"
                 rEsp.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.WORD
             Case "PDF"
-                rEsp.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.PFD
+                rEsp.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.PDF
             Case "RTF"
                 rEsp.TipoEsporta = ClassiBase.cEsporta.TIPO_ESPORTA.RTF
         End Select

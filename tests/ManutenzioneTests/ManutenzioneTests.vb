@@ -1,0 +1,80 @@
+Imports ConfigurazioneCanali
+Imports GestioneUtenti
+Imports ManutenzioneSonde
+Imports Xunit
+
+Public Class ManutenzioneTests
+    Implements IClassFixture(Of Db)
+
+    Private ReadOnly mDb As Db
+    Private ReadOnly mUtente As New cUtente With {.ID = 1, .Nome = "Mario"}
+
+    Public Sub New(ByVal db As Db)
+        mDb = db
+    End Sub
+
+    Private Function Ingressi() As cListaIngressi
+        Dim l As New cListaIngressi With {.ConnectionString = mDb.ConnStr}
+        Assert.True(l.CaricaDati(), l.ExMessage)
+        Return l
+    End Function
+
+    <Fact>
+    Public Sub Intervento_FissaLeProssimeScadenze()
+        Dim lm As New cListaManut With {.ConnectionString = mDb.ConnStr, .ListaIngressi = Ingressi()}
+        Dim fine As New Date(2026, 3, 5, 14, 30, 0)
+        Dim m As New cManut With {.TempoInizio = fine.AddHours(-2), .TempoFine = fine, .ID = "T1", .Note = "",
+            .TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT, .TipoIntervento = cManut.TIPO_INTERVENTO.TI_MANUT_PROG}
+        Dim agg As Boolean
+        Assert.True(lm.RegistraIntervento(m, agg, mUtente), lm.ExMessage)
+        Assert.True(agg)
+        m.TipoIntervento = cManut.TIPO_INTERVENTO.TI_CALIBR_STR
+        m.ValiditaCalibrazione = 90
+        Assert.True(lm.RegistraIntervento(m, agg, mUtente), lm.ExMessage)
+
+        Dim s As New cListaScadenze With {.ConnectionString = mDb.ConnStr}
+        Assert.True(s.CaricaDati(), s.ExMessage)
+        s.CalcolaProssimeScadenze()
+        Assert.Equal(fine.AddDays(30), s.ProssimaManutenzione.Tempo)
+        Assert.Equal(fine.AddDays(90), s.ProssimaCalibrazione.Tempo)
+    End Sub
+
+    <Fact>
+    Public Sub Intervento_SondaSconosciuta_NessunaScadenza()
+        Dim lm As New cListaManut With {.ConnectionString = mDb.ConnStr, .ListaIngressi = Ingressi()}
+        Dim m As New cManut With {.TempoInizio = Now, .TempoFine = Now, .ID = "X9", .Note = "",
+            .TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT, .TipoIntervento = cManut.TIPO_INTERVENTO.TI_MANUT_STR}
+        Dim agg As Boolean = True
+        Assert.False(lm.RegistraIntervento(m, agg, mUtente))
+        Assert.False(agg)
+        Assert.Equal("ID Ingresso/Uscita non trovato", lm.ExMessage)
+    End Sub
+
+    <Fact>
+    Public Sub CambioStato_AggiornaIlFlagDellIngresso()
+        Dim ls As New cListaStato With {.ConnectionString = mDb.ConnStr}
+        Dim st As New cStato With {.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT, .ID = "T1", .Campo = cStato.TIPO_CAMPO.TC_CALIBRAZIONE, .Valore = True}
+        Assert.True(ls.InsertStato(st, mUtente), ls.ExMessage)
+        Dim t1 As cMainIngresso = Ingressi().Tipi("T1")
+        Assert.True(t1.InCalibrazione)
+        Assert.False(t1.InManutenzione)
+    End Sub
+
+    Private Shared Function Scad(ByVal num As Integer, ByVal ore As Double, ByVal ultima As Date) As cScadenza
+        Return New cScadenza With {.Num = num, .ID = "T1", .TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT,
+            .TipoScadenza = cScadenza.TIPO_SCADENZA.TS_MANUT_SCAD, .Tempo = Now.AddHours(ore), .UltimaNotifica = ultima}
+    End Function
+
+    <Fact>
+    Public Sub Notifica_SoloDentroLaFinestraEDopoLIntervallo()
+        Dim ing As New cListaIngressi
+        ing.Inserisci(Db.Sonda())
+        Dim s As New cListaScadenze With {.ListaIngressi = ing}
+        s.Inserisci(Scad(1, 24, Nothing))               ' in the 48 h window, never notified
+        s.Inserisci(Scad(2, 100, Nothing))              ' window not open yet
+        s.Inserisci(Scad(3, 24, Now.AddHours(-2)))      ' notified 2 h ago, repeat every 24 h
+        s.Inserisci(Scad(4, -5, Now.AddHours(-30)))     ' overdue, last notice 30 h ago
+        Assert.True(s.GestioneManutenzione())
+        Assert.Equal({1, 4}, s.Notifica.Select(Function(x) x.Num).OrderBy(Function(n) n).ToArray())
+    End Sub
+End Class
