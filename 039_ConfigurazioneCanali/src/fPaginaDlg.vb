@@ -17,6 +17,8 @@ Public Class fPaginaDlg
     Private mScala As String = "Il limite alto deve superare il limite basso"
     Private mNuovaPag As String = "Nuova Pagina"
     Private mModificaPag As String = "Modifica Pagina"
+    ' Stored for an empty slot: the trend and history windows skip the slots holding it.
+    Private mNessuno As String = "Nessuno"
 
     Public Property CustomObj() As cPaginaTrend Implements IMyDlgForm(Of cPaginaTrend).CustomObj
         Get
@@ -63,7 +65,7 @@ Public Class fPaginaDlg
         Text = If(mNuovo, mNuovaPag, mModificaPag)
         For Each col As DataGridViewComboBoxColumn In New DataGridViewComboBoxColumn() {colIngresso, colAllIngresso}
             col.Items.Clear()
-            col.Items.Add("")
+            col.Items.Add(mNessuno)
             For Each ing As cIngresso In mListaIngressi.Tipi.Values
                 If mUtente Is Nothing OrElse mUtente.AppartieneForza(ing.Gruppi) Then col.Items.Add(ing.ID)
             Next
@@ -95,6 +97,11 @@ Public Class fPaginaDlg
         nudAggiornamento.Value = mPagina.Aggiornamento
     End Sub
 
+    Private Function Slot(ByVal iValore As Object) As String
+        Dim s As String = If(iValore, "").ToString
+        Return If(s = "", mNessuno, s)
+    End Function
+
     Private Shared Sub Aggiungi(ByVal col As DataGridViewComboBoxColumn, ByVal s As String)
         If Not col.Items.Contains(s) Then col.Items.Add(s)
     End Sub
@@ -107,12 +114,12 @@ Public Class fPaginaDlg
         Else
             mPagina.Descrizione = tbDescrizione.Text.Trim
             For i As Integer = 0 To cPaginaTrend.NUM_CANALI - 1
-                mPagina.IDIngresso(i) = If(dgwCanali.Rows(i).Cells(1).Value, "").ToString
+                mPagina.IDIngresso(i) = Slot(dgwCanali.Rows(i).Cells(1).Value)
                 mPagina.Colore(i) = ArgbColore(dgwCanali.Rows(i).Cells(2).Value.ToString)
             Next
             For i As Integer = 0 To cPaginaTrend.NUM_ALLARMI - 1
                 With dgwAllarmiPag.Rows(i)
-                    mPagina.AllarmeIng(i) = If(.Cells(1).Value, "").ToString
+                    mPagina.AllarmeIng(i) = Slot(.Cells(1).Value)
                     mPagina.AllarmeIndex(i) = CInt(.Cells(2).Value)
                     mPagina.AllarmeColore(i) = ArgbColore(.Cells(3).Value.ToString)
                     mPagina.VisRealTime(i) = CBool(.Cells(4).Value)
@@ -138,6 +145,7 @@ Public Class fPaginaDlg
             mScala = Lang.CercaVoce("Scala", mScala)
             mNuovaPag = Lang.CercaVoce("NuovaPag", mNuovaPag)
             mModificaPag = Lang.CercaVoce("ModificaPag", mModificaPag)
+            mNessuno = Lang.CercaVoce("Nessuno", mNessuno)
             For Each l As Control In New Control() {lDescrizione, lLimiteAlto, lLimiteBasso, lZoom, lAggiornamento}
                 l.Text = Lang.CercaVoce(l.Name, l.Text)
             Next
