@@ -512,7 +512,7 @@ Public MustInherit Class Node
         End If
 
 
-        Dim startWaiting As Boolean = True
+        Dim startWaiting As Boolean = (_CnnStatus = CNN_STAT.CNN_STAT_CONNECTED)
 
         If _CnnStatus = CNN_STAT.CNN_STAT_CONNECTED_WAIT_FOR_IDLE Then
             If Not _netConfig.Idle.Allowed Then Return False
