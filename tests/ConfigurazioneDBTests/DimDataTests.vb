@@ -14,7 +14,7 @@ Public Class DimDataTests
     <Fact>
     Public Sub CaricaDati_SenzaDatabaseOffreLInstallazione()
         Using f As New fDimData(False)
-            f.ConnectionString = mSrv.ConnStr
+            f.ConnectionString = mSrv.ConnStr("CEAMTF")
             Assert.True(f.CaricaDati())
             Assert.Equal("Non trovato", Righe(f)("CEAMTF"))
             Assert.True(f.Controls("bInstalla").Enabled)
@@ -32,11 +32,11 @@ Public Class DimDataTests
     <Fact>
     Public Sub CaricaDati_ElencaGliArchivi()
         Dim i As New cInstallDB
-        i.ConnectionString = mSrv.ConnStr
+        i.ConnectionString = mSrv.ConnStr("CEAMTF")
         Assert.True(i.InstallaDatabase(), i.ExMessage)
         Dim nome As String = i.CreaArchivio()
         Using f As New fDimData(True)
-            f.ConnectionString = mSrv.ConnStr
+            f.ConnectionString = mSrv.ConnStr("CEAMTF")
             Assert.True(f.CaricaDati())
             Assert.Equal(3, Righe(f).Count)
             Assert.EndsWith("KB", Righe(f)(nome))

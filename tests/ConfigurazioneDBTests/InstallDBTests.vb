@@ -9,7 +9,7 @@ Public Class InstallDBTests
 
     Private Function Installa() As cInstallDB
         Dim i As New cInstallDB
-        i.ConnectionString = mSrv.ConnStr
+        i.ConnectionString = mSrv.ConnStr("CEAMTF")
         Assert.True(i.InstallaDatabase(), i.ExMessage)
         Return i
     End Function
@@ -78,7 +78,7 @@ Public Class InstallDBTests
     <Fact>
     Public Sub CreaArchivio_SpostaIDatiEDAppareNellElenco()
         Dim i As cInstallDB = Installa()
-        Using cnn As New SqlConnection(mSrv.ConnStr)
+        Using cnn As New SqlConnection(mSrv.ConnStr("CEAMTF"))
             cnn.Open()
             Dim c As New SqlCommand("INSERT_BLOCCHI", cnn) With {.CommandType = CommandType.StoredProcedure}
             c.Parameters.AddWithValue("@IDCanale", "T1")
@@ -103,7 +103,7 @@ Public Class InstallDBTests
     <Fact>
     Public Sub DimensioneDatabase_ZeroSeManca()
         Dim d As New cConfigDB
-        d.ConnectionString = mSrv.ConnStr
+        d.ConnectionString = mSrv.ConnStr("CEAMTF")
         Assert.Equal(0L, d.DimensioneDatabase("CEAMTF"))
         Installa()
         Assert.True(d.DimensioneDatabase("CEAMTF_CONFIG") > 0, d.ExMessage)

@@ -5,21 +5,14 @@ Imports ConfigurazioneCanali
 ' The SQL Server stand-in on a free 127.0.0.1 port, databases installed by 040's cInstallDB: input T1
 ' in ConfCanali and one block of T1 in CEAMTF with the samples 10, 20, 30, 40, 50 one minute apart.
 Public Class Db
-    Implements IDisposable
+    Inherits StandIn
 
     Public Shared ReadOnly Valori() As Single = {10, 20, 30, 40, 50}
-    Private mServer As Process
     Public ReadOnly ConnConf, ConnDati As String
     Public ReadOnly Inizio As Date = Date.Today.AddHours(Now.Hour - 2)
 
     Public Sub New()
-        Dim dati As String = Path.Combine(Path.GetTempPath(), "sto-" & Guid.NewGuid().ToString("N"))
-        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" --data ""{1}"" --port 0 --browser-port 0", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServer", "SqlServer.exe"), dati))
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        mServer = Process.Start(psi)
-        Dim porta As String = Text.RegularExpressions.Regex.Match(mServer.StandardOutput.ReadLine(), "127\.0\.0\.1:(\d+)").Groups(1).Value
-        Dim inst As New ConfigurazioneDB.cInstallDB With {.ConnectionString = "Data Source=127.0.0.1," & porta & ";Initial Catalog=CEAMTF;User ID=sa;Password=sa"}
+        Dim inst As New ConfigurazioneDB.cInstallDB With {.ConnectionString = ConnStr("CEAMTF")}
         If Not inst.InstallaDatabase() Then Throw New InvalidOperationException(inst.ExMessage)
         ConnConf = inst.ConnStrDb(ConfigurazioneDB.cInstallDB.DB_CONF)
         ConnDati = inst.ConnStrDb(ConfigurazioneDB.cInstallDB.DB_DATI)
@@ -41,8 +34,4 @@ Public Class Db
         End Using
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mServer.Kill()
-        mServer.WaitForExit()
-    End Sub
 End Class
