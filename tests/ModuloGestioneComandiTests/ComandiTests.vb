@@ -7,33 +7,17 @@ Imports Xunit
 Public Class ComandiTests
     Implements IDisposable
 
-    Private mServer As Process
-    Private ReadOnly mData As String = Path.Combine(Path.GetTempPath(), "comandi-" & Guid.NewGuid().ToString("N"))
+    Private mServer As StandIn
 
-    ' The Comandi table and its two procedures as the program calls them (cComando.vb:128-193).
-    Private Const Schema As String =
-        "CREATE TABLE Comandi (CM_ID bigint IDENTITY(1,1) PRIMARY KEY, CM_Tempo datetime, CM_Comando tinyint, CM_Args varbinary(max), CM_Risultato int)" & vbLf & "GO" & vbLf &
-        "CREATE PROCEDURE INSERT_COMANDI @Tempo varchar(20), @Comando tinyint, @Args varbinary(max), @NumCom bigint OUTPUT AS BEGIN " &
-        "INSERT INTO Comandi (CM_Tempo, CM_Comando, CM_Args, CM_Risultato) VALUES (@Tempo, @Comando, @Args, 1) SET @NumCom = SCOPE_IDENTITY() END" & vbLf & "GO" & vbLf &
-        "CREATE PROCEDURE UPDATE_COMANDO @ID bigint, @Risultato int AS UPDATE Comandi SET CM_Risultato = @Risultato WHERE CM_ID = @ID"
-
+    ' The stand-in with the configuration schema, where Comandi and its procedures stand.
     Private Function Avvia() As String
-        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServer", "SqlServer.exe")
-        mServer = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --data """ & mData & """ --port 0 --browser-port 0") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim port As String = mServer.StandardOutput.ReadLine().Split(":"c, ","c)(1)
-        Dim cs As String = "Data Source=127.0.0.1," & port & ";Initial Catalog=Conf;User ID=sa;Password=x;Pooling=false"
-        Using cn As New SqlClient.SqlConnection(cs)
-            cn.Open()
-            For Each batch As String In Schema.Split(New String() {vbLf & "GO" & vbLf}, StringSplitOptions.None)
-                Call New SqlClient.SqlCommand(batch, cn).ExecuteNonQuery()
-            Next
-        End Using
-        Return cs
+        mServer = New StandIn
+        mServer.CaricaSchema()
+        Return mServer.ConnStr()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If mServer IsNot Nothing AndAlso Not mServer.HasExited Then mServer.Kill()
-        If Directory.Exists(mData) Then Directory.Delete(mData, True)
+        If mServer IsNot Nothing Then mServer.Dispose()
     End Sub
 
     <Fact>
