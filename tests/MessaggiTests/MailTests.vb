@@ -38,7 +38,7 @@ Public Class MailTests
     <Fact>
     Public Sub SavedSettingsReloadServerAndRecipientsWithThePasswordEncrypted()
         Dim conn As String = Nothing
-        Dim db As Process = AvviaDb(conn)
+        Dim db As StandIn = AvviaDb(conn)
         Try
             Dim m As New cInvioMail With {.ConnectionString = conn, .ServerSMTP = "127.0.0.1", .ServerPort = mPort, .SenderAccount = "impianto@example.com",
                 .Soggetto = "Allarme Impianto Nord", .AbilitaCredenziali = True, .UserName = "impianto", .Password = "Segreta1", .Domain = ""}
@@ -56,7 +56,7 @@ Public Class MailTests
             Assert.True(r.InviaMailAllarme(False, New SortedList, "Ingresso T1, Allarme HI"), r.ExMessage)
             Assert.Contains("To: turno@example.com", Ricevute().Single())
         Finally
-            Ferma(db)
+            db.Dispose()
         End Try
     End Sub
 End Class

@@ -40,18 +40,12 @@ Public Module Servizi
 
     ' The SQL Server stand-in (stubs/SqlServer) on a free port, databases installed by 040's cInstallDB; gives
     ' the connection string of the configuration database.
-    Public Function AvviaDb(ByRef connStr As String) As Process
-        Dim dati As String = Path.Combine(Path.GetTempPath(), "sql-" & Guid.NewGuid().ToString("N"))
-        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" --data ""{1}"" --port 0 --browser-port 0", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServer", "SqlServer.exe"), dati))
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        psi.EnvironmentVariables.Remove("LD_PRELOAD")
-        Dim p As Process = Process.Start(psi)
-        Dim porta As String = Regex.Match(p.StandardOutput.ReadLine(), "127\.0\.0\.1:(\d+)").Groups(1).Value
-        Dim inst As New ConfigurazioneDB.cInstallDB With {.ConnectionString = "Data Source=127.0.0.1," & porta & ";Initial Catalog=CEAMTF;User ID=sa;Password=sa"}
+    Public Function AvviaDb(ByRef connStr As String) As StandIn
+        Dim db As New StandIn
+        Dim inst As New ConfigurazioneDB.cInstallDB With {.ConnectionString = db.ConnStr("CEAMTF")}
         If Not inst.InstallaDatabase() Then Throw New InvalidOperationException(inst.ExMessage)
         connStr = inst.ConnStrDb(ConfigurazioneDB.cInstallDB.DB_CONF)
-        Return p
+        Return db
     End Function
 
     Public Sub Ferma(ByVal p As Process)

@@ -12,7 +12,7 @@ Public Class StatoTests
     Private ReadOnly mPorta As String = "/dev/ttyUSBgsm" & Process.GetCurrentProcess().Id & "s"
     Private ReadOnly mRecord As String = Path.Combine(Path.GetTempPath(), "sms-" & Guid.NewGuid().ToString("N") & ".jsonl")
     Private ReadOnly mModem As Process
-    Private ReadOnly mDb As Process
+    Private ReadOnly mDb As StandIn
     Private ReadOnly mConn As String
 
     Public Sub New()
@@ -23,7 +23,7 @@ Public Class StatoTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Ferma(mModem)
         File.Delete(mPorta)
-        Ferma(mDb)
+        mDb.Dispose()
     End Sub
 
     Private Sub Scrivi(ByVal ParamArray nomeValore() As String)

@@ -16,6 +16,8 @@ Public Class StandIn
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServer", "SqlServer.exe") & """ --data """ & Dati & """ --port 0 --browser-port 0")
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        ' The serial-port shim some test hosts preload has no business in the server.
+        psi.EnvironmentVariables.Remove("LD_PRELOAD")
         mProc = Process.Start(psi)
         Porta = CInt(Text.RegularExpressions.Regex.Match(mProc.StandardOutput.ReadLine(), "127\.0\.0\.1:(\d+)").Groups(1).Value)
     End Sub
