@@ -37,4 +37,6 @@ class Handler(BaseHTTPRequestHandler):
 
 
 if __name__ == "__main__":
-    HTTPServer(("127.0.0.1", int(sys.argv[1])), Handler).serve_forever()
+    srv = HTTPServer(("127.0.0.1", int(sys.argv[1])), Handler)
+    print("licence server on 127.0.0.1:%s (refuses every activation)" % sys.argv[1], flush=True)
+    srv.serve_forever()

@@ -77,6 +77,12 @@ Public Class AttivazioneTests
         a.ActKey = "ABCDE12345FGHIJ67890"
         Assert.True(a.SetSerialKeyToReg() And a.SetActKeyToReg())
         Assert.Equal(SA.SA_NO, a.ControllaAttivazione())
+        Dim info As String = Nothing
+        Rispondi(Sub(f)
+                     info = Ctl(Of Label)(f, "lInfo").Text
+                     Ctl(Of Button)(f, "bEsci").PerformClick()
+                 End Sub, Sub() Assert.False(a.AttivaProdotto()))
+        Assert.StartsWith("Il prodotto non è ancora attivato", info)
     End Sub
 
     <Fact>
@@ -84,10 +90,10 @@ Public Class AttivazioneTests
         Dim url As New Uri(New it.ceamsupport.www.Service().Url)
         Assert.Equal("127.0.0.1", url.Host)
         Dim log As String = Path.GetTempFileName()
-        Dim psi As New ProcessStartInfo("python3", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "licence_server.py"), url.Port, log)) With {.UseShellExecute = False}
+        Dim psi As New ProcessStartInfo("python3", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "licence_server.py"), url.Port, log)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Dim srv As Process = Process.Start(psi)
         Try
-            Threading.Thread.Sleep(1000)
+            srv.StandardOutput.ReadLine() ' once it listens
             Dim a As cAttivazione = NuovaAtt(Now)
             Dim esito As String = "", res As Boolean = True
             Rispondi(Sub(f)
