@@ -34,6 +34,23 @@ Public Class fD9111
         AddHandler Me.Load, AddressOf fSM1WPT100DL_Load
     End Sub
 
+    Private Sub fSM1WPT100DL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            _d_UpdateUI = AddressOf UpdateUI
+            _title = Me.Text
+            For i As Integer = 0 To 7
+                _varDigOut(i) = _device.Vars.ItemFromID("VAR_DIGITALOUTPUT_" & (i + 1))
+            Next
+            _varReset = _device.Vars.ItemFromID("VAR_RESET")
+            ' The read is not awaited; UpdateUI copies the stored output states once they arrive.
+            _varDigOut(0).Read(New ArrayList)
+            SetUpdating(True)
+            tmrRead.Start()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Name & " - error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
     Private Sub fSM1WPT100DL_FormClosing(ByVal sender As Object, ByRef e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Only closes not started by the user disable the controls and stop the timer here.

@@ -38,7 +38,7 @@ namespace PrivoTro
         /// </summary>
         protected override void Simulate(System.Threading.ManualResetEvent cancelThread)
         {
-            FileStream fs = new FileStream(@"C:\VS2005\CWS\CALRAVEL\1.0.6\PrivoTro\1.0.6\PrivoTroTest\LORROTEC1400TestProtocol.txt", FileMode.Open, FileAccess.Read);
+            FileStream fs = new FileStream(Path.Combine(Path.GetDirectoryName(new Uri(typeof(SimulatorLORROTEC).Assembly.CodeBase).LocalPath), "LORROTEC1400TestProtocol.txt"), FileMode.Open, FileAccess.Read);
             _br = new BinaryReader(fs);
 
             while (true)

@@ -110,11 +110,11 @@ namespace PrivoTro {
                 DoWork(true);
             }
             catch (CALRAVELException exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
                 MessageBox.Show(exc.Message, this.Text + " error", MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
             }
             catch (Exception exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
                 MessageBox.Show(exc.Message, this.Text + " error", MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
             }
             finally {
@@ -130,11 +130,11 @@ namespace PrivoTro {
 
             }
             catch (CALRAVELException exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
                 MessageBox.Show(exc.Message, this.Text + " error", MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
             }
             catch (Exception exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
                 MessageBox.Show(exc.Message, this.Text + " error", MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
             }
             finally {

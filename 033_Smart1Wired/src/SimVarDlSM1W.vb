@@ -13,7 +13,7 @@ Public Class SimVarDlSM1W
 	''' </summary>
 	Public Initialized As Boolean
 
-	Friend Sub New(ByVal TheParent As Devices.Device, ByVal TheVarAddress As Vars.VarAddress)
+	Friend Sub New(ByVal TheParent As CALRAVEL.Nodes.Devices.Device, ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress)
 		MyBase.New(TheParent, TheVarAddress)
 	End Sub
 End Class

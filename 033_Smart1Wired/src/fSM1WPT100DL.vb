@@ -9,7 +9,7 @@ Imports Peldedor.Galvalia.NetTrace
 Imports Smart1Wired.NodesSmart1Wired.DevicesSM1W
 
 Partial Class fSM1WPT100DL
-    Inherits Nodes.Devices.DeviceWindow
+    Inherits CALRAVEL.Nodes.Devices.DeviceWindow
 
     ''' <summary>
     ''' Set by Destroy. After that, timer ticks only disable the controls.
@@ -45,7 +45,7 @@ Partial Class fSM1WPT100DL
             _varDLTimeOldInterval = _varDLTime.Interval
 
             _varDLTime.Interval = 1
-            _varDLTime.VarMon = VAR_MON.VAR_MON_POLLED
+            _varDLTime.VarMon = VAR_MON.VM_CHANGED
 
             _varMeanInterval = _device.Vars.ItemFromID("VAR_MEAN_INTERVAL_SECS")
 

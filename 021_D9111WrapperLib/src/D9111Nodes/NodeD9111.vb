@@ -36,7 +36,7 @@ Namespace D9111Nodes
             End Set
         End Property
 
-        Public Overrides Sub Init(ByVal TheParent As Nodes.Nodes, ByVal TheNetConfig As NetConfig)
+        Public Overrides Sub Init(ByVal TheParent As CALRAVEL.Nodes.Nodes, ByVal TheNetConfig As NetConfig)
             MyBase.InitBase(TheParent, TheNetConfig, New DriverD9111, New DevicesD9111)
         End Sub
 
@@ -57,10 +57,10 @@ Namespace D9111Nodes
                     (devItem.Connected Or _
                      (Not _netConfig.Monitor.MonitorNet)) Then
                     For Each varItem As Var In devItem.Vars
-                        If (varItem.VarMon = VAR_MON.VAR_MON_POLL AndAlso _
+                        If (varItem.VarMon = VAR_MON.VM_CHANGED AndAlso _
                             varItem.PolledValueIsOld = True AndAlso _
                             varItem.ReadRequested = False) Then
-                            Dim oMyTaskD9111 As New TaskD9111(TASK_ACTION.TASK_ACTION_POLL, Driver, devItem, varItem)
+                            Dim oMyTaskD9111 As New TaskD9111(TASK_ACTION.TA_POLL_VAR, Driver, devItem, varItem)
                             TaskAdd(oMyTaskD9111, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
                         End If
                     Next
@@ -74,7 +74,7 @@ Namespace D9111Nodes
         ''' handler. If tracing or handling itself throws, the error is attached to the command, the
         ''' task is removed and the error is rethrown wrapped.
         ''' </summary>
-        Protected Overrides Sub TaskExecuted(ByVal te As TaskExecution)
+        Protected Overrides Sub TaskExecuted(ByVal te As CALRAVEL.Nodes.Tasks.TaskExecution)
             Dim theEx As CALRAVELException = Nothing
 
             Dim theTask As TaskD9111 = CType(te.Task, TaskD9111)
@@ -132,7 +132,7 @@ Namespace D9111Nodes
             If penaltySim > 0 Then penaltySim = 0
             If penaltySim < 0 Then penaltySim = -1
 
-            CType(TheVar, Nodes.Vars.Internal.iVarToDriver).SetVarValue(CDbl(FormatNumber(Math.Sin(cicloNum / 60 + simPenalty) * 15, 2)))
+            CType(TheVar, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValue(CDbl(FormatNumber(Math.Sin(cicloNum / 60 + simPenalty) * 15, 2)))
             cicloNum = cicloNum + 1
             simPenalty = simPenalty + 1
         End Sub

@@ -68,14 +68,14 @@ namespace PrivoTro.NodesLORROTEC
 					{
 						// A var is polled only when it is monitored, its value is old, and no read
 						// is pending, which keeps the same var from being queued twice.
-						if (var.VarMon == VAR_MON.VAR_MON_YES  &&	// only monitor yes variables
+						if (var.VarMon == VAR_MON.VM_CHANGED  &&	// only monitor yes variables
 							var.PolledValueIsOld                &&	// old polled value
 							!var.ReadRequested)						// var not readen
 						{
-							TaskLORROTEC t = new TaskLORROTEC(TASK_ACTION.ACT_POLL, Driver, device, var);
+							TaskLORROTEC t = new TaskLORROTEC(TASK_ACTION.TA_POLL_VAR, Driver, device, var);
 							// Polls use the skippable priority, so the queue may drop them when it
 							// is busy, while explicit reads use normal priority.
-							TaskAdd(t, TASK_PRIORITY.PRI_CAN_SKIP);
+							TaskAdd(t, TASK_PRIORITY.TASK_PRIORITY_NORMAL);
 						}
                     }
 				}
@@ -85,7 +85,7 @@ namespace PrivoTro.NodesLORROTEC
 		/// A task that succeeded is only traced. A task that failed with an exception goes to the
 		/// default error handling, and a task that failed with a null exception is ignored.
 		/// </summary>
-		protected override void TaskExecuted(TaskExecution te)
+		protected override void TaskExecuted(CALRAVEL.Nodes.Tasks.TaskExecution te)
         {
             CALRAVELException taskException = null;
             TaskLORROTEC t = (TaskLORROTEC)te.Task;

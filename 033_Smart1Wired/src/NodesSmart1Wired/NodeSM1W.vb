@@ -46,7 +46,7 @@ Public Class NodeSM1W
 				If .Monitor And (.Connected Or Not _netConfig.Monitor.MonitorNet) Then
 					For Each oVar As Var In oDev.Vars
 						With oVar
-							If .VarMon = Vars.VAR_MON.VAR_MON Then
+							If .VarMon = CALRAVEL.Nodes.Vars.VAR_MON.VM_CHANGED Then
 								' A variable with a read already requested is skipped, so one pass
 								' never queues it twice.
 								If .PolledValueIsOld AndAlso Not .ReadRequested Then
@@ -54,9 +54,9 @@ Public Class NodeSM1W
 									' A variable with datalogger support and an enabled datalogger
 									' has its logged data read instead of its current value.
 									If .Address.VarConfig.DataloggerSupported AndAlso .Datalogger.Enabled Then
-										oTask = New TaskSM1W(Tasks.TASK_ACTION.READ_DATALOG, Me.Driver, oDev, oVar)
+										oTask = New TaskSM1W(Tasks.TASK_ACTION.TA_POLL_VAR_DL, Me.Driver, oDev, oVar)
 									Else
-										oTask = New TaskSM1W(Tasks.TASK_ACTION.POLL, Me.Driver, oDev, oVar)
+										oTask = New TaskSM1W(Tasks.TASK_ACTION.TA_POLL_VAR, Me.Driver, oDev, oVar)
 									End If
 									Me.TaskAdd(oTask, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 								End If
@@ -79,10 +79,10 @@ Public Class NodeSM1W
 		Dim oTask As TaskSM1W = CType(te.Task, TaskSM1W)
 		Try
 			If oTask.Command.Success Then
-				Tracer.Trace(SM1WTaskEx, TraceLevel.Verbose, "Task executed: {0} - Result: success", oTask.Name)
+				Tracer.Trace(t.SM1WTaskEx, TraceLevel.Verbose, "Task executed: {0} - Result: success", oTask.Name)
 			Else
 				If oTask.Command.Exception IsNot Nothing Then
-					Tracer.Trace(SM1WTaskEx, TraceLevel.Verbose, "Task executed: {0} - Result: {1}", oTask.Name, oTask.Command.Exception.Message)
+					Tracer.Trace(t.SM1WTaskEx, TraceLevel.Verbose, "Task executed: {0} - Result: {1}", oTask.Name, oTask.Command.Exception.Message)
 					ProcessDefaultTaskError(te)
 				End If
 			End If
@@ -92,7 +92,7 @@ Public Class NodeSM1W
 			_errex = New CALRAVELException(ex)
 		Finally
 			If _errex IsNot Nothing Then
-				Tracer.Trace(SM1WTaskEx, TraceLevel.Error, "Task executed: {0} {1}", _name, _errex.Message)
+				Tracer.Trace(t.SM1WTaskEx, TraceLevel.Error, "Task executed: {0} {1}", _name, _errex.Message)
 				If oTask IsNot Nothing Then
 					oTask.Command.Exception = _errex
 					TaskRemove(te)
@@ -131,7 +131,7 @@ Public Class NodeSM1W
 
 	End Sub
 
-	Public Overrides Sub Init(ByVal TheParent As Nodes.Nodes, ByVal TheNetConfig As CALRAVEL.Nodes.Drivers.NetConfig)
+	Public Overrides Sub Init(ByVal TheParent As CALRAVEL.Nodes.Nodes, ByVal TheNetConfig As CALRAVEL.Nodes.Drivers.NetConfig)
 		' This node always pairs the SM1W driver with the SM1W device collection.
 		MyBase.InitBase(TheParent, TheNetConfig, New DriverSM1W, New DevicesSM1W.DevicesSM1W)
 

@@ -68,9 +68,9 @@ Namespace D9111Nodes.D9111Device
             ' falls through to False.
             Select Case task1.Command.Action
 
-                Case TASK_ACTION.ReadVar, TASK_ACTION.ReadRange
+                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                     Select Case task2.Command.Action
-                        Case TASK_ACTION.ReadRange, TASK_ACTION.ReadVar
+                        Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_GET_VAR
                         Case Else
                             Return False
                     End Select
@@ -123,7 +123,7 @@ Namespace D9111Nodes.D9111Device
         '   Tiene que encolar la tarea (llamar a base.Me_TaskAdd)
         '   Retorna TaskAsyncResult
         ' ---------------------------------------------------------------------------
-        Protected Overrides Function ReadVar(ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As Collections.ArrayList) As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
+        Protected Overrides Function ReadVar(ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
             Dim Task As TaskD9111
             Dim Result As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
             ' Any ID from VAR_ANALOGINPUT_H_1 through VAR_DIGITALOUTPUT_8 is readable. VAR_RESET
@@ -132,10 +132,10 @@ Namespace D9111Nodes.D9111Device
                 Case VARS_D9111.VAR_ANALOGINPUT_H_1 To VARS_D9111.VAR_DIGITALOUTPUT_8
                     ' The task runs against the driver of the grandparent node, and the same
                     ' device and var are passed through so NetRequest can later act on them.
-                    Task = New TaskD9111(TASK_ACTION.ReadVar, Me._parent.Parent.Driver, Me, var, args)
-                    Result = MyBase.TaskAdd(Task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.Normal)
+                    Task = New TaskD9111(TASK_ACTION.TA_GET_VAR, Me._parent.Parent.Driver, Me, var, args)
+                    Result = MyBase.TaskAdd(Task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_UNDEFINED, "ReadVar undefined Var")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "ReadVar undefined Var")
             End Select
             ' The handle returned by TaskAdd lets the caller wait for the queued read to finish.
             Return Result
@@ -147,7 +147,7 @@ Namespace D9111Nodes.D9111Device
         '   Tiene que encolar la tarea (llamar a base.Me_TaskAdd)
         '   Retorna TaskAsyncResult
         ' ---------------------------------------------------------------------------
-        Protected Overrides Function WriteVar(ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As Collections.ArrayList) As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
+        Protected Overrides Function WriteVar(ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
             Dim Task As TaskD9111
             Dim Result As Peldedor.Calcara.Threading.Tasks.TaskAsyncResult
 
@@ -156,11 +156,11 @@ Namespace D9111Nodes.D9111Device
             Select Case CType(var.Address.EnumID, VARS_D9111)
 
                 Case VARS_D9111.VAR_DIGITALOUTPUT_1 To VARS_D9111.VAR_RESET
-                    Task = New TaskD9111(TASK_ACTION.WriteVar, Me._parent.Parent.Driver, Me, var, args)
-                    Result = MyBase.TaskAdd(Task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.Normal)
+                    Task = New TaskD9111(TASK_ACTION.TA_SET_VAR, Me._parent.Parent.Driver, Me, var, args)
+                    Result = MyBase.TaskAdd(Task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_UNDEFINED, "WriteVar - invalid variable")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "WriteVar - invalid variable")
             End Select
 
             Return Result
@@ -187,7 +187,7 @@ Namespace D9111Nodes.D9111Device
             Dim cmd As TaskCommand = args.Command
 
             Select Case cmd.Action
-                Case TASK_ACTION.ReadVar, TASK_ACTION.ReadRange
+                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                     ' The requested variable only chooses which block is read; the whole block is
                     ' always refreshed.
                     Dim varID As VARS_D9111 = cmd.Var.Address.EnumID
@@ -195,7 +195,7 @@ Namespace D9111Nodes.D9111Device
 
                         Case VARS_D9111.VAR_ANALOGINPUT_H_1 To VARS_D9111.VAR_DIGITALINPUT_8
                             Dim onlyOne As Boolean
-                            onlyOne = (cmd.Action = TASK_ACTION.ReadRange)
+                            onlyOne = (cmd.Action = TASK_ACTION.TA_POLL_VAR)
 
                             Dim HexaInputs() As Byte
                             HexaInputs = Nothing
@@ -237,7 +237,7 @@ Namespace D9111Nodes.D9111Device
 
                         Case VARS_D9111.VAR_DIGITALOUTPUT_1 To VARS_D9111.VAR_DIGITALOUTPUT_8
                             Dim onlyOne As Boolean
-                            onlyOne = (cmd.Action = TASK_ACTION.ReadRange)
+                            onlyOne = (cmd.Action = TASK_ACTION.TA_POLL_VAR)
 
                             Dim HexaInputs() As Byte
                             HexaInputs = Nothing
@@ -257,10 +257,10 @@ Namespace D9111Nodes.D9111Device
                             SetVarValueByNetRequest(VARS_D9111.VAR_DIGITALOUTPUT_8, HexaInputs(7))
 
                         Case Else
-                            Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_UNDEFINED, "undefined Var")
+                            Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Var")
                     End Select
 
-                Case TASK_ACTION.WriteVar
+                Case TASK_ACTION.TA_SET_VAR
                     Dim varID As VARS_D9111 = cmd.Var.Address.EnumID
                     Select Case varID
 
@@ -287,11 +287,11 @@ Namespace D9111Nodes.D9111Device
                             End If
 
                         Case Else
-                            Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_UNDEFINED, "Net Request undefined Var")
+                            Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "Net Request undefined Var")
                     End Select
 
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_UNDEFINED, "undefined Action")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Action")
 
             End Select
         End Sub
@@ -312,7 +312,7 @@ Namespace D9111Nodes.D9111Device
             ' Traces 24 values with 1-based labels, so "Value 1" is byte 0. This loop also throws
             ' if fewer than 24 bytes came back.
             For i As Integer = 0 To 23
-                NetTrace.Tracer.Trace(t.D9111AnaDigIn, TraceLevel.Info, "Value " & i + 1 & ": {0}", inputs(i))
+                NetTrace.Tracer.Trace(Global.D9111WrapperLib.t.D9111AnaDigIn, TraceLevel.Info, "Value " & i + 1 & ": {0}", inputs(i))
             Next
         End Sub
 
@@ -330,7 +330,7 @@ Namespace D9111Nodes.D9111Device
 
             ' "Value 1" here is byte 0, the state of output 1.
             For i As Integer = 0 To 7
-                NetTrace.Tracer.Trace(t.D9111DigOut, TraceLevel.Info, "Value " & i + 1 & ": {0}", inputs(i))
+                NetTrace.Tracer.Trace(Global.D9111WrapperLib.t.D9111DigOut, TraceLevel.Info, "Value " & i + 1 & ": {0}", inputs(i))
             Next
         End Sub
 
@@ -438,7 +438,7 @@ Namespace D9111Nodes.D9111Device
         ''' </summary>
         Public Overrides ReadOnly Property DeviceType() As CALRAVEL.Nodes.Devices.DEVICE_TYPE
             Get
-                Return DEVICE_TYPE.Analog
+                Return DEVICE_TYPE.DEVICE_TYPE_ANALOG
             End Get
         End Property
 
@@ -620,57 +620,57 @@ Namespace D9111Nodes.D9111Device
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 ' SetVarValueOpeSupported is reached through the iVarToDriver interface. All eight
-                ' outputs get WASRV here; inputs keep whatever Add assigned.
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                ' outputs become readable and writable here; inputs keep whatever Add assigned.
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_2.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_2
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_3.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_3
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_4.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_4
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_5.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_5
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_6.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_6
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_7.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_7
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_8.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_8
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_RESET.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_RESET
                 var = _vars.Add(Me, TheVarAddress)
                 var.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 ' The reset variable only gets W.
-                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.W)
+                CType(var, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             Else
 
@@ -843,56 +843,56 @@ Namespace D9111Nodes.D9111Device
                 _vars.Add(vDigi)
                 ' The simulated outputs get the same WASRV setting as the real ones, applied after
                 ' they are added.
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_2.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_2
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_3.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_3
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_4.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_4
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_5.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_5
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_6.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_6
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_7.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_7
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_DIGITALOUTPUT_8.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_DIGITALOUTPUT_8
                 vDigi = New SimVarDigital(Me, TheVarAddress)
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.WASRV)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
                 TheVarAddress.ID = VARS_D9111.VAR_RESET.ToString()
                 TheVarAddress.EnumID = VARS_D9111.VAR_RESET
@@ -900,7 +900,7 @@ Namespace D9111Nodes.D9111Device
                 vDigi.ProtocolConfig.GetValuesFrom(defaultShortOperation)
                 _vars.Add(vDigi)
                 ' The simulated reset gets W, matching the real branch.
-                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.W)
+                CType(vDigi, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
 
             End If

@@ -17,7 +17,7 @@ Namespace D9111Nodes.D9111Devices
         ''' Vars with the same device address share one device object, so only the first var creates
         ''' it.
         ''' </summary>
-        Public Overrides Function Add(ByVal TheVarAddress As VarAddress) As Devices.Device
+        Public Overrides Function Add(ByVal TheVarAddress As VarAddress) As Device
             If Contains(TheVarAddress.DeviceAddress) Then
                 Return Item(TheVarAddress.DeviceAddress)
             Else
@@ -38,7 +38,7 @@ Namespace D9111Nodes.D9111Devices
             End If
         End Function
 
-        Public Overrides Sub Init(ByVal TheParent As Nodes.Node)
+        Public Overrides Sub Init(ByVal TheParent As Node)
             MyBase.InitBase(TheParent)
         End Sub
 

@@ -170,7 +170,7 @@ Namespace D9111Nodes.D9111Drivers
                             ' Read and poll return the stored output bytes without sending
                             ' anything to the unit.
                             Select Case oMyCommand.Action
-                                Case TASK_ACTION.TASK_ACTION_READ, TASK_ACTION.TASK_ACTION_POLL
+                                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                                     Dim j As Integer
                                     _errNumber = CType(0, CALRAVEL_ERR)
                                     _errDescr = ""
@@ -178,7 +178,7 @@ Namespace D9111Nodes.D9111Drivers
                                         arrOutPar(j) = oMyD9111.DigitalOutputByte(j)
                                     Next
                                 ' This matches only an action equal to WRITE combined with READ.
-                                Case TASK_ACTION.TASK_ACTION_WRITE Or CType(TASK_ACTION.TASK_ACTION_READ, Byte)
+                                Case TASK_ACTION.TA_SET_VAR Or CType(TASK_ACTION.TA_GET_VAR, Byte)
                                     ' Only bit outpNum changes. The other outputs keep their
                                     ' stored state, and the new state is stored only after the
                                     ' unit accepts it.
@@ -223,7 +223,7 @@ Namespace D9111Nodes.D9111Drivers
 
                 ' Handles return value
                 Select Case oMyCommand.Action
-                    Case TASK_ACTION.TASK_ACTION_READ, TASK_ACTION.TASK_ACTION_POLL
+                    Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                         oMyCommand.RtnArgs.Add(arrOutPar)
                 End Select
 
@@ -281,7 +281,7 @@ Namespace D9111Nodes.D9111Drivers
         ''' set keep their new values and the rest stay default. Unknown parity or stop-bit codes
         ''' are ignored.
         ''' </summary>
-        Public Overrides Sub Init(ByVal TheParent As Nodes.Node, ByVal TheNetConfig As Nodes.Drivers.NetConfig)
+        Public Overrides Sub Init(ByVal TheParent As Node, ByVal TheNetConfig As NetConfig)
             MyBase.InitBase(TheParent, TheNetConfig)
             _serial = New SerialPort
             _serial.PortName = TheNetConfig.Port.Address

@@ -17,15 +17,17 @@ Namespace D9111Nodes.TasksD9111
             Select Case action
 
                 'Lecture de variable
-                Case TASK_ACTION.ACTION_POLL_VAR_VALUE
+                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                     cmdTask = New TaskCommandD9111Simple(driver, device, var, True)
 
                     'Ecriture de variable
-                Case TASK_ACTION.ACTION_SET_VAR_VALUE
+                Case TASK_ACTION.TA_SET_VAR
                     cmdTask = New TaskCommandD9111Simple(driver, device, var, False)
+                    ' The value to write travels in the arguments.
+                    cmdTask.Args.AddRange(args.GetRange(0, args.Count))
 
                     'Tâche asynchrone : verrou qui attend une ou plusieurs variables
-                Case TASK_ACTION.ACTION_LOCK_TASK
+                Case TASK_ACTION.TA_NONE
                     ' A lock task also copies every element of args into the command's Args, so
                     ' args must not be Nothing for this action.
                     cmdTask = New TaskCommandD9111Simple(driver, device, var, False)
@@ -38,7 +40,7 @@ Namespace D9111Nodes.TasksD9111
                     arrParam(0) = "Task Action"
                     ' Any other action raises CALRAVEL_ERR_PARAM_EMPTY with "Task Action" as its
                     ' parameter.
-                    Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_ERR_PARAM_EMPTY, arrParam)
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_COMM_INVALID_ARGUMENT, arrParam)
 
             End Select
 

@@ -34,17 +34,17 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
         /// of the sixteen measurement vars listed below. The serial number var is linked only to
         /// itself, and write or other actions are never linked.
         /// </summary>
-        protected override bool ReadTasksAreLinked(Task task1, Task task2)
+        protected override bool ReadTasksAreLinked(CALRAVEL.Nodes.Tasks.Task task1, CALRAVEL.Nodes.Tasks.Task task2)
         {
             // if both tasks has the same Var then they are linked tasks
             switch (task1.Command.Action)
             {
-                case TASK_ACTION.ACT_POLL:
-                case TASK_ACTION.ACT_READ:
+                case TASK_ACTION.TA_POLL_VAR:
+                case TASK_ACTION.TA_GET_VAR:
                     switch (task2.Command.Action)
                     {
-                        case TASK_ACTION.ACT_POLL:
-                        case TASK_ACTION.ACT_READ:
+                        case TASK_ACTION.TA_POLL_VAR:
+                        case TASK_ACTION.TA_GET_VAR:
                             // EnumID is cast straight to VARS_LORROTEC, so every var on this device
                             // must have been created with one of its enum values.
                             VARS_LORROTEC enumTask1 = (VARS_LORROTEC)task1.Command.Var.Address.EnumID;
@@ -137,8 +137,8 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
 				case VARS_LORROTEC.VAR_EFFICIENCY:
                     // The driver is reached through the parent chain, which therefore has to be
                     // set by Init before any read is queued.
-                    task = new TaskLORROTEC(TASK_ACTION.ACT_READ, _parent.Parent.Driver, this, var, args);
-                    ret = TaskAdd(task, TASK_PRIORITY.PRI_NORMAL);
+                    task = new TaskLORROTEC(TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, this, var, args);
+                    ret = TaskAdd(task, TASK_PRIORITY.TASK_PRIORITY_NORMAL);
                     break;
                 default:
                     throw new CALRAVELException((CALRAVEL_ERR)(-2147219989), new string[]{ "ReadVar undefined Var"});
@@ -161,12 +161,12 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
         /// </summary>
         protected override void NetRequest(TaskCommandEventArgs args)
         {
-            TaskCommand command = (TaskCommand)args.Command;
+            CALRAVEL.Nodes.Tasks.TaskCommand command = (CALRAVEL.Nodes.Tasks.TaskCommand)args.Command;
             
             switch (command.Action)
             {
-                case TASK_ACTION.ACT_POLL:
-                case TASK_ACTION.ACT_READ:
+                case TASK_ACTION.TA_POLL_VAR:
+                case TASK_ACTION.TA_GET_VAR:
                     // The full friendly address is traced before the var is checked, so even
                     // rejected vars show up in the trace.
                     Tracer.Trace(DriverTag.LORROTEC1400Task, System.Diagnostics.TraceLevel.Info, "Reading var: {0}", new object[] {command.Var.Address.FullFriendlyAddress});
@@ -453,7 +453,7 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
         /// </summary>
         public override void Init(Devices TheParent, VarAddress TheVarAddress)
         {
-            _deviceType = DEVICE_TYPE.DT_INSTRUMENT;
+            _deviceType = DEVICE_TYPE.DEVICE_TYPE_ANALOG;
             _deviceModel = EnumsEx.Value.EnumItemToString(DEVICE_MODEL_LORROTEC.Model1400);
             _enumDeviceModel = (short)DEVICE_MODEL_LORROTEC.Model1400;
             _deviceOrigin = EnumsEx.Value.EnumItemToString(DEVICE_ORIGIN_LORROTEC.DO_FIELD);

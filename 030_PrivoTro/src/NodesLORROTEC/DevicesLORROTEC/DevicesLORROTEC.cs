@@ -35,7 +35,7 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC {
                     break;
 
                 default:
-                    throw new CALRAVELException(CALRAVEL_ERR.DEVICE_NOT_HANDLED_BY_THE_DRIVER);
+                    throw new CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_DEVICE);
             }
 
             // The device is initialised before it is added to the collection.

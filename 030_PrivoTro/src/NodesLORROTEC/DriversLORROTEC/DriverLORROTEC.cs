@@ -33,7 +33,8 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
         private LORROTEC1400Parser _lorrotec1400Parser = null;
 
         /// <summary>
-        /// Its loop only sleeps until it is cancelled.
+        /// Its loop reads what the port holds when no DataReceived event came (Mono on Linux raises
+        /// none), until it is cancelled.
         /// </summary>
         ContinuusThread _listenerThread = new ContinuusThread();
         /// <summary>
@@ -77,19 +78,19 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
 
             int retry = 0;
             do {
-                if (_errNumber == CALRAVEL_ERR.ERROR_SUCCESS) break;
+                if (_errNumber == CALRAVEL_ERR.ERR_SUCCESS) break;
 
                 retry++;
 
                 // With the short-operation Retry of 3, the fourth pass throws DRIVER_TIMEOUT
                 // unless a cancel has been signalled first.
                 if (retry > timeouts.Retry)
-                    throw new CALRAVELException(CALRAVEL_ERR.DRIVER_TIMEOUT);
+                    throw new CALRAVELException(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT);
             }
             while (cmd.Cancel.WaitOne(0, false) != true);
             // Leaving the loop without success means the cancel event was set.
-            if (_errNumber != CALRAVEL_ERR.ERROR_SUCCESS)
-                throw new CALRAVELException(CALRAVEL_ERR.E_TASK_CANCELED);    
+            if (_errNumber != CALRAVEL_ERR.ERR_SUCCESS)
+                throw new CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED);    
 
             cmd.RtnArgs.Add(null);
             // The timer restarts only after a successful pass, so the next request waits
@@ -111,10 +112,10 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
 
             }
             catch (CALRAVELException exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
             }
             catch (Exception exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
             }
             finally {
 
@@ -127,10 +128,10 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
                 _lorrotec1400Parser.AppendData1400(e.Data);
             }
             catch (CALRAVELException exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
             }
             catch (Exception exc) {
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, exc.Message);
             }
             finally {
 
@@ -144,7 +145,8 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
             SimulatorLORROTEC simulator = (SimulatorLORROTEC)_parent.Simulator;
 
             while (!cancelThread.WaitOne(0, false)) {
-                
+                if (_serial != null && _serial.IsOpen && _serial.BytesToRead > 0)
+                    DataReceived(_serial, null);
 
                 // Cancellation is checked only between 2-second sleeps, so stopping can take up to
                 // about 2 s.
@@ -199,9 +201,9 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
 
             }
             catch (Exception exc) {
-                _errNumber = CALRAVEL_ERR.DRIVER_PORTCOM_ERROR;
+                _errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION;
                 _errDescr = exc.Message;
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, _errDescr);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, _errDescr);
                 Disconnect();
                 return false;
             }
@@ -222,9 +224,9 @@ namespace PrivoTro.NodesLORROTEC.DriversLORROTEC {
                 }
             }
             catch (Exception exc) {
-                _errNumber = CALRAVEL_ERR.DRIVER_PORTCOM_ERROR;
+                _errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION;
                 _errDescr = exc.Message;
-                NetTrace.Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, _errDescr);
+                Tracer.Trace(DriverTag.LORROTEC1400Driver, System.Diagnostics.TraceLevel.Error, _errDescr);
             }
             finally {
                 // These flags are reset even when stopping or closing throws.

@@ -208,11 +208,10 @@ using Peldedor.Adranon.ValueTypes;
 
                Console.WriteLine(endsStream);
 
-               // Dots in the date become slashes before parsing with the current culture. Fewer
-               // than six non-empty lines, or an unparseable date, throws here before any variable
-               // is set.
-               DateTime eventDateTime = DateTime.Parse(streamFields[odate].Trim().Replace(".", "/")
-                  + " " + streamFields[otime].Trim());
+               // Dots in the date become slashes before parsing day first. Fewer than six
+               // non-empty lines, or an unparseable date, throws here before any variable is set.
+               DateTime eventDateTime = DateTime.ParseExact(streamFields[odate].Trim().Replace(".", "/")
+                  + " " + streamFields[otime].Trim(), new string[] { "d/M/yyyy H:mm:ss", "d/M/yyyy H:mm" }, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None);
 
                Console.WriteLine(eventDateTime - _lastdate);
 
@@ -314,24 +313,24 @@ using Peldedor.Adranon.ValueTypes;
 
             double ConvertField(string fld)
             {
-               return Convert.ToDouble(fld.Trim().Replace(".", ","));
+               return Convert.ToDouble(fld.Trim().Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
             }
 
             private void InitVars()
             {
-               _varFuel = _vars[(short)iNodeVarID.LORROTEC1400_FuelID]; //2
-               _varUnits = _vars[(short)iNodeVarID.LORROTEC1400_UnitsID]; //3
-               _varNox = _vars[(short)iNodeVarID.LORROTEC1400_NOxID]; //4
-               _varRoomTemp = _vars[(short)iNodeVarID.LORROTEC1400_RoomTempID]; //5
-               _varO2 = _vars[(short)iNodeVarID.LORROTEC1400_O2ID]; //6
-               _varCO = _vars[(short)iNodeVarID.LORROTEC1400_COID]; //8
-               _varNO = _vars[(short)iNodeVarID.LORROTEC1400_NOID]; //11
-               _varDraft = _vars[(short)iNodeVarID.LORROTEC1400_DraftID]; //12
-               _varGasTemp = _vars[(short)iNodeVarID.LORROTEC1400_GasTempID]; //13
-               _varCO2 = _vars[(short)iNodeVarID.LORROTEC1400_CO2ID]; //14
-               _varLosses = _vars[(short)iNodeVarID.LORROTEC1400_LossesID]; //15
-               _varExcessAir = _vars[(short)iNodeVarID.LORROTEC1400_ExcessAirID]; //16
-               _varEta = _vars[(short)iNodeVarID.LORROTEC1400_EtaID]; //17
+               _varFuel = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_FUEL); //2
+               _varUnits = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_UNITS); //3
+               _varNox = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_NOx); //4
+               _varRoomTemp = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_ROOM_TEMPERATURE); //5
+               _varO2 = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_O2); //6
+               _varCO = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_CO); //8
+               _varNO = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_NO); //11
+               _varDraft = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_DRAFT); //12
+               _varGasTemp = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_GAS_TEMPERATURE); //13
+               _varCO2 = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_CO2); //14
+               _varLosses = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_LOSSES); //15
+               _varExcessAir = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_EXCESS_AIR); //16
+               _varEta = _vars.get_ItemFromID((short)DevicesLORROTEC.VARS_LORROTEC.VAR_EFFICIENCY); //17
 
                _initVars = true;
             }

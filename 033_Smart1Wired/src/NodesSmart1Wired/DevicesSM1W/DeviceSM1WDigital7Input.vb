@@ -30,9 +30,9 @@ Namespace NodesSmart1Wired.DevicesSM1W
     ''' </summary>
     Protected Overrides Function ReadTasksAreLinked(ByVal task1 As CALRAVEL.Nodes.Tasks.Task, ByVal task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
       Select Case task1.Command.Action
-        Case TASK_ACTION.ReadRequest, TASK_ACTION.WriteRequest
+        Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
           Select Case task2.Command.Action
-            Case TASK_ACTION.ReadRequest, TASK_ACTION.WriteRequest
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
               Dim VarID1 As VARS_SM1W
               Dim VarID2 As VARS_SM1W
 
@@ -74,12 +74,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
         Case VARS_SM1W.VAR_SERIAL_NUMBER, VARS_SM1W.VAR_FIRMWARE_VERSION, VARS_SM1W.VAR_INPUTBYTE, VARS_SM1W.VAR_INPUTBIT_1, _
                VARS_SM1W.VAR_INPUTBIT_2, VARS_SM1W.VAR_INPUTBIT_3, VARS_SM1W.VAR_INPUTBIT_4, _
                VARS_SM1W.VAR_INPUTBIT_5, VARS_SM1W.VAR_INPUTBIT_6, VARS_SM1W.VAR_INPUTBIT_7
-          t = New TaskSM1W(CALRAVEL.Nodes.Tasks.TASK_ACTION.ReadRequest, _parent.Parent.Driver, Me, var, args)
+          t = New TaskSM1W(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, var, args)
         Case Else
-          Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "ReadVar undefined Var")
+          Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "ReadVar undefined Var")
       End Select
 
-      Return MyBase.TaskAdd(t, TASK_PRIORITY.Normal)
+      Return MyBase.TaskAdd(t, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
     End Function
 
     Protected Overrides Function WriteVar( _
@@ -98,10 +98,10 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
       cmd = args.Command
       Select Case cmd.Action
-        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.ReadRequest, CALRAVEL.Nodes.Tasks.TASK_ACTION.WriteRequest
+        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR
           ' The trace is written before decoding, so the log shows which var was requested even if
           ' decoding then throws.
-          Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", cmd.Var.Address.FullFriendlyAddress)
+          Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", cmd.Var.Address.FullFriendlyAddress)
 
           Select Case DirectCast(cmd.Var.Address.EnumID, VARS_SM1W)
             Case VARS_SM1W.VAR_FIRMWARE_VERSION
@@ -133,14 +133,14 @@ Namespace NodesSmart1Wired.DevicesSM1W
               SetVarValueByNetRequest(VARS_SM1W.VAR_INPUTBIT_7, inputsVal(6))
 
             Case Else
-              Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "undefined Var")
+              Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Var")
 
           End Select
 
         ' ElapsedTime raises CALRAVELException. Any other action not matched above is ignored
         ' without error.
-        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.ElapsedTime
-          Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "undefined Action")
+        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_DEVICELIST
+          Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Action")
       End Select
     End Sub
 
@@ -314,7 +314,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
       Const DIGITAL_7_IN_MODEL As Int16 = 2
 
       ' Type, model and origin are assigned before InitBase, so they are already set when it runs.
-      _deviceType = DEVICE_TYPE.Digital
+      _deviceType = DEVICE_TYPE.DEVICE_TYPE_DIGITAL
       With Peldedor.Adranon.ValueTypes.EnumsEx.Value
         _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_DIGITAL_7_IN)
         _enumDeviceModel = DIGITAL_7_IN_MODEL

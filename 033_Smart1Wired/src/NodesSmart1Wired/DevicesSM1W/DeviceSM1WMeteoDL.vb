@@ -111,9 +111,9 @@ Namespace NodesSmart1Wired.DevicesSM1W
 			' using ReadOgniCò()
 			'
 			Select Case task1.Command.Action
-				Case TASK_ACTION.READ, TASK_ACTION.FORCEREAD
+				Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
 					Select Case task2.Command.Action
-						Case TASK_ACTION.READ, TASK_ACTION.FORCEREAD
+						Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                             Dim var1 As VARS_SM1W = task1.Command.Var.Address.EnumID
                             Dim var2 As VARS_SM1W = task2.Command.Var.Address.EnumID
 
@@ -165,8 +165,8 @@ Namespace NodesSmart1Wired.DevicesSM1W
 						VARS_SM1W.VAR_METEO_CSDX_PRESSURE, _
 						VARS_SM1W.VAR_METEO_LAST_RAIN_FALLEN
 
-					Dim task As New TaskSM1W(TASK_ACTION.READ, Me._parent.Parent.Driver, Me, Var, args)
-					Return Me.TaskAdd(task, TASK_PRIORITY.NORMAL)
+					Dim task As New TaskSM1W(TASK_ACTION.TA_GET_VAR, Me._parent.Parent.Driver, Me, Var, args)
+					Return Me.TaskAdd(task, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
 				Case VARS_SM1W.VAR_OLD_PROGRESSIVO, VARS_SM1W.VAR_PACCHETTI_RICEVUTI, VARS_SM1W.VAR_IS_FIRST_TIME, _
 						VARS_SM1W.VAR_PACCHETTI_NON_CONSECUTIVI, _
@@ -182,7 +182,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 					
 			End Select
 
-			Throw New CALRAVELException(CALRAVEL_ERR.GENERIC_ERROR, _
+			Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, _
 					"ReadVar undefined Var")
 		End Function
 
@@ -209,7 +209,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
 			Select Case cmd.Action
 
-				Case TASK_ACTION.READ, TASK_ACTION.FORCEREAD
+				Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
 					var = CType(cmd.Var.Address.EnumID, VARS_SM1W)
                     NetTrace.Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading Var {0}", cmd.Var.Address.FullFriendlyAddress)
 
@@ -272,20 +272,20 @@ Namespace NodesSmart1Wired.DevicesSM1W
                             Dim err As CALRAVELException = Nothing
 
 						Case Else
-							Throw New CALRAVELException(CALRAVEL_ERR.GENERIC_ERROR, _
+							Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, _
 									"undefined Var")
 					End Select
 
-				Case TASK_ACTION.DATALOGGER_READ, TASK_ACTION.DATALOGGER_FORCEREAD
+				Case TASK_ACTION.TA_POLL_VAR_DL, TASK_ACTION.TA_GET_VAR_DL
                     NetTrace.Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading Datalogger Var {0}", cmd.Var.Address.FullFriendlyAddress)
 
                     ReadDatalogger(cmd)
 
-				Case Else 'case  TASK_ACTION.WRITE
+				Case Else 'case  TASK_ACTION.TA_SET_VAR
 					' TASK_ACTION.FIRMWARE_UPDATE
 					' TASK_ACTION.REALTIME_CLOCK_UPDATE
 
-					Throw New CALRAVELException(CALRAVEL_ERR.GENERIC_ERROR, _
+					Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, _
 							"undefined Action")
 			End Select
 		End Sub
@@ -337,13 +337,13 @@ Namespace NodesSmart1Wired.DevicesSM1W
             ReadDLTriggerTime(cmd, trgTime)
             ' Each device read is followed by a cancellation check, so a cancelled command stops
             ' before the next exchange.
-            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.EXECUTION_GENERIC_ERROR)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL)
 
             ReadEEPROMLastAddress(cmd, lastEEPROMAddr, lastEEPROMAddrEx)
-            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.EXECUTION_GENERIC_ERROR)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL)
 
             ReadDLStartLoggingDate(cmd, DLStartLoggingDateTime)
-            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.EXECUTION_GENERIC_ERROR)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL)
 
             ' The stored bookmark is used only while the device's logging start time is unchanged.
             ' Reading restarts at address 6, the first record, in two cases: a stored value of 0
@@ -456,7 +456,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             ' Any cancellation during the download surfaces here, before the device interval,
             ' memory or clock is written.
-            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.EXECUTION_GENERIC_ERROR)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL)
 
             SetVarValueByNetRequest(DLData.Var(VARS_SM1W.VAR_METEO_TEMPERATURE), DLData.Var(VARS_SM1W.VAR_METEO_TEMPERATURE).Value)
             ' Exact comparison of the device interval with the configured one. Any difference
@@ -562,7 +562,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             ' Rejects zero and any interval that is not a whole number of minutes, so the seconds
             ' byte written is always 0.
-            If secs Mod 60 > 0 OrElse secs = 0 Then Throw New CALRAVELException(CALRAVEL_ERR.GENERIC_ERROR, _
+            If secs Mod 60 > 0 OrElse secs = 0 Then Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, _
                     "Interval")
 
             Dim ts As New TimeSpanEx(secs)
@@ -600,7 +600,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 		Protected Overrides ReadOnly Property DeviceWindowInstance() As CALRAVEL.Nodes.Devices.iDeviceWindow
 			Get
 				' A new window is created and bound to this device on every access.
-				Dim w As CALRAVEL.Nodes.Devices.iDeviceWindow = New fSM1WPT100DL
+				Dim w As CALRAVEL.Nodes.Devices.iDeviceWindow = New fSM1WMeteo
 				w.Init(Me)
 				Return w
 			End Get
@@ -896,7 +896,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 				CALRAVEL.Nodes.Devices.Devices, _
 				ByVal TheVarAddress As VarAddress)
 
-			_deviceType = CALRAVEL.Nodes.Devices.DEVICE_TYPE.LOGGER
+			_deviceType = CALRAVEL.Nodes.Devices.DEVICE_TYPE.DEVICE_TYPE_ANALOG
 			_deviceModel = EnumsEx.Value.EnumItemToString(DEVICE_MODEL_SM1W.DM_METEODL)
 			_enumDeviceModel = DEVICE_MODEL_SM1W.DM_METEODL
 			_deviceOrigin = EnumsEx.Value.EnumItemToString(DEVICE_ORIGIN_SM1W.DO_FIELD)

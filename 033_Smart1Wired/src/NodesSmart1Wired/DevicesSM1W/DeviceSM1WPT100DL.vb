@@ -37,12 +37,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
         Protected Overrides Function ReadTasksAreLinked(ByVal task1 As Task, ByVal task2 As Task) As Boolean
 
             Select Case task1.Command.Action
-                Case TASK_ACTION.READ_VAR, _
-                     TASK_ACTION.NET_REQUEST_TO_READVALUE
+                Case TASK_ACTION.TA_GET_VAR, _
+                     TASK_ACTION.TA_POLL_VAR
 
                     Select Case task2.Command.Action
-                        Case TASK_ACTION.READ_VAR, _
-                             TASK_ACTION.NET_REQUEST_TO_READVALUE
+                        Case TASK_ACTION.TA_GET_VAR, _
+                             TASK_ACTION.TA_POLL_VAR
 
                             Select Case CType(task1.Command.Var.Address.EnumID, VARS_SM1W)
                                 Case CType(task2.Command.Var.Address.EnumID, VARS_SM1W)
@@ -72,7 +72,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
         ''' Only these vars can be queued for reading. Any other EnumID throws VAR_INVALID before a
         ''' task is created.
         ''' </summary>
-        Protected Overrides Function ReadVar(ByVal [var] As Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As [Calcara].Threading.Tasks.TaskAsyncResult
+        Protected Overrides Function ReadVar(ByVal [var] As CALRAVEL.Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As [Calcara].Threading.Tasks.TaskAsyncResult
 
             Select Case CType([var].Address.EnumID, VARS_SM1W)
                 Case VARS_SM1W.VAR_SERIAL_NUMBER, VARS_SM1W.VAR_FIRMWARE_VERSION, _
@@ -80,11 +80,11 @@ Namespace NodesSmart1Wired.DevicesSM1W
                      VARS_SM1W.VAR_DL_TIME, VARS_SM1W.VAR_DL_TRIGGERTIME, _
                      VARS_SM1W.VAR_DL_ROLLOVERCOUNT, VARS_SM1W.VAR_DL_EEPROM_LASTADDR, _
                      VARS_SM1W.VAR_MEAN_INTERVAL_SECS
-                    Dim task As New TaskSM1W(TASK_ACTION.READ_VAR, _parent.Parent.Driver, Me, [var], args)
-                    Return TaskAdd(task, Calcara.Threading.Tasks.TASK_PRIORITY.NORMAL)
+                    Dim task As New TaskSM1W(TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, [var], args)
+                    Return TaskAdd(task, Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.VAR_INVALID, "ReadVar undefined Var")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "ReadVar undefined Var")
             End Select
 
         End Function
@@ -93,23 +93,23 @@ Namespace NodesSmart1Wired.DevicesSM1W
         ''' Only these vars pass the guard here. NetRequest then handles WRITE_VAR only for the mean
         ''' interval and the logger time, and throws VAR_INVALID for the rest.
         ''' </summary>
-        Protected Overrides Function WriteVar(ByVal [var] As Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As [Calcara].Threading.Tasks.TaskAsyncResult
+        Protected Overrides Function WriteVar(ByVal [var] As CALRAVEL.Nodes.Vars.Var, ByVal args As System.Collections.ArrayList) As [Calcara].Threading.Tasks.TaskAsyncResult
 
             Select Case CType([var].Address.EnumID, VARS_SM1W)
                 Case VARS_SM1W.VAR_SERIAL_NUMBER, VARS_SM1W.VAR_FIRMWARE_VERSION, _
                      VARS_SM1W.VAR_DL_TIME, VARS_SM1W.VAR_DL_TRIGGERTIME, _
                      VARS_SM1W.VAR_DL_ROLLOVERCOUNT, VARS_SM1W.VAR_DL_EEPROM_LASTADDR, _
                      VARS_SM1W.VAR_MEAN_INTERVAL_SECS
-                    Dim task As New TaskSM1W(TASK_ACTION.WRITE_VAR, _parent.Parent.Driver, Me, [var], args)
-                    Return TaskAdd(task, Calcara.Threading.Tasks.TASK_PRIORITY.NORMAL)
+                    Dim task As New TaskSM1W(TASK_ACTION.TA_SET_VAR, _parent.Parent.Driver, Me, [var], args)
+                    Return TaskAdd(task, Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.VAR_INVALID, "WriteVar - invalid variable")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "WriteVar - invalid variable")
             End Select
 
         End Function
 
-        Protected Overrides Sub VarIsChanged(ByVal [var] As Nodes.Vars.Var, ByVal reason As Nodes.Vars.VAR_CHANGED_REASON)
+        Protected Overrides Sub VarIsChanged(ByVal [var] As CALRAVEL.Nodes.Vars.Var, ByVal reason As CALRAVEL.Nodes.Vars.VAR_CHANGED_REASON)
         End Sub
 
         ''' <summary>
@@ -122,7 +122,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             Select Case CType(args.Command, TaskCommand).Action
 
-                Case TASK_ACTION.READ_VAR, TASK_ACTION.NET_REQUEST_TO_READVALUE
+                Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                     Tracer.Trace(t.SM1WTaskEx, Diagnostics.TraceLevel.Info, "Reading var {0}", cmd.Var.Address.FullFriendlyAddress)
                     TheVar = cmd.Var.Address.EnumID
                     Select Case TheVar
@@ -174,30 +174,30 @@ Namespace NodesSmart1Wired.DevicesSM1W
                             SetVarValueByNetRequest(Var2, dl_eeprom)
 
                         Case Else
-                            Throw New CALRAVELException(CALRAVEL_ERR.VAR_INVALID, "undefined Var")
+                            Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Var")
                     End Select
 
-                Case TASK_ACTION.READ_DATALOGGER, TASK_ACTION.READ_DATALOGGER_NETCOMM_ASYNC
+                Case TASK_ACTION.TA_POLL_VAR_DL, TASK_ACTION.TA_GET_VAR_DL
                     ReadDataloggerTemp(cmd)
 
-                Case TASK_ACTION.WRITE_VAR
+                Case TASK_ACTION.TA_SET_VAR
                     Select Case CType(cmd.Var.Address.EnumID, VARS_SM1W)
                         Case VARS_SM1W.VAR_MEAN_INTERVAL_SECS
                             ' Args(0) has to be read before WriteMeanInterval or WriteDLTime runs,
                             ' because both clear cmd.Args and refill it with the protocol payload.
-                            Dim Value As Double = CDbl(DirectCast(cmd, Nodes.Tasks.TaskCommand).Args(0))
+                            Dim Value As Double = CDbl(DirectCast(cmd, CALRAVEL.Nodes.Tasks.TaskCommand).Args(0))
                             WriteMeanInterval(Value, cmd)
                             SetVarValueByNetRequest(cmd.Var, Value)
                         Case VARS_SM1W.VAR_DL_TIME
-                            Dim Value As Date = CDate(DirectCast(cmd, Nodes.Tasks.TaskCommand).Args(0))
+                            Dim Value As Date = CDate(DirectCast(cmd, CALRAVEL.Nodes.Tasks.TaskCommand).Args(0))
                             WriteDLTime(Value, cmd)
                             SetVarValueByNetRequest(cmd.Var, Value)
                         Case Else
-                            Throw New CALRAVELException(CALRAVEL_ERR.VAR_INVALID, "Net Request undefined Var")
+                            Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "Net Request undefined Var")
                     End Select
 
                 Case Else
-                    Throw New CALRAVELException(CALRAVEL_ERR.TASK_NOT_VALID, "undefined Action")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "undefined Action")
             End Select
 
         End Sub
@@ -277,16 +277,16 @@ Namespace NodesSmart1Wired.DevicesSM1W
             ' WaitOne(0) only polls the cancel handle. Each device call is followed by a poll so a
             ' cancel takes effect between requests.
             If cmd.Cancel.WaitOne(0, False) Then
-                Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
             End If
             ReadEEPROMLastAddress(cmd, CurrentDL_Requested, dl_eeprom)
             If cmd.Cancel.WaitOne(0, False) Then
-                Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
             End If
             ReadDLStartLoggingDate(cmd, currentDL_Date_Readed)
 
             If cmd.Cancel.WaitOne(0, False) Then
-                Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
             End If
 
             ' A changed start date means a new logging session, so reading restarts at address 6.
@@ -330,7 +330,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
                     ' samples during the download.
                     ReadEEPROMLastAddress(cmd, CurrentDL_Requested, dl_eeprom)
                     If cmd.Cancel.WaitOne(0, False) Then
-                        Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
                     End If
 
                     sampleToRequest = CurrentDL_Requested - dl_eeprom_readed
@@ -340,7 +340,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
                     ReadEEPROM(cmd, dl_eeprom_readed, sampleToRequest, W)
                     If cmd.Cancel.WaitOne(0, False) Then
-                        Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
                     End If
 
                     ' Samples are 2-byte pairs. An odd trailing byte is not decoded.
@@ -372,12 +372,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
                         DLBlock = New DLBlock(eepromDateTime, TimeLeftAtSampleTime)
                     End If
                     If cmd.Cancel.WaitOne(0, False) Then
-                        Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
                     End If
                 End While
             End If
             If cmd.Cancel.WaitOne(0, False) Then
-                Throw New CALRAVELException(CALRAVEL_ERR.ABORT_REQUEST_BY_USER)
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
             End If
 
             ' Republishes the current temperature value once the download has finished.
@@ -464,7 +464,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             ' The caller's Args are replaced with the write command bytes followed by the 4-byte
             ' PIC float.
-            Dim RA As Nodes.Tasks.TaskCommand = cmd
+            Dim RA As CALRAVEL.Nodes.Tasks.TaskCommand = cmd
             With RA.Args
                 .Clear()
                 .Add(varWrite)
@@ -473,7 +473,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             ' 41 is the EnumID given to VAR_MEAN_INTERVAL_SECS in CreateVars, so this write uses
             ' that var's protocol settings.
-            cmd.ProtocolConfig = _vars.ItemFromID(41).ProtocolConfig
+            cmd.ProtocolConfig = _vars.ItemFromID(CShort(41)).ProtocolConfig
             cmd.DriverRequest(TeA)
 
         End Sub
@@ -490,7 +490,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
             ' Rejects zero and any positive value with leftover seconds, e.g. 90. The device takes
             ' the interval as a whole number of minutes.
             If (secs Mod 60) > 0 OrElse secs = 0 Then
-                Throw New CALRAVELException(CALRAVEL_ERR.VAR_VALUE_INVALID, "Interval")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "Interval")
             End If
 
             ' Only seconds, minutes and hours are sent. The day count read into ticks is not part
@@ -511,12 +511,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 .Add(X)
             End With
             ' 17 is the EnumID given to VAR_DL_TRIGGERTIME in CreateVars.
-            cmd.ProtocolConfig = _vars.ItemFromID(17).ProtocolConfig
+            cmd.ProtocolConfig = _vars.ItemFromID(CShort(17)).ProtocolConfig
             cmd.DriverRequest(TeA)
 
         End Sub
 
-        Private Sub SimAnalizeDataResult(ByVal Var As Nodes.Vars.Var, ByVal cmd As TaskCommand)
+        Private Sub SimAnalizeDataResult(ByVal Var As CALRAVEL.Nodes.Vars.Var, ByVal cmd As TaskCommand)
 
         End Sub
 
@@ -533,7 +533,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
         ''' other methods look vars up by ID (17, 41). Only temperature is created with
         ''' DataloggerSupported set to True.
         ''' </summary>
-        Protected Overrides Sub CreateVars(ByVal TheVarAddress As Nodes.Vars.VarAddress)
+        Protected Overrides Sub CreateVars(ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress)
 
             Dim driver As Drivers.Driver = Parent.Parent.Driver
             Dim protocolShortOperation As Drivers.ProtocolConfig = driver.DefaultShortOperation
@@ -561,12 +561,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 TheVarAddress.EnumID = 41
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
-                CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+                CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
                 TheVarAddress.EnumID = 16
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
-                CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+                CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
                 TheVarAddress.EnumID = 17
                 newVar = _vars.Add(Me, TheVarAddress)
@@ -633,13 +633,13 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
-                CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+                CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
                 TheVarAddress.EnumID = 16
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
-                CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+                CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
                 TheVarAddress.EnumID = 17
                 v = New SimVarAnalog(Me, TheVarAddress)
@@ -693,11 +693,11 @@ Namespace NodesSmart1Wired.DevicesSM1W
         End Sub
 
 
-        Public Overrides Sub Init(ByVal TheParent As Nodes.Devices.Devices, ByVal TheVarAddress As Nodes.Vars.VarAddress)
+        Public Overrides Sub Init(ByVal TheParent As CALRAVEL.Nodes.Devices.Devices, ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress)
             '
             'Here DEVICE_TYPE and DEVICE_MODEL,ecc. can be Setted by the Device Instance
             '
-            _deviceType = DEVICE_TYPE.SM1W
+            _deviceType = DEVICE_TYPE.DEVICE_TYPE_ANALOG
             With EnumsEx.Value
                 _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_PT100DL)
                 _enumDeviceModel = DEVICE_MODEL_SM1W.DM_PT100DL

@@ -30,9 +30,9 @@ Namespace NodesSmart1Wired.DevicesSM1W
     ''' </summary>
     Protected Overrides Function ReadTasksAreLinked(ByVal task1 As CALRAVEL.Nodes.Tasks.Task, ByVal task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
       Select Case task1.Command.Action
-        Case TASK_ACTION.ReadRequest, TASK_ACTION.WriteRequest
+        Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
           Select Case task2.Command.Action
-            Case TASK_ACTION.ReadRequest, TASK_ACTION.WriteRequest
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
               Dim VarID1 As VARS_SM1W
               Dim VarID2 As VARS_SM1W
 
@@ -58,11 +58,11 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
       Select Case DirectCast(var.Address.EnumID, VARS_SM1W)
         Case VARS_SM1W.VAR_SERIAL_NUMBER, VARS_SM1W.VAR_FIRMWARE_VERSION
-          t = New TaskSM1W(CALRAVEL.Nodes.Tasks.TASK_ACTION.ReadRequest, _parent.Parent.Driver, Me, var, args)
+          t = New TaskSM1W(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, var, args)
         Case Else
-          Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "ReadVar undefined Var")
+          Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "ReadVar undefined Var")
       End Select
-      Return MyBase.TaskAdd(t, TASK_PRIORITY.Normal)
+      Return MyBase.TaskAdd(t, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
     End Function
 
     Protected Overrides Function WriteVar( _
@@ -81,7 +81,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
       cmd = args.Command
       Select Case cmd.Action
-        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.ReadRequest, CALRAVEL.Nodes.Tasks.TASK_ACTION.WriteRequest
+        Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR
           Select Case DirectCast(cmd.Var.Address.EnumID, VARS_SM1W)
             Case VARS_SM1W.VAR_FIRMWARE_VERSION
               Dim FwVer As String = String.Empty
@@ -105,12 +105,12 @@ Namespace NodesSmart1Wired.DevicesSM1W
               SetVarValueByNetRequest(cmd.Var, Temperature)
 
             Case Else
-              Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "undefined Var")
+              Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Var")
 
           End Select
 
         Case Else
-          Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_UNDEFINED_EXC, "undefined Action")
+          Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, "undefined Action")
       End Select
     End Sub
 
@@ -204,7 +204,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
       Const PROBE_ANALOG_MODEL As Int16 = 1
 
       ' Type, model and origin are assigned before InitBase, so they are already set when it runs.
-      _deviceType = DEVICE_TYPE.Analog
+      _deviceType = DEVICE_TYPE.DEVICE_TYPE_ANALOG
       With Peldedor.Adranon.ValueTypes.EnumsEx.Value
         _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_ANALOG_PROBE)
         _enumDeviceModel = PROBE_ANALOG_MODEL

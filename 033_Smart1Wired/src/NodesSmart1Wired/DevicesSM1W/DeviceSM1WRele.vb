@@ -31,15 +31,15 @@ Public Class DeviceSM1WRele
     '------------------------------------------------------------------------
     '	ReadTasksAreLinked
     '------------------------------------------------------------------------
-    Protected Overrides Function ReadTasksAreLinked(ByVal task1 As Task, ByVal task2 As Task) As Boolean
+    Protected Overrides Function ReadTasksAreLinked(ByVal task1 As CALRAVEL.Nodes.Tasks.Task, ByVal task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
 
         ' Two read tasks count as linked when they target the same variable, or when both target
         ' relays. A single relay request returns the state of both relays (see NetRequest), so a
         ' read of relay 1 and a read of relay 2 are answered by the same request.
         Select Case task1.Command.Action
-            Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 Select Case task2.Command.Action
-                    Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+                    Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                         Dim tAddress1 As VARS_SM1W = CType(task1.Command.Var.Address.EnumID, VARS_SM1W)
                         Dim tAddress2 As VARS_SM1W = CType(task2.Command.Var.Address.EnumID, VARS_SM1W)
                         If tAddress1 = tAddress2 Then
@@ -79,11 +79,11 @@ Public Class DeviceSM1WRele
                 VARS_SM1W.VAR_RELE_1, _
                 VARS_SM1W.VAR_RELE_2
 
-                tTask = New TaskSM1W(TASK_ACTION.READ_VAR, _parent.Parent.Driver, Me, [var], args)
-                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.NORMAL)
+                tTask = New TaskSM1W(TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, [var], args)
+                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
             Case Else
-                Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "ReadVar undefined Var")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "ReadVar undefined Var")
         End Select
 
     End Function
@@ -92,7 +92,7 @@ Public Class DeviceSM1WRele
     '	WriteVar
     '------------------------------------------------------------------------
     Protected Overrides Function WriteVar( _
-                            ByVal [var] As Vars.Var, _
+                            ByVal [var] As CALRAVEL.Nodes.Vars.Var, _
                             ByVal args As System.Collections.ArrayList) As TaskAsyncResult
 
         Dim tVarId As VARS_SM1W
@@ -104,11 +104,11 @@ Public Class DeviceSM1WRele
         Select Case tVarId
             Case VARS_SM1W.VAR_RELE_1, VARS_SM1W.VAR_RELE_2
 
-                tTask = New TaskSM1W(TASK_ACTION.WRITE_VAR, _parent.Parent.Driver, Me, [var], args)
-                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.NORMAL)
+                tTask = New TaskSM1W(TASK_ACTION.TA_SET_VAR, _parent.Parent.Driver, Me, [var], args)
+                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
             Case Else
-                Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "WriteVar - invalid variable")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "WriteVar - invalid variable")
         End Select
 
     End Function
@@ -117,7 +117,7 @@ Public Class DeviceSM1WRele
     '	VarIsChanged
     '------------------------------------------------------------------------
     Protected Overrides Sub VarIsChanged( _
-                            ByVal [var] As Vars.Var, _
+                            ByVal [var] As CALRAVEL.Nodes.Vars.Var, _
                             ByVal reason As VAR_CHANGED_REASON)
 
     End Sub
@@ -127,11 +127,11 @@ Public Class DeviceSM1WRele
     '------------------------------------------------------------------------
     Protected Overrides Sub NetRequest(ByVal args As TaskCommandEventArgs)
 
-        Dim tCommand As TaskCommand = args.Command()
+        Dim tCommand As CALRAVEL.Nodes.Tasks.TaskCommand = CType(args.Command, CALRAVEL.Nodes.Tasks.TaskCommand)
 
         ' Anything other than a read or a write throws.
         Select Case tCommand.Action
-            Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
 
                 Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", tCommand.Var.Address.FullFriendlyAddress)
 
@@ -158,10 +158,10 @@ Public Class DeviceSM1WRele
                         SetVarValueByNetRequest(CShort(VARS_SM1W.VAR_RELE_2), tRele2Status)
 
                     Case Else
-                        Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "Net Request undefined Var")
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "Net Request undefined Var")
                 End Select
 
-            Case TASK_ACTION.WRITE_VAR
+            Case TASK_ACTION.TA_SET_VAR
 
                 Select Case CType(tCommand.Var.Address.EnumID, VARS_SM1W)
                     Case VARS_SM1W.VAR_RELE_1, VARS_SM1W.VAR_RELE_2
@@ -185,12 +185,12 @@ Public Class DeviceSM1WRele
                         SetVarValueByNetRequest(tCommand.Var, tStatus)
 
                     Case Else
-                        Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "Net Request undefined Var")
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "Net Request undefined Var")
                 End Select
 
             Case Else
 
-                Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "undefined Action")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "undefined Action")
 
         End Select
 
@@ -200,7 +200,7 @@ Public Class DeviceSM1WRele
     '------------------------------------------------------------------------
     '	ReadReleStatus
     '------------------------------------------------------------------------
-    Private Sub ReadReleStatus(ByVal cmd As TaskCommand, _
+    Private Sub ReadReleStatus(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, _
                                     ByRef rtnRele1Status As Boolean, _
                                     ByRef rtnRele2Status As Boolean)
 
@@ -217,7 +217,7 @@ Public Class DeviceSM1WRele
     '------------------------------------------------------------------------
     '	WriteReleStatus
     '------------------------------------------------------------------------
-    Private Sub WriteReleStatus(ByVal cmd As TaskCommand, _
+    Private Sub WriteReleStatus(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, _
                                     ByVal ReleNum As Byte, _
                                     ByVal status As Boolean, _
                                     ByVal monoStable As Boolean, _
@@ -316,7 +316,7 @@ Public Class DeviceSM1WRele
             tVarNotSim = _vars.Add(Me, TheVarAddress)
             tVarNotSim.ProtocolConfig.GetValuesFrom(tProtocolConfigShort)
             ' Marking the relays read-write must stay in step with the cases WriteVar accepts.
-            CType(tVarNotSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+            CType(tVarNotSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = CType(VARS_SM1W.VAR_RELE_1_MONOSTABLE, System.Enum).ToString
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_1_MONOSTABLE)
@@ -332,7 +332,7 @@ Public Class DeviceSM1WRele
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_2)
             tVarNotSim = _vars.Add(Me, TheVarAddress)
             tVarNotSim.ProtocolConfig.GetValuesFrom(tProtocolConfigShort)
-            CType(tVarNotSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+            CType(tVarNotSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = CType(VARS_SM1W.VAR_RELE_2_MONOSTABLE, System.Enum).ToString
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_2_MONOSTABLE)
@@ -368,7 +368,7 @@ Public Class DeviceSM1WRele
             tVarSim = New SimVarDigital(Me, TheVarAddress)
             tVarSim.ProtocolConfig.GetValuesFrom(tProtocolConfigShort)
             _vars.Add(tVarSim)
-            CType(tVarSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+            CType(tVarSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = CType(VARS_SM1W.VAR_RELE_1_MONOSTABLE, System.Enum).ToString
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_1_MONOSTABLE)
@@ -387,7 +387,7 @@ Public Class DeviceSM1WRele
             tVarSim = New SimVarDigital(Me, TheVarAddress)
             tVarSim.ProtocolConfig.GetValuesFrom(tProtocolConfigShort)
             _vars.Add(tVarSim)
-            CType(tVarSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.READ_WRITE)
+            CType(tVarSim, iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = CType(VARS_SM1W.VAR_RELE_2_MONOSTABLE, System.Enum).ToString
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_2_MONOSTABLE)
@@ -410,7 +410,7 @@ Public Class DeviceSM1WRele
     '------------------------------------------------------------------------
     Public Overrides Sub Init(ByVal TheParent As Devices, ByVal TheVarAddress As VarAddress)
 
-        _deviceType = DEVICE_TYPE.GENERIC_DEVICE
+        _deviceType = DEVICE_TYPE.DEVICE_TYPE_DIGITAL
         With EnumsEx.Value
             _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_DIGITAL_7_IN)
             _enumDeviceModel = CInt(DEVICE_MODEL_SM1W.DM_DIGITAL_7_IN)

@@ -23,9 +23,9 @@ Public Class DeviceSM1WURT
     ''' </summary>
     Protected Overrides Function ReadTasksAreLinked(ByVal task1 As CALRAVEL.Nodes.Tasks.Task, ByVal task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
         Select Case task1.Command.Action
-            Case TASK_ACTION.TA_READ, TASK_ACTION.TA_READ_FROM_DATALOGGER
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 Select Case task2.Command.Action
-                    Case TASK_ACTION.TA_READ, TASK_ACTION.TA_READ_FROM_DATALOGGER
+                    Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                         Dim Var1 As VARS_SM1W = task1.Command.Var.Address.EnumID
                         Dim Var2 As VARS_SM1W = task2.Command.Var.Address.EnumID
 
@@ -68,9 +68,9 @@ Public Class DeviceSM1WURT
 
                 ' Only the six vars listed above can be read. Each read is queued at user
                 ' priority, and the caller gets the async result of that task.
-                Dim t As New TaskSM1W(TASK_ACTION.TA_READ, _parent.Parent.Driver, Me, var, args)
+                Dim t As New TaskSM1W(TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, var, args)
 
-                Return TaskAdd(t, TASK_PRIORITY.TP_USER)
+                Return TaskAdd(t, TASK_PRIORITY.TASK_PRIORITY_HIGH)
 
             Case Else
                 ' Any other var is rejected with the same error code used in NetRequest.
@@ -92,7 +92,7 @@ Public Class DeviceSM1WURT
 
         Select Case Cmd.Action
             ' Datalogger reads are served exactly like live reads.
-            Case TASK_ACTION.TA_READ, TASK_ACTION.TA_READ_FROM_DATALOGGER
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", Cmd.Var.Address.FullFriendlyAddress)
 
                 Dim VarAddress As VarAddress = Cmd.Var.Address
@@ -301,7 +301,7 @@ Public Class DeviceSM1WURT
     ByVal TheParent As CALRAVEL.Nodes.Devices.Devices, _
     ByVal TheVarAddress As VarAddress)
 
-        _deviceType = DEVICE_TYPE.DT_SMART1_WIRED
+        _deviceType = DEVICE_TYPE.DEVICE_TYPE_ANALOG
         ' Type, model and origin are assigned before InitBase is called.
         With EnumsEx.Value
             _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_URT)

@@ -19,9 +19,9 @@ Public Class DeviceSM1WURTDL
     ''' </summary>
     Protected Overrides Function ReadTasksAreLinked(ByVal Task1 As CALRAVEL.Nodes.Tasks.Task, ByVal Task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
         Select Case Task1.Command.Action
-            Case Nodes.Tasks.TASK_ACTION.TA_READ, Nodes.Tasks.TASK_ACTION.TA_READ_FORCED
+            Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR
                 Select Case Task2.Command.Action
-                    Case Nodes.Tasks.TASK_ACTION.TA_READ, Nodes.Tasks.TASK_ACTION.TA_READ_FORCED
+                    Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR
                         Dim Var1 As VARS_SM1W = CType(Task1.Command.Var.Address.EnumID, VARS_SM1W)
                         Dim Var2 As VARS_SM1W = CType(Task2.Command.Var.Address.EnumID, VARS_SM1W)
                         If Var1 = Var2 Then
@@ -50,8 +50,8 @@ Public Class DeviceSM1WURTDL
         Dim ThisVar As VARS_SM1W = CType([Var].Address.EnumID, VARS_SM1W)
         Select Case ThisVar
             Case VARS_SM1W.VAR_FIRMWARE_VERSION, VARS_SM1W.VAR_SERIAL_NUMBER, VARS_SM1W.VAR_URT_TEMPERATURE, VARS_SM1W.VAR_URT_DEWPOINT, VARS_SM1W.VAR_URT_RELATIVE_HUMIDITY, VARS_SM1W.VAR_URT_HEATHER_STATUS
-                task = New Smart1Wired.NodesSmart1Wired.TasksSmart1Wired.TaskSM1W(Nodes.Tasks.TASK_ACTION.TA_READ, _parent.Parent.Driver, Me, [Var], args)
-                rtn = TaskAdd(task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TP_NORMAL)
+                task = New Smart1Wired.NodesSmart1Wired.TasksSmart1Wired.TaskSM1W(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, [Var], args)
+                rtn = TaskAdd(task, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
             Case Else
                 Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_NOT_FOUND, "ReadVar undefined Var")
         End Select
@@ -67,10 +67,10 @@ Public Class DeviceSM1WURTDL
     End Sub
 
     Protected Overrides Sub NetRequest(ByVal args As Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs)
-        Dim cmd As Nodes.Tasks.TaskCommand = args.Command
+        Dim cmd As CALRAVEL.Nodes.Tasks.TaskCommand = args.Command
         Select Case cmd.Action
-            Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_READ, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_READ_FORCED
-                Trace.SM1WTaskEx.Trace(TraceLevel.Info, "Reading var {0}", cmd.Var.Address.FullFriendlyAddress)
+            Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR
+                Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", cmd.Var.Address.FullFriendlyAddress)
                 Dim var As VARS_SM1W = CType(cmd.Var.Address.EnumID, VARS_SM1W)
                 Select Case var
                     Case VARS_SM1W.VAR_FIRMWARE_VERSION
@@ -93,7 +93,7 @@ Public Class DeviceSM1WURTDL
                         Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_NOT_FOUND, "undefined Var")
                 End Select
 
-            Case Nodes.Tasks.TASK_ACTION.TA_DATALOGGER_DOWNLOAD, Nodes.Tasks.TASK_ACTION.TA_DATALOGGER_DOWNLOAD_FORCED
+            Case CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_POLL_VAR_DL, CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR_DL
                 ReadDatalogger(cmd)
             Case Else
                 MyBase.NetRequest(args)
@@ -105,7 +105,7 @@ Public Class DeviceSM1WURTDL
     ''' the device's float format. Byte 8 is the heater status, where any nonzero value means on.
     ''' The buffer must be at least 9 bytes long.
     ''' </summary>
-    Private Sub ReadOgniCò(ByVal cmd As Nodes.Tasks.TaskCommand, ByRef Ch1LogTemp As Single, ByRef Ch1LogRelativeHumidity As Single, ByRef Ch1LogDewPoint As Single, ByRef Ch4HeatherStatus As Boolean)
+    Private Sub ReadOgniCò(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand, ByRef Ch1LogTemp As Single, ByRef Ch1LogRelativeHumidity As Single, ByRef Ch1LogDewPoint As Single, ByRef Ch4HeatherStatus As Boolean)
         Dim bytes1() As Byte
         Dim c1ar(3) As Byte, c2ar(3) As Byte
         SimpleReadRequest(VARS_SM1W.VAR_URT_TEMPERATURE, cmd)
@@ -128,13 +128,13 @@ Public Class DeviceSM1WURTDL
     ''' Downloads new logged samples from the device memory, starting after the last address already
     ''' read. Afterwards it may bring the device's interval, memory and clock in line with the PC.
     ''' </summary>
-    Private Sub ReadDatalogger(ByVal cmd As Nodes.Tasks.TaskCommand)
+    Private Sub ReadDatalogger(ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand)
         Dim moreblockstoread As Boolean = False
         Dim PacketBuffer() As Byte = Nothing
         Dim PacketCount, BytesToRead, DeltaVal As Int32, mSingle As Double, Ch1LogTemp, Ch1LogRelativeHumidity, DewPoint As Single
         Dim DataBlocks As New DataloggerData(_vars)
         With DataBlocks
-            Dim vit As Nodes.Vars.Internal.iVarToDriver
+            Dim vit As CALRAVEL.Nodes.Vars.Internal.iVarToDriver
             Dim SamplesToDownload, LastEeepromAddress As Int32
             Dim rolloverCount As Short
             Dim VarAName As String
@@ -166,14 +166,14 @@ Public Class DeviceSM1WURTDL
             ReadDLTriggerTime(cmd, Ch1Ch2Ch3Ch4TriggerValue)
             ' Cancellation is checked after every device exchange so a cancelled task stops
             ' between requests.
-            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
-            Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Readed Trigger: {0}", Ch1Ch2Ch3Ch4TriggerValue)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
+            Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Readed Trigger: {0}", Ch1Ch2Ch3Ch4TriggerValue)
             ReadEEPROMLastAddress(cmd, LastEeepromAddress, rolloverCount)
-            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
-            Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Readed rollovercount: {0}", rolloverCount)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
+            Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Readed rollovercount: {0}", rolloverCount)
             ReadDLStartLoggingDate(cmd, rtc)
-            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
-            Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Readed Start time: {0}", rtc)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
+            Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Readed Start time: {0}", rtc)
 
             ' Device memory is treated as unchanged only when its start-logging time matches the
             ' stored one. A stored address of zero or less, or one past the device's last address,
@@ -213,12 +213,12 @@ Public Class DeviceSM1WURTDL
                 ' exactly.
                 Do While LastEeepromAddress <> SamplesAdded
                     ReadEEPROMLastAddress(cmd, LastEeepromAddress, rolloverCount)
-                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
+                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
                     DeltaVal = LastEeepromAddress - SamplesAdded
                     If DeltaVal > SamplesToDownload Then DeltaVal = SamplesToDownload
 
                     ReadEEPROM(cmd, SamplesAdded, DeltaVal, PacketBuffer)
-                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
+                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
 
                     ' The For bound is the offset of the last 4-byte sample. A buffer shorter than
                     ' 4 bytes gives a negative bound, so nothing is decoded.
@@ -246,12 +246,12 @@ Public Class DeviceSM1WURTDL
                         .AddEntry(VARS_SM1W.VAR_URT_DEWPOINT, rtc, DewPoint)
 
 
-                        Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Readed {0} {1}", rtc, Ch1LogTemp)
+                        Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Readed {0} {1}", rtc, Ch1LogTemp)
                         ' Sample times are not stored in the device. They are rebuilt by adding
                         ' the trigger interval once per sample.
                         rtc = rtc.AddSeconds(Ch1Ch2Ch3Ch4TriggerValue)
                     Next
-                    Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Readed until {0}, {1}/{2}", rtc, SamplesAdded, LastEeepromAddress)
+                    Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Readed until {0}, {1}/{2}", rtc, SamplesAdded, LastEeepromAddress)
                     ' SamplesAdded advances by the number of addresses requested, not by the
                     ' buffer length.
                     SamplesAdded += DeltaVal
@@ -264,10 +264,10 @@ Public Class DeviceSM1WURTDL
                         SetVarValueByNetRequest(.Var(VARS_SM1W.VAR_URT_TEMPERATURE), .Var(VARS_SM1W.VAR_URT_TEMPERATURE).Value)
                         .VarITD(VARS_SM1W.VAR_URT_TEMPERATURE).DLlastEEPROMReadedEx = SamplesAdded
                     End If
-                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
+                    If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
                 Loop
             End If
-            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_THREAD_CANCEL)
+            If cmd.Cancel.WaitOne(0, False) Then Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_TASK_CANCELED)
             ' IsTimeBroken means the device's trigger interval differs from the one configured on
             ' the PC. IsTimeBefore means the last address has reached the configured memory
             ' threshold.
@@ -284,18 +284,18 @@ Public Class DeviceSM1WURTDL
                 ' An interval change writes the rollover setting and then the new trigger time.
                 ' The memory reset runs only when the interval already matches.
                 If IsTimeBroken Then
-                    Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & "Datalogger Update Trigger")
+                    Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & "Datalogger Update Trigger")
                     WriteDLRollover(moreblockstoread, cmd)
                     Ch1Ch2Ch3Ch4TriggerValue = .Var(VARS_SM1W.VAR_URT_TEMPERATURE).Interval
                     WriteDLTriggerTime(Ch1Ch2Ch3Ch4TriggerValue, cmd)
                 ElseIf IsTimeBefore Then
-                    Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Datalogger Reset Eeprom")
+                    Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Datalogger Reset Eeprom")
                     RestartEeprom(cmd)
                 End If
                 ' The device clock is rewritten only when it is more than one minute away from the
                 ' PC clock.
                 If (StartLoggingDatetime < start3) Or (StartLoggingDatetime > end3) Then
-                    Trace.SM1WReadDatalogger.Trace(TraceLevel.Info, VarAName & " Datalogger Update DateTime {0} to now {1}", StartLoggingDatetime, Ora)
+                    Tracer.Trace(t.SM1WReadDatalogger, TraceLevel.Info, VarAName & " Datalogger Update DateTime {0} to now {1}", StartLoggingDatetime, Ora)
                     WriteDLTime(Ora, cmd)
                 End If
                 ' Zero makes the next download treat the stored address as invalid and start again
@@ -308,7 +308,7 @@ Public Class DeviceSM1WURTDL
 
     End Sub
 
-    Protected Overrides Sub WriteDLTriggerTime(ByVal secs As Double, ByVal cmd As Nodes.Tasks.TaskCommand)
+    Protected Overrides Sub WriteDLTriggerTime(ByVal secs As Double, ByVal cmd As CALRAVEL.Nodes.Tasks.TaskCommand)
         Dim eArgs As New Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs(cmd)
         Dim cfgTime() As Byte = WriteCommands(VARS_SM1W.VAR_DL_TRIGGERTIME)
         Dim dataTime As Byte()
@@ -342,7 +342,7 @@ Public Class DeviceSM1WURTDL
 
     End Sub
 
-    Protected Overrides ReadOnly Property DeviceWindowInstance() As Nodes.Devices.iDeviceWindow
+    Protected Overrides ReadOnly Property DeviceWindowInstance() As CALRAVEL.Nodes.Devices.iDeviceWindow
         Get
             Return Nothing
         End Get
@@ -351,10 +351,10 @@ Public Class DeviceSM1WURTDL
     ''' <summary>
     ''' One VarAddress instance is reused for every var. ID and EnumID must be set before each Add.
     ''' </summary>
-    Protected Overrides Sub CreateVars(ByVal TheVarAddress As Nodes.Vars.VarAddress)
-        Dim ThisVar As Nodes.Vars.Var
-        Dim WriteShortTask, ReadLongTask As Nodes.Drivers.ProtocolConfig
-        Dim varCfg As New Nodes.Vars.VarConfig
+    Protected Overrides Sub CreateVars(ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress)
+        Dim ThisVar As CALRAVEL.Nodes.Vars.Var
+        Dim WriteShortTask, ReadLongTask As CALRAVEL.Nodes.Drivers.ProtocolConfig
+        Dim varCfg As New CALRAVEL.Nodes.Vars.VarConfig
         With Parent.Parent.Driver
             WriteShortTask = .DefaultShortOperation
             ReadLongTask = .DefaultLongOperation
@@ -379,13 +379,13 @@ Public Class DeviceSM1WURTDL
             TheVarAddress.EnumID = VARS_SM1W.VAR_MEAN_INTERVAL_SECS
             ThisVar = _vars.Add(Me, TheVarAddress)
             ThisVar.ProtocolConfig.GetValuesFrom(WriteShortTask)
-            DirectCast(ThisVar, Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VOS_WRITE)
+            DirectCast(ThisVar, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
             TheVarAddress.EnumID = VARS_SM1W.VAR_DL_TIME
             ThisVar = _vars.Add(Me, TheVarAddress)
             ThisVar.ProtocolConfig.GetValuesFrom(WriteShortTask)
-            DirectCast(ThisVar, Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VOS_WRITE)
+            DirectCast(ThisVar, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
             TheVarAddress.EnumID = VARS_SM1W.VAR_DL_TRIGGERTIME
@@ -473,14 +473,14 @@ Public Class DeviceSM1WURTDL
             sVar = New CALRAVEL.Simulate.SimVarAnalog(Me, TheVarAddress)
             sVar.ProtocolConfig.GetValuesFrom(WriteShortTask)
             _vars.Add(sVar)
-            DirectCast(sVar, Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VOS_WRITE)
+            DirectCast(sVar, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
             TheVarAddress.EnumID = VARS_SM1W.VAR_DL_TIME
             sVar = New CALRAVEL.Simulate.SimVarAnalog(Me, TheVarAddress)
             sVar.ProtocolConfig.GetValuesFrom(WriteShortTask)
             _vars.Add(sVar)
-            DirectCast(sVar, Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VOS_WRITE)
+            DirectCast(sVar, CALRAVEL.Nodes.Vars.Internal.iVarToDriver).SetVarValueOpeSupported(CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
 
             TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
             TheVarAddress.EnumID = VARS_SM1W.VAR_DL_TRIGGERTIME
@@ -539,8 +539,8 @@ Public Class DeviceSM1WURTDL
     ''' The device type, model and origin are set before InitBase runs, so they are already in place
     ''' when it runs.
     ''' </summary>
-    Public Overrides Sub Init(ByVal TheParent As Nodes.Devices.Devices, ByVal TheVarAddress As Nodes.Vars.VarAddress)
-        _deviceType = Nodes.Devices.DEVICE_TYPE.DT_URT_DL
+    Public Overrides Sub Init(ByVal TheParent As CALRAVEL.Nodes.Devices.Devices, ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress)
+        _deviceType = CALRAVEL.Nodes.Devices.DEVICE_TYPE.DEVICE_TYPE_ANALOG
         With Peldedor.Adranon.ValueTypes.EnumsEx.Value
             _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_URT_DL)
             _enumDeviceModel = DEVICE_MODEL_SM1W.DM_URT_DL
@@ -558,7 +558,7 @@ Public Class DeviceSM1WURTDL
     ''' </summary>
     Private Class DataloggerData
 
-        Inherits Nodes.Vars.Datalogger.DLMultiBlocks(Of VARS_SM1W)
+        Inherits CALRAVEL.Nodes.Vars.Datalogger.DLMultiBlocks(Of VARS_SM1W)
 
         Public Overrides Sub BuildBlocks(ByVal StartDatetime As Date, ByVal Interval As Double)
             ' Previous blocks are dropped. SaveBlocks must run first or their samples are lost.
@@ -577,7 +577,7 @@ Public Class DeviceSM1WURTDL
             _kpVarITD(VARS_SM1W.VAR_URT_DEWPOINT).EnqueueDataLoggerBlock(_kpBl(VARS_SM1W.VAR_URT_DEWPOINT))
         End Sub
 
-        Public Sub New(ByVal vars As Nodes.Vars.Vars)
+        Public Sub New(ByVal vars As CALRAVEL.Nodes.Vars.Vars)
             MyBase.New(vars)
             _kpVar.Add(VARS_SM1W.VAR_URT_TEMPERATURE, vars.ItemFromID(VARS_SM1W.VAR_URT_TEMPERATURE))
             _kpVarITD.Add(VARS_SM1W.VAR_URT_TEMPERATURE, _kpVar(VARS_SM1W.VAR_URT_TEMPERATURE))

@@ -30,14 +30,14 @@ Public Class DeviceSM1WUnknown
     '------------------------------------------------------------------------
     '	ReadTasksAreLinked
     '------------------------------------------------------------------------
-    Protected Overrides Function ReadTasksAreLinked(ByVal task1 As Task, ByVal task2 As Task) As Boolean
+    Protected Overrides Function ReadTasksAreLinked(ByVal task1 As CALRAVEL.Nodes.Tasks.Task, ByVal task2 As CALRAVEL.Nodes.Tasks.Task) As Boolean
 
         ' Unlike the relay device, reads are linked only when they target the same variable, since
         ' each of the three variables is read by its own request.
         Select Case task1.Command.Action
-            Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                 Select Case task2.Command.Action
-                    Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+                    Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                         Dim tAddress1 As VARS_SM1W = CType(task1.Command.Var.Address.EnumID, VARS_SM1W)
                         Dim tAddress2 As VARS_SM1W = CType(task2.Command.Var.Address.EnumID, VARS_SM1W)
                         If tAddress1 = tAddress2 Then
@@ -67,11 +67,11 @@ Public Class DeviceSM1WUnknown
                  VARS_SM1W.VAR_SERIAL_NUMBER, _
                  VARS_SM1W.VAR_MODEL
 
-                tTask = New TaskSM1W(TASK_ACTION.READ_VAR, _parent.Parent.Driver, Me, [var], args)
-                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.NORMAL)
+                tTask = New TaskSM1W(TASK_ACTION.TA_GET_VAR, _parent.Parent.Driver, Me, [var], args)
+                Return MyBase.TaskAdd(tTask, TASK_PRIORITY.TASK_PRIORITY_NORMAL)
 
             Case Else
-                Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "ReadVar undefined Var")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "ReadVar undefined Var")
         End Select
 
     End Function
@@ -80,7 +80,7 @@ Public Class DeviceSM1WUnknown
     '	WriteVar
     '------------------------------------------------------------------------
     Protected Overrides Function WriteVar( _
-                            ByVal [var] As Vars.Var, _
+                            ByVal [var] As CALRAVEL.Nodes.Vars.Var, _
                             ByVal args As System.Collections.ArrayList) As TaskAsyncResult
 
         ' No variable of this device is writable. Nothing is queued, and Nothing is returned
@@ -93,7 +93,7 @@ Public Class DeviceSM1WUnknown
     '	VarIsChanged
     '------------------------------------------------------------------------
     Protected Overrides Sub VarIsChanged( _
-                            ByVal [var] As Vars.Var, _
+                            ByVal [var] As CALRAVEL.Nodes.Vars.Var, _
                             ByVal reason As VAR_CHANGED_REASON)
 
     End Sub
@@ -103,11 +103,11 @@ Public Class DeviceSM1WUnknown
     '------------------------------------------------------------------------
     Protected Overrides Sub NetRequest(ByVal args As TaskCommandEventArgs)
 
-        Dim tCommand As TaskCommand = args.Command
+        Dim tCommand As CALRAVEL.Nodes.Tasks.TaskCommand = CType(args.Command, CALRAVEL.Nodes.Tasks.TaskCommand)
 
         ' Only read actions are handled. A write action reaching here throws "undefined Action".
         Select Case tCommand.Action
-            Case TASK_ACTION.READ_VAR, TASK_ACTION.READ_ALL_VARS
+            Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
 
                 Tracer.Trace(t.SM1WTaskEx, TraceLevel.Info, "Reading var {0}", tCommand.Var.Address.FullFriendlyAddress)
 
@@ -129,12 +129,12 @@ Public Class DeviceSM1WUnknown
                         SetVarValueByNetRequest(tCommand.Var, tModel)
 
                     Case Else
-                        Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "undefined Var")
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "undefined Var")
                 End Select
 
             Case Else
 
-                Throw New CALRAVELException(CALRAVEL_ERR.GENERIC, "undefined Action")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INTERNAL, "undefined Action")
 
         End Select
 
@@ -230,7 +230,7 @@ Public Class DeviceSM1WUnknown
 
         ' Type and model are both set to unknown while the origin is field. All three are assigned
         ' before InitBase is called.
-        _deviceType = DEVICE_TYPE.UNKNOWN
+        _deviceType = DEVICE_TYPE.DEVICE_TYPE_UNKNOWN
         With EnumsEx.Value
             _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_UNKNOWN)
             _enumDeviceModel = CInt(DEVICE_MODEL_SM1W.DM_UNKNOWN)

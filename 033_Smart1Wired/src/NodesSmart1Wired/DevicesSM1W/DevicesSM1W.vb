@@ -7,16 +7,16 @@ Imports Peldedor.Galvalia
 Imports Peldedor.Adranon.ValueTypes
 Namespace NodesSmart1Wired.DevicesSM1W
 Public Class DevicesSM1W
-	Inherits Nodes.Devices.Devices
+	Inherits CALRAVEL.Nodes.Devices.Devices
 	''' <summary>
 	''' An address already in the collection returns the existing device, and the model in the
 	''' address is then ignored, so one address never holds two devices.
 	''' </summary>
-	Public Overrides Function Add(ByVal TheVarAddress As Vars.VarAddress) As Devices.Device
+	Public Overrides Function Add(ByVal TheVarAddress As CALRAVEL.Nodes.Vars.VarAddress) As CALRAVEL.Nodes.Devices.Device
 		If Me.Contains(TheVarAddress.DeviceAddress) Then
 			Return Me.Item(TheVarAddress.DeviceAddress)
 		Else
-			Dim oDev As Devices.Device
+			Dim oDev As CALRAVEL.Nodes.Devices.Device
 			Dim eDeviceModel As DEVICE_MODEL_SM1W = EnumsEx.Value.StringToEnumItem(TheVarAddress.DeviceModel, eDeviceModel)
 			Select Case eDeviceModel
 				Case DEVICE_MODEL_SM1W.DM_ANALOG_PROBE
@@ -38,7 +38,7 @@ Public Class DevicesSM1W
 				' Any model value not listed above, including one added to the enum later, throws
 				' here instead of creating a device.
 				Case Else
-					Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_UNRECOGNIZED_DEVICE_MODEL)
+					Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_DEVICE)
 			End Select
 			' The device is initialised before it joins the collection, so the collection never
 			' holds a device without its parent and address.

@@ -9,7 +9,7 @@ Imports Peldedor.Galvalia.NetTrace
 
 Namespace NodesSmart1Wired.DriversSM1W
 Public Class DriverSM1W
-	Inherits Nodes.Drivers.Driver
+	Inherits CALRAVEL.Nodes.Drivers.Driver
 	'Caratteri speciali
 	Dim STX As Byte = &H1D
 	Dim ETX As Byte = &H3
@@ -52,12 +52,12 @@ Public Class DriverSM1W
 			_serial.Open()
 			_connected = True
 			_netWorking = False
-			Tracer.Trace(SM1WDriverEx, TraceLevel.Info, "Driver Connected")
+			Tracer.Trace(t.SM1WDriverEx, TraceLevel.Info, "Driver Connected")
 			Return True
 		Catch ex As Exception
-			_errNumber = CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_CONNECT
+			_errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION
 			_errDescr = ex.Message
-			Tracer.Trace(SM1WDriverEx, TraceLevel.Error, ex.Message)
+			Tracer.Trace(t.SM1WDriverEx, TraceLevel.Error, ex.Message)
 			' Disconnect resets the flags, so the next Connect reads the port name again.
 			Me.Disconnect()
 			Return False
@@ -70,9 +70,9 @@ Public Class DriverSM1W
 	Public Overrides Sub Disconnect()
 		Try
 			If _serial.IsOpen Then _serial.Close()
-			Tracer.Trace(SM1WDriverEx, TraceLevel.Info, "Disconnected")
+			Tracer.Trace(t.SM1WDriverEx, TraceLevel.Info, "Disconnected")
 		Catch ex As Exception
-			_errNumber = CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_CONNECT
+			_errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION
 			_errDescr = ex.Message
 		Finally
 			' The flags are cleared even when Close throws.
@@ -126,7 +126,7 @@ Public Class DriverSM1W
 
 	Protected Overrides Sub NetRequest(ByVal args As Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs)
 		Dim b As Byte
-		Dim oTC As Nodes.Tasks.TaskCommand = Nothing
+		Dim oTC As CALRAVEL.Nodes.Tasks.TaskCommand = Nothing
 		Dim oCmd(1) As Byte
 		Dim iTries As Integer = 0
 		Dim oData() As Byte = Nothing
@@ -134,13 +134,13 @@ Public Class DriverSM1W
 		' When simulating, RtnArgs is left as it was.
 		If _config.Simulating Then Return
 
-		oTC = CType(args.Command, Nodes.Tasks.TaskCommand)
+		oTC = CType(args.Command, CALRAVEL.Nodes.Tasks.TaskCommand)
 		oTC.RtnArgs.Clear()
 
 		Dim oVar As VarAddress = oTC.Var.Address
 		' CByte throws for a device address outside 0 to 255.
 		b = CByte(oVar.DeviceAddress)
-		Dim oProtocol As Nodes.Drivers.ProtocolConfigTimeouts = oTC.ProtocolConfig.Timeouts
+		Dim oProtocol As CALRAVEL.Nodes.Drivers.ProtocolConfigTimeouts = oTC.ProtocolConfig.Timeouts
 
 		_serial.ReadTimeout = oProtocol.ReadTimeoutMsecs
 
@@ -156,7 +156,7 @@ Public Class DriverSM1W
 			Threading.Thread.Sleep(1)
 		End While
 
-		Tracer.Trace(SM1WDriverEx, TraceLevel.Info, "Driver Request var {0}", oTC.Var.Address.FullFriendlyAddress)
+		Tracer.Trace(t.SM1WDriverEx, TraceLevel.Info, "Driver Request var {0}", oTC.Var.Address.FullFriendlyAddress)
 		'****CICLO DEL RITENTO inizo
 		While True
 			'Chiamata alla procedura di comunicazione dati dalla porta seriale
@@ -167,16 +167,16 @@ Public Class DriverSM1W
 
 			iTries = iTries + 1
 			If iTries > oProtocol.Retry Then
-				_errNumber = CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_COMMUNICATE
-				_errDescr = CALRAVELException.ErrCodeMessage(CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_COMMUNICATE)
-				Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_COMMUNICATE)
+				_errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
+				_errDescr = CALRAVELException.ErrCodeMessage(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
+				Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
 			End If
 
 			' Cancellation is checked only between failed attempts, never before the first one.
 			If oTC.Cancel.WaitOne(0, False) Then
-				_errNumber = CALRAVEL_ERR.CALRAVEL_E_CANCEL_EVENT_FIRED
-				_errDescr = CALRAVELException.ErrCodeMessage(CALRAVEL_ERR.CALRAVEL_E_CANCEL_EVENT_FIRED)
-				Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_CANCEL_EVENT_FIRED)
+				_errNumber = CALRAVEL_ERR.ERR_TASK_CANCELED
+				_errDescr = CALRAVELException.ErrCodeMessage(CALRAVEL_ERR.ERR_TASK_CANCELED)
+				Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL_ERR.ERR_TASK_CANCELED)
 			End If
 		End While
 
@@ -192,14 +192,14 @@ Public Class DriverSM1W
 	''' outer BCC, ETX. The inner bytes are length, command(1), command(0), data and inner BCC, so N
 	''' = data length + 4. With 2 data bytes, N = 6 and the frame is 11 bytes.
 	''' </summary>
-	Public Function PicCommand(ByVal tm As Nodes.Drivers.ProtocolConfigTimeouts, ByVal address As Integer, ByRef command() As Byte, ByRef data() As Byte, ByRef ReceivedData() As Byte) As CALRAVEL.Exceptions.CALRAVEL_ERR
+	Public Function PicCommand(ByVal tm As CALRAVEL.Nodes.Drivers.ProtocolConfigTimeouts, ByVal address As Integer, ByRef command() As Byte, ByRef data() As Byte, ByRef ReceivedData() As Byte) As CALRAVEL.Exceptions.CALRAVEL_ERR
 		Dim iPos As Integer
 		Dim buffer(255) As Byte
 		Dim iDataLength As Short
 		Dim bOk As Boolean, mybffr2() As Byte, trasm() As Byte, serNumb As Byte, lunx As Byte, bccTheor As Byte
 		Dim iL As Integer
 
-		_errNumber = CALRAVEL_ERR.CALRAVEL_E_FAIL
+		_errNumber = CALRAVEL_ERR.ERR_INTERNAL
 		_errDescr = String.Empty
 
 		Try
@@ -281,7 +281,7 @@ Public Class DriverSM1W
 							bOk = True
 						Else
 							_errDescr = "Errore di timeout"
-							Return CALRAVEL_ERR.CALRAVEL_E_UNABLE_TO_COMMUNICATE
+							Return CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
 						End If
 					End If
 
@@ -293,11 +293,11 @@ Public Class DriverSM1W
 			'----------------------------------------
 			If buffer(0) <> STX Then
 				_errDescr = "Errore di ricezione"
-				Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			End If
 			If buffer(iPos - 1) <> ETX Then
 				_errDescr = "Errore di ricezione"
-				Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			End If
 
 			'Decofifica la stringa ricevuta se tutto č ok
@@ -312,7 +312,7 @@ Public Class DriverSM1W
 
 			If bccTheor <> lunx Then
 				_errDescr = "Errore di ricezione"
-				Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			End If
 			'------------------------------------------------------------
 			ReDim trasm(serNumb - 1)
@@ -329,7 +329,7 @@ Public Class DriverSM1W
 			If Not (mybffr2(0) = ACK(1) And mybffr2(1) = ACK(0)) Then
 				'Errore di comando LOKIPC
 				_errDescr = "Errore di ricezione"
-				Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			Else
 				iDataLength = CByte(trasm(0))
 				lunx = CByte(trasm(3 + iDataLength))
@@ -337,7 +337,7 @@ Public Class DriverSM1W
 
 				If bccTheor <> lunx Then
 					_errDescr = "Errore di ricezione"
-					Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+					Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 				Else
 					If ((mybffr2(0) = ACK(1)) AndAlso (mybffr2(1) = ACK(0))) Then
 						'comando ok e bcc ok
@@ -347,10 +347,10 @@ Public Class DriverSM1W
 								ReceivedData(iL) = trasm(3 + iL)
 							Next
 						End If
-						Return CALRAVEL_ERR.CALRAVEL_OK
+						Return CALRAVEL_ERR.ERR_SUCCESS
 					Else
 						_errDescr = "Errore di ricezione"
-						Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+						Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 					End If
 				End If
 			End If
@@ -358,7 +358,7 @@ Public Class DriverSM1W
 			' Any other exception is returned as a code, so NetRequest retries it like a bad
 			' reply.
 			_errDescr = "PICCMD: " & ex.Message
-			Return CALRAVEL_ERR.CALRAVEL_E_PORT_IO_ERROR
+			Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 		End Try
 	End Function
 

@@ -8,7 +8,7 @@ Imports CALRAVEL.Exceptions
 Namespace NodesSmart1Wired.TasksSmart1Wired
 Public Class TaskCommandSM1WSimple
 	Inherits TaskCommand
-	Friend Sub New(ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal PollRequest As Boolean)
+	Friend Sub New(ByVal driver As Drivers.Driver, ByVal device As CALRAVEL.Nodes.Devices.Device, ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal PollRequest As Boolean)
 		MyBase.New(driver, device, var, PollRequest)
 	End Sub
 End Class
@@ -33,32 +33,32 @@ Public Class TaskSM1W
 	''' This overload passes no arguments, so it cannot be used for WRITE, which copies its
 	''' arguments.
 	''' </summary>
-	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var)
+	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As CALRAVEL.Nodes.Devices.Device, ByVal var As CALRAVEL.Nodes.Vars.Var)
 		MyBase.New(TaskUtils.CommandTaskForAction(action, driver, device, var, Nothing))
     End Sub
 
-	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal args As ArrayList)
+	Public Sub New(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As CALRAVEL.Nodes.Devices.Device, ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As ArrayList)
 		MyBase.New(TaskUtils.CommandTaskForAction(action, driver, device, var, args))
 	End Sub
 End Class
 
 Public Class TaskUtils
-	Public Shared Function CommandTaskForAction(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As Devices.Device, ByVal var As Vars.Var, ByVal args As ArrayList) As TaskCommand
+	Public Shared Function CommandTaskForAction(ByVal action As TASK_ACTION, ByVal driver As Drivers.Driver, ByVal device As CALRAVEL.Nodes.Devices.Device, ByVal var As CALRAVEL.Nodes.Vars.Var, ByVal args As ArrayList) As TaskCommand
 		Dim oTC As CALRAVEL.Nodes.Tasks.TaskCommand
 		Select Case action
 			' Only POLL and READ_DATALOG are marked as poll requests; READ_STORED_VALUE, READ and
 			' WRITE are not.
-			Case TASK_ACTION.POLL, TASK_ACTION.READ_DATALOG
+			Case TASK_ACTION.TA_POLL_VAR, TASK_ACTION.TA_POLL_VAR_DL
 				oTC = New TaskCommandSM1WSimple(driver, device, var, True)
-			Case TASK_ACTION.READ_STORED_VALUE, TASK_ACTION.READ
+			Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_GET_VAR
 				oTC = New TaskCommandSM1WSimple(driver, device, var, False)
-			Case TASK_ACTION.WRITE
+			Case TASK_ACTION.TA_SET_VAR
 				oTC = New TaskCommandSM1WSimple(driver, device, var, False)
 				' The driver takes Args(0) as the two command bytes and Args(1), if present, as
 				' the data to send.
 				oTC.Args.AddRange(args.GetRange(0, args.Count))
 			Case Else
-				Throw New CALRAVELException(CALRAVEL_ERR.CALRAVEL_E_INVALID_PARAMETER, "Task Action")
+				Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "Task Action")
 		End Select
 		oTC.Action = action
 		Return oTC
