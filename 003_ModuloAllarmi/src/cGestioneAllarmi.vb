@@ -500,9 +500,9 @@ Partial Public Class cGestioneAllarmi
             Return True
         End If
         Try
-            If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-               MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-               MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+            If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+               MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+               MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                 For i As Integer = 0 To 3
                     If MyIngAll.Allarme(i) <> cIngresso.TIPO_ALLARME.NONE Then
                         myreturn = myreturn And Me.ValAllAna(MyIngAll, i)
@@ -527,9 +527,9 @@ Partial Public Class cGestioneAllarmi
     Private Function ControllaRitardiIngresso(ByRef MyIngAll As cIngAll) As Boolean
         Dim myreturn As Boolean = True
         myreturn = Me.ControllaRitardoSincro(MyIngAll, 4)
-        If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-           MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-           MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+        If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+           MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+           MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
             For i As Integer = 0 To 3    'attenzione che allarme=0 vuol dire che non è attivo!!!!!!!
                 If MyIngAll.Allarme(i) <> cIngresso.TIPO_ALLARME.NONE Then
                     myreturn = myreturn And Me.ControllaRitardoSincro(MyIngAll, i)
@@ -557,9 +557,9 @@ Partial Public Class cGestioneAllarmi
                 ' are set to the computed due time.
                 MyIngAll.UltimoInvio(index) = myTempoOraDouble
                 MyIngAll.UltimoInizio(index) = myTempoOraDouble
-                If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-                 MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-                 MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+                If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+                 MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+                 MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                     MyIngAll.UltimoValore(index) = MyIngAll.AnalogValue
                 Else
                     MyIngAll.UltimoValore(index) = MyIngAll.DigitalValue
@@ -582,9 +582,9 @@ Partial Public Class cGestioneAllarmi
             myreturn = myreturn And NotificaAzioni(MyIngAll, MyIngAll.Tempo, index, "Inizio")
             MyIngAll.UltimoInvio(index) = Now
             MyIngAll.UltimoInizio(index) = MyIngAll.Tempo
-            If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+            If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                 MyIngAll.UltimoValore(index) = MyIngAll.AnalogValue
             Else
                 MyIngAll.UltimoValore(index) = MyIngAll.DigitalValue
@@ -612,9 +612,9 @@ Partial Public Class cGestioneAllarmi
                     ' UltimoInizio keeps the computed start for later repeats.
                     MyIngAll.UltimoInvio(index) = Now
                     MyIngAll.UltimoInizio(index) = myTempoOraDouble
-                    If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+                    If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+                         MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                         MyIngAll.UltimoValore(index) = MyIngAll.AnalogValue
                     Else
                         MyIngAll.UltimoValore(index) = MyIngAll.DigitalValue
@@ -912,12 +912,12 @@ Partial Public Class cGestioneAllarmi
                     End If
                 End If
             ' The target of ECC_SET is another input in this collection, not a relay. It must
-            ' be enabled and ANALOGICO_CONV, and it is acted on at start only.
+            ' be enabled and FORMULA (a computed input), and it is acted on at start only.
             Case cIngresso.TIPO_ATTIVITA.ECC_SET
                 If Tipo = "Inizio" AndAlso MyIngAll.Uscita1(index) <> "" Then
                     If mTipi.Contains(MyIngAll.Uscita1(index)) Then
                         Dim MyUscita As cIngAll = mTipi(MyIngAll.Uscita1(index))
-                        If MyUscita.Abilitato And MyUscita.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+                        If MyUscita.Abilitato And MyUscita.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                             'cambio rele
                             MiaAzione(MyIngAll, index, Tipo, 1, Tempo)
                             RaiseEvent NotificaAzione(MyIngAll.ID, MyIngAll.Allarme(index), MyIngAll.Attivita1(index))
@@ -967,7 +967,7 @@ Partial Public Class cGestioneAllarmi
                 If Tipo = "Inizio" AndAlso MyIngAll.Uscita2(index) <> "" Then
                     If mTipi.Contains(MyIngAll.Uscita2(index)) Then
                         Dim MyUscita As cIngAll = mTipi(MyIngAll.Uscita2(index))
-                        If MyUscita.Abilitato And MyUscita.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+                        If MyUscita.Abilitato And MyUscita.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                             'cambio rele
                             MiaAzione(MyIngAll, index, Tipo, 2, Tempo)
                             RaiseEvent NotificaAzione(MyIngAll.ID, MyIngAll.Allarme(index), MyIngAll.Attivita2(index))
@@ -1031,9 +1031,9 @@ Partial Public Class cGestioneAllarmi
             If Tipo = "Rip" Then
                 MyAzi.Valore = MyIngAll.UltimoValore(index)
             Else
-                If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_BASSA Or _
-                             MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_ALTA Or _
-                             MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO_CONV Then
+                If MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Or _
+                             MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.TOTALIZZATORE Or _
+                             MyIngAll.TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA Then
                     MyAzi.Valore = MyIngAll.AnalogValue
                 Else
                     MyAzi.Valore = MyIngAll.DigitalValue
@@ -1046,30 +1046,30 @@ Partial Public Class cGestioneAllarmi
     Private mListaCriticita As New cListaCriticita
     Private mListaUscite As New cConfUscite
 
-    Public Function ControllaNotaAcc(ByVal IDIng As String, ByVal All As String, ByVal iUtente As cUtente) As VariabiliGlobali.TIPO_NOTA
-        Dim myReturn As VariabiliGlobali.TIPO_NOTA = VariabiliGlobali.TIPO_NOTA.TN_NONOTA
+    Public Function ControllaNotaAcc(ByVal IDIng As String, ByVal All As String, ByVal iUtente As cUtente) As ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA
+        Dim myReturn As ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA
         If MyBase.Tipi.Contains(IDIng) Then
-            Dim MyAll As cIngresso.TIPO_ALLARME = VariabiliGlobali.StringToAllarm(All)
+            Dim MyAll As cIngresso.TIPO_ALLARME = ConfigurazioneCanali.VariabiliGlobali.StringToAllarm(All)
             Dim MyInd As cIngAll = MyBase.Tipi(IDIng)
             ' A communication alarm always maps to slot 4. Any other type maps to the first
             ' slot 0 to 3 configured with that type.
             If MyAll = cIngresso.TIPO_ALLARME.Errore_Com Then
-                If Not ControllaSeAccettare(MyInd, 4, iUtente) Then myReturn = VariabiliGlobali.TIPO_NOTA.TN_NOACC : Return myReturn
+                If Not ControllaSeAccettare(MyInd, 4, iUtente) Then myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOACC : Return myReturn
                 If ControllaSeChiedereNota(MyInd, 4) Then
-                    myReturn = VariabiliGlobali.TIPO_NOTA.TN_NOTA
+                    myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOTA
                 Else
-                    myReturn = VariabiliGlobali.TIPO_NOTA.TN_NONOTA
+                    myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA
                 End If
             Else
                 For i As Integer = 0 To 3
                     If MyInd.Allarme(i) = MyAll Then
                         ' A refused level returns TN_NOACC before any note rule is checked. An
                         ' unknown input or unmatched type gives TN_NONOTA.
-                        If Not ControllaSeAccettare(MyInd, i, iUtente) Then myReturn = VariabiliGlobali.TIPO_NOTA.TN_NOACC : Exit For
+                        If Not ControllaSeAccettare(MyInd, i, iUtente) Then myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOACC : Exit For
                         If ControllaSeChiedereNota(MyInd, i) Then
-                            myReturn = VariabiliGlobali.TIPO_NOTA.TN_NOTA
+                            myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOTA
                         Else
-                            myReturn = VariabiliGlobali.TIPO_NOTA.TN_NONOTA
+                            myReturn = ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA
                         End If
                         Exit For
                     End If
@@ -1092,7 +1092,7 @@ Partial Public Class cGestioneAllarmi
         Dim Found As Boolean = False
         myreturn = True
         If MyBase.Tipi.Contains(IDIng) Then
-            Dim MyAll As cIngresso.TIPO_ALLARME = VariabiliGlobali.StringToAllarm(All)
+            Dim MyAll As cIngresso.TIPO_ALLARME = ConfigurazioneCanali.VariabiliGlobali.StringToAllarm(All)
             Dim MyInd As cIngAll = MyBase.Tipi(IDIng)
             If MyAll = cIngresso.TIPO_ALLARME.Errore_Com Then
                 ' The level is checked before mMutTac is taken, so a refusal never holds the
@@ -1222,14 +1222,14 @@ Partial Public Class cGestioneAllarmi
             If Not CriticitaObj Is Nothing Then
                 Select Case CriticitaObj.Accetta
                     Case Criticita.ACCETTADA.SUPERVISOR
-                        If iUtente.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.SUPERVISORE Then
+                        If iUtente.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE Then
                             'ok va bene
                         Else
                             myreturn = False
                         End If
                     Case Criticita.ACCETTADA.TUTTI
                         ' Under TUTTI, every level except OPERATORE may accept.
-                        If iUtente.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.OPERATORE Then
+                        If iUtente.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
                             myreturn = False
                         End If
                     Case Else

@@ -336,7 +336,7 @@ Imports ConfigurazioneCanali.cIngresso
             mIDAll(i) = 0
             mAllAtt(i) = False
         Next
-        mAllarme(4) = TIPO_ALLARME.TUTTI
+        mAllarme(4) = TIPO_ALLARME.Errore_Com
     End Sub
 
     Public Function Clone() As cIngAll

@@ -128,7 +128,7 @@ Public Class cListaStorico
             Else
                 .Utente = myRow("US_Nome").ToString.Trim
             End If
-            If IsDBNull(myRow("SA_Note")) Then
+            If Not myRow.Table.Columns.Contains("SA_Note") OrElse IsDBNull(myRow("SA_Note")) Then
                 .Note = ""
             Else
                 .Note = myRow("SA_Note").ToString.Trim
@@ -140,7 +140,7 @@ Public Class cListaStorico
     End Sub
 
     Public Sub UpdateLanguage(Lang As ClassiBase.cLanguage) Implements ClassiBase.ILanguage.UpdateLanguage
-        If Lang.SetSection("cListaStorico") Then
+        If Lang.SetSection("fStoricoAllarmi") Then
             mTutti = Lang.CercaVoce("Tutti", mTutti)
         End If
     End Sub

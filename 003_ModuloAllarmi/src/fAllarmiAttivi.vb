@@ -356,9 +356,9 @@ Public Class fAllarmiAttivi
                     ' the resulting exception.
                     Dim myId As Integer = dgwAttivi.Rows(Rig).Cells(0).Value
                     myAll = mListaAttivi.Tipi(myId)
-                    ' Only AL_ERRTACO alarms carry a code and error description, so only they open
+                    ' Only Errore_Com alarms carry a code and error description, so only they open
                     ' the info window, non-modally.
-                    If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.AL_ERRTACO Then
+                    If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.Errore_Com Then
                         Dim myfInfo As New fInfo
                         myfInfo.Text = mInfoAll
                         myfInfo.bChiudi.Text = mChiudi

@@ -62,7 +62,7 @@ Public Class fAzioni
             .Azione = CType(r("AZ_Azione"), cIngresso.TIPO_ATTIVITA)
             mDbData = r("AZ_TempoAzione")
             ' Cell order must match the designer columns; bElimina_Click reads the ID from cell 0.
-            Me.dgwAzioni.Rows.Add(mIdAz, .IDIng, VariabiliGlobali.StringaTipoAllarme(.Allarme), VariabiliGlobali.StringaTipoAttività(.Azione), mDbData.ToString(mDateFormat & " HH:mm:ss"))
+            Me.dgwAzioni.Rows.Add(mIdAz, .IDIng, ConfigurazioneCanali.VariabiliGlobali.StringaTipoAllarme(.Allarme), ConfigurazioneCanali.VariabiliGlobali.StringaTipoAttività(.Azione), mDbData.ToString(mDateFormat & " HH:mm:ss"))
           End With
         Next
       Catch ex As Exception

@@ -118,11 +118,11 @@ Public Class fStoricoAllarmi
         ' The combo entries use mTutti as it is at this moment. UpdateLanguage has to run before
         ' Load, or before a new CaricaDati, for them to show the translated text.
         cbAll.Items.Add(mTutti)
-        cbAll.Items.Add("H")
-        cbAll.Items.Add("HH")
-        cbAll.Items.Add("L")
-        cbAll.Items.Add("LL")
-        cbAll.Items.Add("C")
+        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.HI))
+        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Hi_Pre))
+        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.LO))
+        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Lo_Pre))
+        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Errore_Com))
         cbAll.SelectedIndex = 0
 
         CaricaListaIngressi()
@@ -153,9 +153,9 @@ Public Class fStoricoAllarmi
             End If
 
             sType = StringaTipoAllarme(.TipoAllarme)
-            ' A code is shown only for alarms of type Errore, and its description becomes the
+            ' A code is shown only for alarms of type Errore_Com, and its description becomes the
             ' tooltip on column 7.
-            If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.Errore Then
+            If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.Errore_Com Then
                 Codice = myAll.Codice.ToString()
             Else
                 Codice = ""
@@ -164,7 +164,7 @@ Public Class fStoricoAllarmi
             ' Column 0 holds mtempInt, a running row number for this fill, not an identifier read
             ' from myAll. Printing and exporting use it as the collection key.
             dgwStorico.Rows.Add(mtempInt, .TempoInizio.ToString(mDateFormat & " HH:mm:ss"), .Ingresso, sType, AcceDate, FineDate, .Utente, Codice, .Note)
-            If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.Errore Then
+            If myAll.TipoAllarme = cIngresso.TIPO_ALLARME.Errore_Com Then
                 ' Cell indexes 2 and 7 follow the column order set in the designer (IDIng,
                 ' Codice). They must change if the columns are reordered.
                 With dgwStorico.Rows()(dgwStorico.RowCount - 1)
