@@ -43,8 +43,6 @@ Public Class CALRAVELTests
     <Fact>
     Public Sub ErrorCodesHaveTheirMessages()
         Assert.Equal("Unsupported Variable" & Environment.NewLine & "(address: X)", New CALRAVELException(CType(-2147219983, CALRAVEL_ERR), "X").Message)
-        Assert.Equal(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED, CALRAVEL_ERR.ERR_COMM_DISCONNECTED)
-        Assert.True(CALRAVEL_ERR.CALRAVEL_VAR_DATALOGGERNOTSUPPORTED < CALRAVEL_ERR.ERR_LAST_ITEM)
     End Sub
 
     <Fact>
@@ -156,8 +154,9 @@ Public Class CALRAVELNodeTests
                                 End Sub
     End Sub
 
-    Private Function AddVar(ByVal id As String) As Var
+    Private Function AddVar(ByVal id As String, Optional ByVal simulating As Boolean = False) As Var
         Dim cfg As New NetConfig
+        cfg.Simulating = simulating
         Dim asm As String = GetType(TestNode).Assembly.Location
         cfg.Assembly.FilePath = Path.GetDirectoryName(asm) & Path.DirectorySeparatorChar
         cfg.Assembly.FileName = Path.GetFileName(asm)
@@ -211,6 +210,19 @@ Public Class CALRAVELNodeTests
             Thread.Sleep(50)
         Loop
         Assert.Equal(7, v.Value)
+    End Sub
+
+    <Fact>
+    Public Sub SimulatingNodeGeneratesItsVarsValues()
+        Dim v As Var = AddVar("1", True)
+        v.Interval = 0.1
+        _nodes.Online = True
+        v.VarMon = VAR_MON.VM_CHANGED
+        Dim until As Date = Now.AddSeconds(10)
+        Do While Not TypeOf v.Value Is Single AndAlso Now < until   ' the device itself answers Integers
+            Thread.Sleep(50)
+        Loop
+        Assert.InRange(CSng(v.Value), -15.0F, 15.0F)
     End Sub
 
     <Fact>

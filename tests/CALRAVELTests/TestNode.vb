@@ -92,7 +92,11 @@ Public Class TestDevice
             TheVarAddress.VarConfig = cfg
             TheVarAddress.ID = id.ToString()
             TheVarAddress.EnumID = id
-            _vars.Add(Me, TheVarAddress)
+            If TheVarAddress.NetConfig.Simulating Then
+                _vars.Add(New CALRAVEL.Simulate.SimVarAnalog(Me, TheVarAddress))
+            Else
+                _vars.Add(Me, TheVarAddress)
+            End If
         Next
     End Sub
 

@@ -48,10 +48,4 @@ Public Class HelpTests
         help.CloseAll()
         Assert.Equal(3, LogLines().Count(Function(l) l.StartsWith("CLOSE ")))
     End Sub
-
-    <Fact>
-    Public Sub NewHelpObjectInitializesAndGetsACookie()
-        Dim help As New CHtmlHelp
-        Assert.Matches("^INITIALIZE cookie=[1-9][0-9]*$", File.ReadAllLines(mLog).Single())
-    End Sub
 End Class

@@ -60,6 +60,42 @@ Public Class ManutenzioneTests
         Assert.False(t1.InManutenzione)
     End Sub
 
+    <Fact>
+    Public Sub StatoSonde_EsportaRtfScriveIlFile()
+        Dim ls As New cListaStato With {.ConnectionString = mDb.ConnStr}
+        Dim st As New cStato With {.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT, .ID = "T1", .Campo = cStato.TIPO_CAMPO.TC_CALIBRAZIONE, .Valore = True}
+        Assert.True(ls.InsertStato(st, New cUtente With {.ID = 0}), ls.ExMessage)     ' the shipped schema's user 0
+        Threading.Thread.Sleep(1100)    ' the window's search range ends at the current whole second
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".rtf")
+        Dim msg As New List(Of String)
+        Using f As New fStato(mDb.ConnStr) With {.Utente = mUtente}
+            ConDialoghi(Sub()
+                            f.Show()
+                            CType(Pulsante(f, "cbEsporta"), System.Windows.Forms.ToolStripComboBox).SelectedItem = "RTF"
+                            Pulsante(f, "bEsporta").PerformClick()
+                        End Sub, file, msg)
+        End Using
+        Assert.Empty(msg)
+        Dim testo As String = IO.File.ReadAllText(file)
+        Assert.StartsWith("{\rtf", testo)
+        Assert.Contains("T1", testo)
+    End Sub
+
+    <Fact>
+    Public Sub Scadenze_SalvateERicaricate()
+        Dim s As New cListaScadenze With {.ConnectionString = mDb.ConnStr}
+        Assert.True(s.CaricaDati(), s.ExMessage)
+        Dim n As Integer = s.Tipi.Count
+        Dim tempo As New Date(2099, 1, 2, 3, 4, 5)
+        s.Inserisci(New cScadenza With {.Num = n + 100, .ID = "T9", .TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT,
+            .TipoScadenza = cScadenza.TIPO_SCADENZA.TS_CALIBR_SCAD, .Tempo = tempo})
+        Assert.True(s.SalvaDati(), s.ExMessage)
+        Dim r As New cListaScadenze With {.ConnectionString = mDb.ConnStr}
+        Assert.True(r.CaricaDati(), r.ExMessage)
+        Assert.Equal(n + 1, r.Tipi.Count)
+        Assert.Contains(r.Tipi.Values.Cast(Of cScadenza), Function(x) x.ID = "T9" AndAlso x.Tempo = tempo)
+    End Sub
+
     Private Shared Function Scad(ByVal num As Integer, ByVal ore As Double, ByVal ultima As Date) As cScadenza
         Return New cScadenza With {.Num = num, .ID = "T1", .TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT,
             .TipoScadenza = cScadenza.TIPO_SCADENZA.TS_MANUT_SCAD, .Tempo = Now.AddHours(ore), .UltimaNotifica = ultima}
