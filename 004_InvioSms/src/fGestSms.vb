@@ -26,7 +26,7 @@ Public Class fGestSms
             Return Contenuto.ExitSalva
         End Get
         Set(ByVal Value As Boolean)
-            MyBase.ExitSalva = Value
+            Contenuto.ExitSalva = Value
         End Set
     End Property
 

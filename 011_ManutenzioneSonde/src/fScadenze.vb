@@ -26,11 +26,9 @@ Public Class fScadenze
 
     Public Overrides Property ExitSalva() As Boolean
         Set(ByVal value As Boolean)
-            MyBase.ExitSalva = value
+            Contenuto.ExitSalva = value
         End Set
         Get
-            ' The getter reads the helper's value, not the one passed to the base class by the
-            ' setter.
             ExitSalva = Contenuto.ExitSalva
         End Get
     End Property

@@ -28,15 +28,12 @@ Public Class fMailConf
         Contenuto.ConnectionString = Str
     End Sub
 
-    ''' <summary>
-    ''' Reads come from Contenuto, while a set goes only to the base form.
-    ''' </summary>
     Public Overrides Property ExitSalva() As Boolean
         Get
             Return Contenuto.ExitSalva
         End Get
         Set(ByVal value As Boolean)
-            MyBase.ExitSalva = value
+            Contenuto.ExitSalva = value
         End Set
     End Property
 

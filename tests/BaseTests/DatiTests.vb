@@ -2,6 +2,7 @@ Imports ClassiGen
 Imports GestioneUtenti
 Imports Xunit
 
+<Collection("Ambiente")>
 Public Class DatiTests
     Implements IClassFixture(Of DbFixture)
 
@@ -39,6 +40,17 @@ Public Class DatiTests
         Dim prima As Date = Now.AddSeconds(-1)
         Assert.True(New cLog(Db.ConnStr).ScriviMessaggio("Web login: Mario"))
         Assert.True(CDate(Db.Valore("SELECT LG_Tempo FROM Log WHERE LG_Msg = 'Web login: Mario'")) >= prima.AddMilliseconds(-prima.Millisecond))
+    End Sub
+
+    <Fact>
+    Public Sub LogWindowListsTheMessagesOfItsRange()
+        Assert.True(New cLog(Db.ConnStr).ScriviMessaggio("Avvio programma"))
+        Threading.Thread.Sleep(1100) ' the window's range ends at the current whole second
+        Using f As New fLog(Db.ConnStr)
+            f.Show()
+            Dim g = CType(f.Controls.Find("dgwLog", True)(0), Windows.Forms.DataGridView)
+            Assert.Contains(g.Rows.Cast(Of Windows.Forms.DataGridViewRow), Function(r) CStr(r.Cells(1).Value) = "Avvio programma")
+        End Using
     End Sub
 
     Private Function Gruppo(ByVal id As Short, ByVal nome As String) As cGruppo

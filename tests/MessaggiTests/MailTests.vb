@@ -59,4 +59,29 @@ Public Class MailTests
             db.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MailWindowShowsTheStoredServerAndSavesAChangedSubject()
+        Dim conn As String = Nothing
+        Dim db As StandIn = AvviaDb(conn)
+        Try
+            Dim m As New cInvioMail With {.ConnectionString = conn, .ServerSMTP = "127.0.0.1", .ServerPort = mPort, .SenderAccount = "impianto@example.com", .Soggetto = "Allarme", .Password = ""}
+            m.Inserisci(New cSingleMail With {.ID = 1, .Indirizzo = "turno@example.com", .Nome = "Turno"})
+            Assert.True(m.SalvaDati(), m.ExMessage)
+            Using f As New fMailConf With {.ConnectionString = conn}
+                f.Show()
+                Assert.True(f.CaricaDati())
+                Assert.Equal("127.0.0.1", CType(f.Controls.Find("tbSMTP", True)(0), Windows.Forms.TextBox).Text)
+                CType(f.Controls.Find("tbSoggetto", True)(0), Windows.Forms.TextBox).Text = "Allarme Impianto Sud"
+                CType(f.Controls.Find("tsConfCanali", True)(0), Windows.Forms.ToolStrip).Items("SalvaToolStripButton").PerformClick()
+                f.ExitSalva = False
+                f.Close() ' without asking to save or apply
+            End Using
+            Dim r As New cInvioMail With {.ConnectionString = conn}
+            Assert.True(r.CaricaDati(), r.ExMessage)
+            Assert.Equal({"Allarme Impianto Sud", mPort.ToString()}, {r.Soggetto, r.ServerPort.ToString()})
+        Finally
+            db.Dispose()
+        End Try
+    End Sub
 End Class

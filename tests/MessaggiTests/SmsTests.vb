@@ -63,4 +63,29 @@ Public Class SmsTests
         Assert.Equal("Porta seriale non presente.", s.ExMessage)
         Assert.Empty(Ricevuti())
     End Sub
+
+    <Fact>
+    Public Sub SmsWindowShowsTheStoredPortAndSavesAChangedText()
+        Dim conn As String = Nothing
+        Dim db As StandIn = AvviaDb(conn)
+        Try
+            Dim conf As cSms = Sms(New cSingleSms With {.ID = 1, .Numero = "+393331112222", .Nome = "Turno"})
+            conf.ConnectionString = conn
+            Assert.True(conf.SalvaDati(), conf.ExMessage)
+            Using f As New fGestSms With {.ConnectionString = conn}
+                f.Show()
+                Assert.True(f.CaricaDati())
+                Assert.Equal(mPorta, CType(f.Controls.Find("cbPorta", True)(0), Windows.Forms.ComboBox).Text)
+                CType(f.Controls.Find("tbSoggetto", True)(0), Windows.Forms.TextBox).Text = "Impianto Sud"
+                CType(f.Controls.Find("tsConfCanali", True)(0), Windows.Forms.ToolStrip).Items("SalvaToolStripButton").PerformClick()
+                f.ExitSalva = False
+                f.Close() ' without asking to save or apply
+            End Using
+            Dim r As New cSms With {.ConnectionString = conn}
+            Assert.True(r.CaricaDati(), r.ExMessage)
+            Assert.Equal({"Impianto Sud", mPorta, "+393331112222"}, {r.Soggetto, r.Porta, r.Tipi.Keys(0).ToString()})
+        Finally
+            db.Dispose()
+        End Try
+    End Sub
 End Class

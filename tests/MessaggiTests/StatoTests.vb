@@ -71,4 +71,22 @@ Public Class StatoTests
         stato.AggiornaUltimoInvio()
         Assert.False(stato.Scaduto())
     End Sub
+
+    <Fact>
+    Public Sub StatusWindowShowsTheStoredSettingsAndSavesTheChangedOnes()
+        Scrivi("AbInvioStato", "True", "StatoPeriodo", "True", "StatoIntervallo", "2")
+        Using f As New fStatoSistema With {.ConnectionString = mConn}
+            f.Show()
+            f.CaricaDati()
+            Dim nud = CType(f.Controls.Find("nudIntervallo", True)(0), Windows.Forms.NumericUpDown)
+            Assert.True(CType(f.Controls.Find("cbAttiva", True)(0), Windows.Forms.CheckBox).Checked)
+            Assert.Equal(2D, nud.Value)
+            nud.Value = 6
+            CType(f.Controls.Find("OK_Button", True)(0), Windows.Forms.Button).PerformClick()
+            Assert.True(f.Modificato)
+        End Using
+        Dim stato As New cGestioneInvioStato With {.ConnectionString = mConn}
+        Assert.True(stato.CaricaDati(), stato.ExMessage)
+        Assert.Equal(6, stato.Intervallo)
+    End Sub
 End Class

@@ -1,0 +1,23 @@
+Imports System.Configuration.Install
+Imports System.IO
+Imports Microsoft.Win32
+Imports Xunit
+
+' The web installer's Commit (009), with Mono's registry and a local event log in a temporary folder.
+' Not run beside the window test: setting variables races with the display lookup.
+<Collection("Ambiente")>
+Public Class InstallerTests
+    <Fact>
+    Public Sub CommitCreatesTheEventSourceOfTheWebServer()
+        Dim tmp As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "inst-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(tmp, "reg"))
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(tmp, "log"))
+        Registry.LocalMachine.CreateSubKey("Software\Ralravik\Telecontrollo").SetValue("PathWeb", tmp & "/")
+        Dim inst As New CustomActionWeb.cCustomActionWeb With {.Context = New InstallContext()}
+        Assert.False(EventLog.SourceExists("Ralravik Telecontrollo Web Server"))
+        Dim stato As New Hashtable
+        inst.Install(stato)
+        inst.Commit(stato)
+        Assert.True(EventLog.SourceExists("Ralravik Telecontrollo Web Server"))
+    End Sub
+End Class
