@@ -982,3 +982,65 @@ BEGIN
     UPDATE dbo.NotificaManutenzione SET NM_UltimaNotifica = @UltimaNotifica WHERE NM_TipoSonda = @TipoSonda AND NM_ID = @ID AND NM_TipoScadenza = @TipoScadenza;
 END
 GO
+
+-- Synoptic pages (Modulo_Sinottici): a background image in Immagini\ and the elements placed on
+-- it (SE_Tipo: 0 input, 1 link to another page, 2 output command; SE_Azione the command).
+CREATE TABLE dbo.Sinottici (
+    SI_ID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    SI_Descrizione nvarchar(50) NULL,
+    SI_Immagine nvarchar(255) NULL
+)
+GO
+
+CREATE TABLE dbo.SinotticiElementi (
+    SE_Sinottico nvarchar(50) NOT NULL,
+    SE_Tipo int NULL,
+    SE_ID nvarchar(50) NULL,
+    SE_X int NULL,
+    SE_Y int NULL,
+    SE_Azione int NULL
+)
+GO
+
+-- Web site settings (WebConf.cSettings): one row.
+CREATE TABLE dbo.WebServerSettings (
+    WS_MainRefresh int NULL,
+    WS_ShortCommandTimeout int NULL,
+    WS_LongCommandTimeout int NULL
+)
+GO
+
+CREATE PROCEDURE dbo.INSERT_SINOTTICI
+    @Descrizione nvarchar(50),
+    @Immagine nvarchar(255)
+AS
+BEGIN
+    SET NOCOUNT ON;
+    INSERT INTO dbo.Sinottici (SI_Descrizione, SI_Immagine) VALUES (@Descrizione, @Immagine);
+END
+GO
+
+CREATE PROCEDURE dbo.INSERT_SINOTTICIELEMENTI
+    @Sinottico nvarchar(50),
+    @Tipo int,
+    @ID nvarchar(50),
+    @X int,
+    @Y int,
+    @Azione int
+AS
+BEGIN
+    SET NOCOUNT ON;
+    INSERT INTO dbo.SinotticiElementi (SE_Sinottico, SE_Tipo, SE_ID, SE_X, SE_Y, SE_Azione) VALUES (@Sinottico, @Tipo, @ID, @X, @Y, @Azione);
+END
+GO
+
+CREATE PROCEDURE dbo.INSERT_WEBSERVERSETTINGS
+    @MainRefresh int,
+    @ShortCommandTimeout int,
+    @LongCommandTimeout int
+AS
+BEGIN
+    SET NOCOUNT ON;
+    INSERT INTO dbo.WebServerSettings (WS_MainRefresh, WS_ShortCommandTimeout, WS_LongCommandTimeout) VALUES (@MainRefresh, @ShortCommandTimeout, @LongCommandTimeout);
+END
+GO
