@@ -5,4 +5,5 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 make -s -C stubs/HtmlHelp
 dotnet build UtenteMDI.sln -nologo -v q
-xvfb-run -a dotnet test UtenteMDI.sln --no-build -nologo
+# One test project at a time: several start servers on the fixed SQL Browser and Modbus ports.
+xvfb-run -a dotnet test UtenteMDI.sln --no-build -nologo -m:1

@@ -53,7 +53,7 @@ Partial Public Class AllarmiAttivi
     ' running, and swaps the panel for the progress indicator only for the grid and the two
     ' buttons.
     If Not cs.IsStartupScriptRegistered("MyRequest") Then
-      Dim Request As New Text.StringBuilder
+      Dim Request As New System.Text.StringBuilder
       Request.AppendLine("var prm = Sys.WebForms.PageRequestManager.getInstance();")
       Request.AppendLine("prm.add_initializeRequest(InitializeRequest);")
       Request.AppendLine("prm.add_endRequest(EndRequest);")
@@ -453,12 +453,12 @@ Partial Public Class AllarmiAttivi
             ' Only an alarm with a note the user may open gets an accept command. Without a note,
             ' its ID is just added to the reply; without access, a refusal is added.
             Select Case mGA.ControllaNotaAcc(Riga.Cells(3).Text, Riga.Cells(4).Text, mUt)
-              Case VariabiliGlobali.TIPO_NOTA.TIPO_NON_PRESENTE_NO_ACCESSO 'esiste nota ma non ho il gruppo per accedere
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOACC 'esiste nota ma non ho il gruppo per accedere
                 bNote = False
                 _result &= ";" & mNoLevel & Riga.Cells(1).Text
-              Case VariabiliGlobali.TIPO_NOTA.TIPO_PRESENTE_ACCESSO  'esiste nota e ho i permessi
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOTA  'esiste nota e ho i permessi
                 bNote = True
-              Case VariabiliGlobali.TIPO_NOTA.TIPO_NO_NOTA 'non esiste nota e devo accettare direttamente.
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA 'non esiste nota e devo accettare direttamente.
                 bNote = False
                 _result &= ";" & Riga.Cells(1).Text
             End Select
@@ -471,7 +471,7 @@ Partial Public Class AllarmiAttivi
               robba(2) = CType(Riga.Cells(1).Text, Integer)
               robba(3) = mUt
               robba(4) = ""
-              ID = mGC.InserisciComando(cComando.TIPO_COMANDO.COMANDO_ACCETTA, robba)
+              ID = mGC.InserisciComando(cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, robba)
 
             End If
           End If

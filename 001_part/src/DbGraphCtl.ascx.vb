@@ -242,6 +242,12 @@ Partial Class RTGraphCtl
             VisualizzaGrafico = DisegnaGrafico(g, par)
 
         End Using
+        ' Graph.ashx serves this chart, and Scala.ashx the scale of the same state, from the session.
+        Using ms As New IO.MemoryStream
+            grafico.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            Session("RTGraph" & mPagina) = ms.ToArray()
+        End Using
+        Session("RTGraphState" & mPagina) = mGraphClass
 
         ' The handler receives the page and all four sizes so it can render the same layout that
         ' was measured here.
@@ -594,8 +600,8 @@ Partial Class RTGraphCtl
                     If TempPenInserti Then
                         Canale(I).Nome = mMyPag.IDIngresso(I)
                         Canale(I).MyPen = cGraphClass.PenToInt(mMyPag.IntToPen(mMyPag.Colore(I)))
-                        Canale(I).Descrizione = MyIngr.NomeIngresso
-                        Canale(I).Unita = MyIngr.UnitaMisura
+                        Canale(I).Descrizione = MyIngr.Descrizione
+                        Canale(I).Unita = MyIngr.UM
 
                         ' The shortest sampling time among the shown channels drives the automatic
                         ' zoom. If no channel is shown it stays at 100000.
@@ -646,7 +652,7 @@ Partial Class RTGraphCtl
                             MyIngr2 = CType(ListaIngressi.Tipi(mMyPag.AllarmeIng(I)), ConfigurazioneCanali.cIngresso)
                             ' Thresholds marked NOALLARME or ERRORE are skipped and take no legend
                             ' slot.
-                            If (MyIngr2.Allarme(mMyPag.AllarmeIndex(I) - 1) <> ConfigurazioneCanali.cIngresso.TIPO_ALLARME.NOALLARME) And (MyIngr2.Allarme(mMyPag.AllarmeIndex(I) - 1) <> ConfigurazioneCanali.cIngresso.TIPO_ALLARME.ERRORE) Then
+                            If (MyIngr2.Allarme(mMyPag.AllarmeIndex(I) - 1) <> ConfigurazioneCanali.cIngresso.TIPO_ALLARME.NONE) And (MyIngr2.Allarme(mMyPag.AllarmeIndex(I) - 1) <> ConfigurazioneCanali.cIngresso.TIPO_ALLARME.Errore_Com) Then
 
                                 Allarme(I).Valore = MyIngr2.SetPoint(mMyPag.AllarmeIndex(I) - 1)
                                 ' The legend reads as the alarm type text, then the set point,

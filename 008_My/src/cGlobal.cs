@@ -290,7 +290,7 @@ public class cGlobal : ClassiBase.ILanguage
     mLang = new ClassiBase.cLanguage();
     // If no language file is configured in the registry, the path points at the Lang folder itself
     // and reading fails, which shows an error alert.
-    LangFile = Server.MapPath("~") + @"\Lang\" + mLangFile;
+    LangFile = Server.MapPath("~/Lang/" + mLangFile);
     if (mLang.ReadLangFromXml(LangFile))
     {
       UpdateLanguage(mLang);
@@ -372,7 +372,7 @@ public class cGlobal : ClassiBase.ILanguage
       MyAtt.InstallTime = gInstallTime;
       switch (MyAtt.ControllaAttivazione())
       {
-        case AttivazioneProdotti.cAttivazione.STATO_ATTIVAZIONE.ATTIVATO:
+        case AttivazioneProdotti.cAttivazione.STATO_ATTIVAZIONE.SA_ACT:
           string[] MyOpzioni;
           string MyStrOpzioni;
 
@@ -394,9 +394,9 @@ public class cGlobal : ClassiBase.ILanguage
           }
           break;
 
-        // An unactivated product enables maintenance; any other activation state leaves
+        // A product in its running trial enables maintenance; any other activation state leaves
         // gManutenzione as it was and caches nothing in the session.
-        case AttivazioneProdotti.cAttivazione.STATO_ATTIVAZIONE.NON_ATTIVATO:
+        case AttivazioneProdotti.cAttivazione.STATO_ATTIVAZIONE.SA_TRIAL_ACT:
           gManutenzione = true;
           MySes["gManutenzione"] = gManutenzione;
           break;

@@ -291,7 +291,7 @@ Partial Class StatCtl
         Dim crAll As CrystalDecisions.CrystalReports.Engine.ReportDocument = Statistiche
 
         ' Only PDF exports the numeric rows; every other format exports the label text as strings.
-        If tiposalva = cEsporta.TIPO_ESPORTA.EsportaPDF Then CreaFile = True
+        If tiposalva = cEsporta.TIPO_ESPORTA.EXCEL Then CreaFile = True
 
         With crAll
             .DataDefinition.FormulaFields("Tempo1").Text = mNumCampioniStr

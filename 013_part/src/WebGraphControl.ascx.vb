@@ -384,7 +384,7 @@ Public Class WebGraphControl
             Dim ri As Integer = MyRand.Next
             ' Each render writes a new PNG under a random name in ~/Images, which must exist and
             ' be writable.
-            Dim FileName As String = Server.MapPath("~") & "\Images\MyGraph" & CStr(ri) & ".png"
+            Dim FileName As String = Server.MapPath("~/Images/MyGraph" & CStr(ri) & ".png")
             tempBm.Save(FileName, ImageFormat.Png)
             Me.panGraph.ImageUrl = "~/Images/MyGraph" & CStr(ri) & ".png"
 
@@ -431,7 +431,7 @@ Public Class WebGraphControl
 
             'Salva il grafico come immagine temporanea in una dir publica
             Dim ri As Integer = MyRand.Next
-            Dim FileName As String = Server.MapPath("~") & "\Images\MyScala" & CStr(ri) & ".png"
+            Dim FileName As String = Server.MapPath("~/Images/MyScala" & CStr(ri) & ".png")
             tempBm.Save(FileName, ImageFormat.Png)
             Me.pbScala.ImageUrl = "~/Images/MyScala" & CStr(ri) & ".png"
 
@@ -641,7 +641,7 @@ Public Class WebGraphControl
                     Dim myDs As New DataSet()
                     Dim myDap As New SqlClient.SqlDataAdapter()
 
-                    If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_ADDR Then
+                    If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_INDCAN Then
                         tempStr = Me.MyState.mCanali(tempMicro).Nome
                         ' Nome must have the form "address - number". The character before the
                         ' dash and the one after it are dropped. Example: "A1 - 3" gives address
@@ -662,7 +662,7 @@ Public Class WebGraphControl
                                          " and TempoInizio<=@Fine order by TempoInizio"
                     End If
                     myDap.SelectCommand = New SqlClient.SqlCommand(tempQuery, Mycn)
-                    If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_ADDR Then
+                    If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_INDCAN Then
                         myDap.SelectCommand.Parameters.AddWithValue("@Indirizzo", tempStrMacro)
                         myDap.SelectCommand.Parameters.AddWithValue("@NumCanale", CStr(tempMacro))
                     Else
@@ -849,7 +849,7 @@ Public Class WebGraphControl
 
             ' CSV export uses the numeric records (Single values, no labels). Other formats use
             ' the text records, where values can be replaced by labels.
-            If tiposalva = ClassiBase.cEsporta.TIPO_ESPORTA.TE_CSV Then tempIsInt = True
+            If tiposalva = ClassiBase.cEsporta.TIPO_ESPORTA.EXCEL Then tempIsInt = True
 
             MyRep = New WindowsControlLibrary1.crGraph
 

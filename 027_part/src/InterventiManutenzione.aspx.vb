@@ -129,7 +129,7 @@ Public Class InterventiManutenzione
         If MyMaster.MyGlobal.gManutenzione Then
             If Not IsPostBack Then
                 If MyMaster.MyGlobal.gAbUtenti Then
-                    If (MyMaster.MyGlobal.gUtente.Livello > cUtente.LIVELLO_UTENTE.OPERATORE) Then
+                    If (MyMaster.MyGlobal.gUtente.Livello > cUtente.LIVELLO_UTENTE.LU_OPERATORE) Then
                         bRegInt.Enabled = True
                     Else
                         bRegInt.Enabled = False
@@ -591,7 +591,7 @@ Public Class InterventiManutenzione
             Dim mStato As Integer
             Dim Ris As Long
             Ris = -1
-            Ris = mComm.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.REGISTRA_INTERVENTO, MyAttr)
+            Ris = mComm.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_REGISTRA_INTERVENTO, MyAttr)
             If Ris < 0 Then
                 'Errore Inserimento comando
                 MyMaster.MyGlobal.VisMessMan(Me, mErrComm)

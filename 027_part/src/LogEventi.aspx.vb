@@ -130,13 +130,13 @@ Partial Public Class LogEventi
             ' The compared texts must match the items added at first load.
             Select Case ddlEsporta.Text
                 Case "Excel"
-                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.TE_EXCEL
+                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.EXCEL
                 Case "Word"
-                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.TE_WORD
+                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.WORD
                 Case "PDF"
-                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.TE_PDF
+                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.PDF
                 Case "RTF"
-                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.TE_TXT
+                    mEsporta.TipoEsporta = cEsporta.TIPO_ESPORTA.RTF
             End Select
 
             mEsporta.MyReportDocument = MyRep

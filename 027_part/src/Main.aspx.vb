@@ -166,7 +166,7 @@ Partial Class Main
             MyGraph.ScalaEtichette = True
             MyGraph.ReportEtichette = True
 
-            Dim myPath As String = Server.MapPath("~") & "\Images\"
+            Dim myPath As String = Server.MapPath("~/Images") & IO.Path.DirectorySeparatorChar
             If Not My.Computer.FileSystem.DirectoryExists(myPath) Then
                 My.Computer.FileSystem.CreateDirectory(myPath)
                 AddDirectorySecurity(myPath, "Everyone", Security.AccessControl.FileSystemRights.FullControl, Security.AccessControl.AccessControlType.Allow)
@@ -261,7 +261,7 @@ Partial Class Main
                         With Canale(Cont)
                             .Nome = mMyPag.IDIngresso(Cont)
                             .MyPen = WindowsControlLibrary1.cGraphClass.PenToInt(mMyPag.IntToPen(mMyPag.Colore(Cont)))
-                            .Descrizione = I.NomeIngresso
+                            .Descrizione = I.Descrizione
                             'determina la velocità di campionamento
                             myP = I.TempoCampionamento
                             ' The shortest sampling time among the shown channels drives the
@@ -315,7 +315,7 @@ Partial Class Main
                         ' and take no mCbRel entry.
                         Dim I As cIngresso = Me.ListaIngressi.Tipi(mMyPag.AllarmeIng(Cont))
                         'Controllo se l'allarme è un allarme sonda. Se lo è NON lo aggiungo
-                        If Not I.Allarme(mMyPag.AllarmeIndex(Cont) - 1) = cIngresso.TIPO_ALLARME.SONDA_GUASTA And Not I.Allarme(mMyPag.AllarmeIndex(Cont) - 1) = cIngresso.TIPO_ALLARME.NESSUNO Then
+                        If Not I.Allarme(mMyPag.AllarmeIndex(Cont) - 1) = cIngresso.TIPO_ALLARME.Errore_Com And Not I.Allarme(mMyPag.AllarmeIndex(Cont) - 1) = cIngresso.TIPO_ALLARME.NONE Then
                             Dim StrTemp As String
                             With Allarme(Cont)
                                 .Valore = I.SetPoint(mMyPag.AllarmeIndex(Cont) - 1)
@@ -541,7 +541,7 @@ Partial Class Main
                             'Descrizione
                             If ListaIngressi.Tipi.Contains(.Nome) Then
                                 Dim I As cIngresso = Me.ListaIngressi.Tipi(.Nome)
-                                .Descrizione = I.NomeIngresso()
+                                .Descrizione = I.Descrizione()
                                 MyGraph.Etichette(CountCanali) = I.ListaEtichette
                             End If
                         End With
@@ -558,7 +558,7 @@ Partial Class Main
                         If Me.ListaIngressi.Tipi.Contains(mMyPag.AllarmeIng(mCbRel(Cont))) Then
                             Dim I As cIngresso = Me.ListaIngressi.Tipi(mMyPag.AllarmeIng(mCbRel(Cont)))
                             'Controllo se l'allarme è un allarme sonda. Se lo è NON lo aggiungo
-                            If Not I.Allarme(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1) = cIngresso.TIPO_ALLARME.SONDA_GUASTA And Not I.Allarme(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1) = cIngresso.TIPO_ALLARME.NESSUNO Then
+                            If Not I.Allarme(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1) = cIngresso.TIPO_ALLARME.Errore_Com And Not I.Allarme(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1) = cIngresso.TIPO_ALLARME.NONE Then
                                 With Allarme(CountAllarmi)
                                     .Valore = I.SetPoint(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1)
                                     StrTemp = VariabiliGlobali.StringaTipoAllarme(I.Allarme(mMyPag.AllarmeIndex(mCbRel(Cont)) - 1)) & " " & .Valore & " " & mMyPag.AllarmeIng(mCbRel(Cont))

@@ -129,7 +129,7 @@ Partial Public Class Note
         Else
             mParam(4) = tbNote.Text.Trim
         End If
-        mComando = mCom.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TACITA_ALLARME, mParam)
+        mComando = mCom.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, mParam)
         ' A negative id means the command was not inserted. The window stays open so the operator
         ' can try again.
         If mComando < 0 Then

@@ -80,9 +80,9 @@ Partial Public Class StatoManutenzione
         If MyMaster.MyGlobal.gManutenzione Then
             If Not IsPostBack Then
                 If MyMaster.MyGlobal.gAbUtenti Then
-                    ' Only levels above Visualizzazione may open the state change; without user
+                    ' Only levels above LU_OPERATORE may open the state change; without user
                     ' management the button is always enabled.
-                    If CType(MyMaster.MyGlobal.gUtente.Livello, GestioneUtenti.cUtente.LIVELLO_UTENTE) > GestioneUtenti.cUtente.LIVELLO_UTENTE.Visualizzazione Then
+                    If CType(MyMaster.MyGlobal.gUtente.Livello, GestioneUtenti.cUtente.LIVELLO_UTENTE) > GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
                         bModStato.Enabled = True
                     Else
                         bModStato.Enabled = False
@@ -407,15 +407,15 @@ Partial Public Class StatoManutenzione
                 ' Levels not listed here leave both check boxes enabled or disabled as they
                 ' already were.
                 Select Case MyMaster.MyGlobal.gUtente.Livello
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.Tecnico, _
-                        GestioneUtenti.cUtente.LIVELLO_UTENTE.Manutentore, _
-                        GestioneUtenti.cUtente.LIVELLO_UTENTE.admin
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, _
+                        GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE, _
+                        GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
                         cbManut.Enabled = True
                         cbCal.Enabled = True
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.Calibrazione
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
                         cbManut.Enabled = True
                         cbCal.Enabled = False
-                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.RivelatoreErrore
+                    Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBRATORE
                         cbManut.Enabled = False
                         cbCal.Enabled = True
                 End Select
@@ -460,16 +460,16 @@ Partial Public Class StatoManutenzione
                 mPar(0) = ddlModTipo.SelectedIndex
                 mPar(1) = ddlModID.SelectedItem.ToString
                 If Manut Then
-                    mPar(2) = ManutenzioneSonde.cStato.TIPO_CAMPO.Manut_On
+                    mPar(2) = ManutenzioneSonde.cStato.TIPO_CAMPO.TC_MANUTENZIONE
                     mPar(3) = cbManut.Checked
                 End If
                 If Cal Then
-                    mPar(4) = ManutenzioneSonde.cStato.TIPO_CAMPO.Calibrazione
+                    mPar(4) = ManutenzioneSonde.cStato.TIPO_CAMPO.TC_CALIBRAZIONE
                     mPar(5) = cbCal.Checked
                 End If
                 mPar(6) = mUtente
                 mIDCom = -1
-                mIDCom = mC.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.CambiaStatoSonda, mPar)
+                mIDCom = mC.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_CAMBIA_STATO, mPar)
                 ' A negative ID means the command was not inserted.
                 If mIDCom < 0 Then
                     MyMaster.MyGlobal.VisMessMan(Me, mErrComm)
@@ -602,7 +602,7 @@ Partial Public Class StatoManutenzione
             ' With groups enabled, a row is exported only if the user belongs to the groups of its
             ' input or output.
             If MyMaster.MyGlobal.gAbGruppi Then
-                If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TIPO_INGRESSO Then
+                If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT Then
                     mT = mListaIngressi.Tipi(mStato.ID)
                     If MyMaster.MyGlobal.gUtente.AppartieneForza(mT.Gruppi) Then
                         ScriviElementoColl(mStato, MyColl)

@@ -189,7 +189,7 @@ Partial Public Class StoricoAllarmi
             MyTipoAll = ConfigurazioneCanali.VariabiliGlobali.StringaTipoAllarme(.TipoAllarme)
             Dim codice As Integer
             ' Only command alarms carry a code; other types print an empty code.
-            If MyAll.TipoAllarme = ConfigurazioneCanali.cIngresso.TIPO_ALLARME.COMANDO Then
+            If MyAll.TipoAllarme = ConfigurazioneCanali.cIngresso.TIPO_ALLARME.Errore_Com Then
                 codice = MyAll.Codice
                 Dim inStr As String = codice.ToString
                 With MyDet

@@ -27,7 +27,7 @@ Public Class MainView
         'Aggiornamento alla lingua prevalente
         MyMaster = CType(Master, MasterMain)
         'Cerca la lingua corrente a aggiorna la pagine
-        UpdateLanguage(MyMaster.MyGlobal.mLang)
+        If Not MyMaster.MyGlobal.mLang Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
         ' Modes are listed only on the first request, so postbacks do not add them again.
         If Not IsPostBack Then
             Dim dm As System.Web.UI.WebControls.WebParts.WebPartDisplayMode
@@ -245,7 +245,7 @@ Public Class MainView
                 ' The new synoptic is placed at the sender's zone and index before the sender
                 ' closes, so it takes that slot. If a panel with this title already exists, it is
                 ' moved there instead.
-                ApriWebPart(Of Syn)(mSinottico & " " & SynID, "~\Syn.ascx", SynID, wp.Zone, wp.ZoneIndex, True)
+                ApriWebPart(Of Syn)(mSinottico & " " & SynID, "~\Syn.ascx", SynID, CType(wp, GenericWebPart).Zone, wp.ZoneIndex, True)
                 wpm.CloseWebPart(wp)
             Else
                 ApriWebPart(Of Syn)(mSinottico & " " & SynID, "~\Syn.ascx", SynID)

@@ -1,0 +1,25 @@
+<%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="LogEventi" %>
+<%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
+<asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
+<asp:ImageButton ID="bCerca" runat="server" />
+<asp:Label ID="Label2" runat="server" />
+<asp:TextBox ID="tbDa" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="ImageButton1" runat="server" />
+<asp:Label ID="Label3" runat="server" />
+<asp:TextBox ID="tbA" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="ImageButton2" runat="server" />
+<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:DropDownList ID="ddlEsporta" runat="server" />
+<asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
+<ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
+<ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
+<asp:Label ID="Label1" runat="server" />
+<asp:GridView ID="GridView1" runat="server" AutoGenerateColumns="false" DataSourceID="SqlDataSource1" AllowPaging="true" AllowSorting="true" PageSize="20">
+  <Columns>
+    <asp:BoundField DataField="LG_Tempo" HeaderText="Tempo" SortExpression="LG_Tempo" />
+    <asp:BoundField DataField="LG_Msg" HeaderText="Msg" SortExpression="LG_Msg" />
+  </Columns>
+</asp:GridView>
+<asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:SqlDataSource ID="SqlDataSource1" runat="server" ProviderName="System.Data.SqlClient" />
+</asp:Content>

@@ -1,0 +1,58 @@
+<%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="Main" %>
+<%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
+<%@ Register Src="~/WebGraphControl.ascx" TagName="WebGraphControl" TagPrefix="uc" %>
+<asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
+<asp:Label ID="Label1" runat="server" />
+<asp:DropDownList ID="ddlPagina" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="bZoomIn" runat="server" />
+<asp:ImageButton ID="bZoomOut" runat="server" />
+<asp:ImageButton ID="bZoomPred" runat="server" />
+<asp:ImageButton ID="bIndietro" runat="server" />
+<asp:ImageButton ID="bAvanti" runat="server" />
+<asp:ImageButton ID="bIntervallo" runat="server" />
+<asp:ImageButton ID="bScala" runat="server" />
+<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:DropDownList ID="ddlEsporta" runat="server" />
+<asp:Label ID="Label5" runat="server" />
+<asp:DropDownList ID="ddlSfondo" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="bArchivio" runat="server" />
+<asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
+<uc:WebGraphControl ID="MyGraph" runat="server" />
+<asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:CheckBoxList ID="clbTrend" runat="server" AutoPostBack="true" />
+<asp:UpdatePanel ID="UpdatePanelCheck" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:Label ID="Label2" runat="server" />
+<asp:Label ID="Label3" runat="server" />
+<asp:TextBox ID="tbAlto" runat="server" AutoPostBack="true" />
+<asp:Label ID="Label4" runat="server" />
+<asp:TextBox ID="tbBasso" runat="server" AutoPostBack="true" />
+<asp:UpdatePanel ID="UpdatePanelScala" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:Button ID="OkButton" runat="server" />
+<asp:Button ID="CancelButton" runat="server" />
+<asp:Button ID="bOkButtonFitt" runat="server" />
+<asp:Panel ID="Panel1" runat="server" />
+<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" />
+<asp:Label ID="Label6" runat="server" />
+<asp:Label ID="Label8" runat="server" />
+<asp:TextBox ID="tbDa" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="CalButton1" runat="server" />
+<asp:Label ID="Label7" runat="server" />
+<asp:TextBox ID="tbA" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="CalButton2" runat="server" />
+<ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
+<ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
+<asp:UpdatePanel ID="UpPanelTempo" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:Button ID="bOkTempo" runat="server" />
+<asp:Button ID="bCancelTempo" runat="server" />
+<asp:Button ID="bOkTempoFitt" runat="server" />
+<asp:Panel ID="Panel2" runat="server" />
+<ajax:ModalPopupExtender ID="ModalPopupExtender2" runat="server" />
+<asp:Label ID="lArchivio" runat="server" />
+<asp:DropDownList ID="ddlArchivio" runat="server" />
+<asp:Button ID="bOkArchivio" runat="server" />
+<asp:Button ID="bCancelArchivio" runat="server" />
+<asp:Button ID="bOkArchivioFitt" runat="server" />
+<asp:Panel ID="Panel3" runat="server" />
+<ajax:ModalPopupExtender ID="ModalPopupExtender3" runat="server" />
+<div id="IndOr"></div><div id="IndVer"></div>
+</asp:Content>

@@ -1,0 +1,9 @@
+<%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="Note" %>
+
+<asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
+<asp:Label ID="Label1" runat="server" />
+<asp:TextBox ID="tbNote" runat="server" />
+<asp:Button ID="bOk" runat="server" />
+<asp:Button ID="bCancel" runat="server" />
+<asp:Panel ID="Panel1" runat="server" />
+</asp:Content>
