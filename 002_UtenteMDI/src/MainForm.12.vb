@@ -109,11 +109,11 @@ Partial Public Class MainForm
             Dim tipoSonda As ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA = CType(iComm.Args(0), ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA)
             Dim SondaID As String = iComm.Args(1).ToString
             Select Case tipoSonda
-                Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_ING
+                Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT
                     If Not ListaIngressi.Tipi.Contains(SondaID) Then
                         mGestioneComandi.AggiornaComando(iComm.ID, -1)
                     End If
-                Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_USC
+                Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_OUTPUT
                     If Not ListaUscite.Tipi.Contains(SondaID) Then
                         mGestioneComandi.AggiornaComando(iComm.ID, -1)
                     End If
@@ -470,12 +470,12 @@ Partial Public Class MainForm
                     ' longer in the input or output lists.
                     For Each s As cScadenza In MyListaScad.Notifica
                         Select Case s.TipoSonda
-                            Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_ING
+                            Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT
                                 If ListaIngressi.Tipi.Contains(s.ID) Then
                                     Dim ing As cMainIngresso = CType(ListaIngressi.Tipi(s.ID), cMainIngresso)
                                     GestisciScadenzeManutenzione(s, ing)
                                 End If
-                            Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_USC
+                            Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_OUTPUT
                                 If ListaUscite.Tipi.Contains(s.ID) Then
                                     Dim usc As cUscita = CType(ListaUscite.Tipi(s.ID), cUscita)
                                     GestisciScadenzeManutenzione(s, usc)

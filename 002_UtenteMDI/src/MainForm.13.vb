@@ -38,10 +38,10 @@ Partial Public Class MainForm
         Dim Mess As String = Now.ToString(mDateFormat & " HH:mm:ss") & ": "
         Dim TipoTesto As String = ""
         Select Case MyScad.TipoSonda
-            Case TIPO_SONDA.Ingresso
+            Case TIPO_SONDA.TS_INPUT
                 Mess &= mIngressoStr & " "
                 TipoTesto = "INGRESSO"
-            Case TIPO_SONDA.Uscita
+            Case TIPO_SONDA.TS_OUTPUT
                 Mess &= mUscitaStr & " "
                 TipoTesto = "USCITA"
         End Select
@@ -50,9 +50,9 @@ Partial Public Class MainForm
         Mess &= MyScad.ID
 
         Select Case MyScad.TipoScadenza
-            Case cScadenza.TIPO_SCADENZA.Calibrazione
+            Case cScadenza.TIPO_SCADENZA.TS_CALIBR_SCAD
                 Mess &= ", " & mCalibrStr & " "
-            Case cScadenza.TIPO_SCADENZA.Manutenzione
+            Case cScadenza.TIPO_SCADENZA.TS_MANUT_SCAD
                 Mess &= ", " & mManutStr & " "
         End Select
 
@@ -70,9 +70,9 @@ Partial Public Class MainForm
             ev.Descrizione = Mess
             ev.Tipo = TipoTesto
             Select Case MyScad.TipoSonda
-                Case TIPO_SONDA.Ingresso
+                Case TIPO_SONDA.TS_INPUT
                     ev.IDIng = MyScad.ID
-                Case TIPO_SONDA.Uscita
+                Case TIPO_SONDA.TS_OUTPUT
                     ev.IDUscita = MyScad.ID
             End Select
 
@@ -89,9 +89,9 @@ Partial Public Class MainForm
             ev.Descrizione = Mess
             ev.Tipo = TipoTesto
             Select Case MyScad.TipoSonda
-                Case TIPO_SONDA.Ingresso
+                Case TIPO_SONDA.TS_INPUT
                     ev.IDIng = MyScad.ID
-                Case TIPO_SONDA.Uscita
+                Case TIPO_SONDA.TS_OUTPUT
                     ev.IDUscita = MyScad.ID
             End Select
 

@@ -117,9 +117,9 @@ Partial Public Class MainForm
             Trial = False
             ass.InstallTime = gInstallTime
             Select Case ass.ControllaAttivazione
-                Case cAttivazione.STATO_ATTIVAZIONE.Registrato
+                Case cAttivazione.STATO_ATTIVAZIONE.SA_ACT
                     Registrato = True
-                Case cAttivazione.STATO_ATTIVAZIONE.Trial
+                Case cAttivazione.STATO_ATTIVAZIONE.SA_TRIAL_ACT
                     ' In trial state the temporary-activation control gets its texts translated
                     ' before Start, and it receives the same key and install time as the check.
                     MyAttTemp = New AttivazioneProdotti.ucAttivazioneTemporanea

@@ -534,7 +534,7 @@ Partial Public Class MainForm
         ' follow gManutenzione at every level. A level not listed here keeps the previous menu
         ' state.
         Select Case mUtente.Livello
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.Utente, GestioneUtenti.cUtente.LIVELLO_UTENTE.LivelloA, GestioneUtenti.cUtente.LIVELLO_UTENTE.LivelloB, GestioneUtenti.cUtente.LIVELLO_UTENTE.LivelloC
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_CALIBRATORE, GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE
                 IngressiToolStripMenuItem.Enabled = False
                 UsciteToolStripMenu.Enabled = False
                 PagineTrendToolStripMenuItem.Enabled = False
@@ -567,7 +567,7 @@ Partial Public Class MainForm
                 bScadenze.Enabled = gManutenzione
                 bStatoIngressiUscite.Enabled = gManutenzione
                 bInterventi.Enabled = gManutenzione
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.Manutentore
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_MANUTENTORE
                 IngressiToolStripMenuItem.Enabled = True
                 UsciteToolStripMenu.Enabled = True
                 PagineTrendToolStripMenuItem.Enabled = True
@@ -599,7 +599,7 @@ Partial Public Class MainForm
                 bScadenze.Enabled = gManutenzione
                 bStatoIngressiUscite.Enabled = gManutenzione
                 bInterventi.Enabled = gManutenzione
-            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.Amministratore
+            Case GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
                 ConfAmministratore()
         End Select
     End Sub

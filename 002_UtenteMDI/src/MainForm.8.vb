@@ -42,7 +42,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Handlers without a Handles clause run only if they are attached with AddHandler.
     ''' </summary>
-    Private Sub MySoundForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MySoundForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MySoundForm.FormClosing
         ' Clearing the field makes the next open create a new window instead of focusing the
         ' closed one.
         MySoundForm = Nothing
@@ -290,19 +290,19 @@ Partial Public Class MainForm
 
         MyConfStato = Nothing
     End Sub
-    Private Sub MyAzForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyAzForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyAzForm.FormClosing
         MyAzForm = Nothing
     End Sub
-    Private Sub MyAzForm_UserActive()
+    Private Sub MyAzForm_UserActive() Handles MyAzForm.UserActive
         IniziaTimer()
     End Sub
-    Private Sub MyLogForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyLogForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyLogForm.FormClosing
         MyLogForm = Nothing
     End Sub
-    Private Sub MyLogForm_UserActive()
+    Private Sub MyLogForm_UserActive() Handles MyLogForm.UserActive
         IniziaTimer()
     End Sub
-    Private Sub MyInfoForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyInfoForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyInfoForm.FormClosing
         MyInfoForm = Nothing
     End Sub
 
@@ -552,7 +552,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub MyLogForm_Export(ByVal ExpDir As String)
+    Private Sub MyLogForm_Export(ByVal ExpDir As String) Handles MyLogForm.Export
         If ExpDir IsNot Nothing Then
             UserDir = ExpDir
             SalvaDir()
@@ -564,7 +564,7 @@ Partial Public Class MainForm
     ''' SwitchMode is in Finally so it runs even if MyStop or Dispose throws, or if MyAttTemp is
     ''' already Nothing.
     ''' </summary>
-    Private Sub MyAttTemp_Scaduto()
+    Private Sub MyAttTemp_Scaduto() Handles MyAttTemp.Scaduto
         Try
             MyAttTemp.MyStop()
             MyAttTemp.Dispose()
@@ -575,7 +575,7 @@ Partial Public Class MainForm
             SwitchMode()
         End Try
     End Sub
-    Private Sub MyScadenzeManutenzioneForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyScadenzeManutenzioneForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyScadenzeManutenzioneForm.FormClosing
         Dim Salva, App, Modif As Boolean
         App = False
 
@@ -596,35 +596,35 @@ Partial Public Class MainForm
             End If
         End If
     End Sub
-    Private Sub MyScadenzeManutenzioneForm_UserActive()
+    Private Sub MyScadenzeManutenzioneForm_UserActive() Handles MyScadenzeManutenzioneForm.UserActive
         IniziaTimer()
     End Sub
 
-    Private Sub MyStatoIngressiUsciteForm_Export(ByVal ExpDir As String)
+    Private Sub MyStatoIngressiUsciteForm_Export(ByVal ExpDir As String) Handles MyStatoIngressiUsciteForm.Export
         If ExpDir IsNot Nothing Then
             UserDir = ExpDir
             SalvaDir()
             MyStatoIngressiUsciteForm.ExportDir = UserDir
         End If
     End Sub
-    Private Sub MyStatoIngressiUsciteForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyStatoIngressiUsciteForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyStatoIngressiUsciteForm.FormClosing
         MyStatoIngressiUsciteForm = Nothing
     End Sub
-    Private Sub MyStatoIngressiUsciteForm_UserActive()
+    Private Sub MyStatoIngressiUsciteForm_UserActive() Handles MyStatoIngressiUsciteForm.UserActive
         IniziaTimer()
     End Sub
 
-    Private Sub MyInterventiManutenzioneForm_Export(ByVal ExpDir As String)
+    Private Sub MyInterventiManutenzioneForm_Export(ByVal ExpDir As String) Handles MyInterventiManutenzioneForm.Export
         If ExpDir IsNot Nothing Then
             UserDir = ExpDir
             SalvaDir()
             MyInterventiManutenzioneForm.ExportDir = UserDir
         End If
     End Sub
-    Private Sub MyInterventiManutenzioneForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MyInterventiManutenzioneForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyInterventiManutenzioneForm.FormClosing
         MyInterventiManutenzioneForm = Nothing
     End Sub
-    Private Sub MyInterventiManutenzioneForm_UserActive()
+    Private Sub MyInterventiManutenzioneForm_UserActive() Handles MyInterventiManutenzioneForm.UserActive
         IniziaTimer()
     End Sub
 

@@ -182,7 +182,7 @@ Partial Public Class MainForm
             If mAbUtenti Then
                 ' These four levels open the actions form with MyRic False. Every other level, and
                 ' every case with user management off, passes True.
-                If mUtente.Livello = cUtente.LIVELLO_UTENTE.OPERATORE Or mUtente.Livello = cUtente.LIVELLO_UTENTE.CAPO_OPERATORI Or mUtente.Livello = cUtente.LIVELLO_UTENTE.CAPO_MANUTENZIONE Or mUtente.Livello = cUtente.LIVELLO_UTENTE.RESPONSABILE_MANUTENZIONE Then
+                If mUtente.Livello = cUtente.LIVELLO_UTENTE.LU_OPERATORE Or mUtente.Livello = cUtente.LIVELLO_UTENTE.LU_SUPERVISORE Or mUtente.Livello = cUtente.LIVELLO_UTENTE.LU_CALIBRATORE Or mUtente.Livello = cUtente.LIVELLO_UTENTE.LU_MANUTENTORE_CALIBRATORE Then
                     MyRic = False
                 Else
                     MyRic = True
@@ -289,7 +289,7 @@ Partial Public Class MainForm
                 ' With user management off there may be no logged-in user, so the form gets a new
                 ' user at AMMINISTRATORE level and full rights.
                 MyScadenzeManutenzioneForm.Utente = New cUtente
-                MyScadenzeManutenzioneForm.Utente.Livello = cUtente.LIVELLO_UTENTE.AMMINISTRATORE
+                MyScadenzeManutenzioneForm.Utente.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
             End If
             MyScadenzeManutenzioneForm.Show()
             MyScadenzeManutenzioneForm.CaricaDati()
@@ -311,7 +311,7 @@ Partial Public Class MainForm
                 MyStatoIngressiUsciteForm.Utente = mUtente
             Else
                 MyStatoIngressiUsciteForm.Utente = New cUtente
-                MyStatoIngressiUsciteForm.Utente.Livello = cUtente.LIVELLO_UTENTE.AMMINISTRATORE
+                MyStatoIngressiUsciteForm.Utente.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
             End If
             MyStatoIngressiUsciteForm.ExportDir = UserDir
             MyStatoIngressiUsciteForm.Show()
@@ -333,7 +333,7 @@ Partial Public Class MainForm
                 MyInterventiManutenzioneForm.Utente = mUtente
             Else
                 MyInterventiManutenzioneForm.Utente = New cUtente
-                MyInterventiManutenzioneForm.Utente.Livello = cUtente.LIVELLO_UTENTE.AMMINISTRATORE
+                MyInterventiManutenzioneForm.Utente.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
             End If
             MyInterventiManutenzioneForm.ExportDir = Me.UserDir
             MyInterventiManutenzioneForm.Show()

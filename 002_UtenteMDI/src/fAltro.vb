@@ -98,7 +98,7 @@ Public Class fAltro
 
     End Function
 
-    Private Sub cbAbResInt_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbAbResInt_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbAbResInt.CheckedChanged
         IntEnabled(cbAbResInt.Checked)
     End Sub
 

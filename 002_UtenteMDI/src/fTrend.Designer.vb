@@ -45,7 +45,7 @@ Partial Class fTrend
         Me.CNetHelpProvider.SetShowHelp(Me.MyGraph, True)
         Me.MyGraph.Size = New System.Drawing.Size(500, 270)
         Me.MyGraph.TabIndex = 0
-        Me.MyGraph.TipoCerca = WindowsControlLibrary1.CtlState.TIPO_CERCA.ORIGINE
+        Me.MyGraph.TipoCerca = WindowsControlLibrary1.CtlState.TIPO_CERCA.TC_IDCAN
         Me.MyGraph.TitoloStampa = Nothing
         Me.MyGraph.ValoriEtichette = False
         '

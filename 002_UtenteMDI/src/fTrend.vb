@@ -83,7 +83,7 @@ Partial Public Class fTrend
 
         MyGraph.ConnectionString = ConnStr
 
-        MyGraph.TipoCerca = TIPO_CERCA.ORIGINE
+        MyGraph.TipoCerca = TIPO_CERCA.TC_IDCAN
         MyGraph.ScalaEtichette = True
         MyGraph.ValoriEtichette = True
         ' Channels are packed from slot 0 up whatever page slot they come from; page slots 0 and 2
