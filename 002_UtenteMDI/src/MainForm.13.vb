@@ -9,7 +9,7 @@ Imports System.Data.SqlClient
 Imports ConfigurazioneCanali
 Imports System.Windows.Forms
 Imports AttivazioneProdotti
-Imports ModuloSinottici
+Imports Modulo_Sinottici
 Imports ManutenzioneSonde
 Imports ModuloGestioneComandi
 Imports ModuloMail
@@ -177,6 +177,15 @@ Partial Public Class MainForm
             End Try
         End If
 
+        If mAttRichiesta AndAlso (New cAttivazione With {.SoftwareKey = mAttTitle, .InstallTime = gInstallTime}).ControllaAttivazione = cAttivazione.STATO_ATTIVAZIONE.SA_ACT Then
+            mAttRichiesta = False
+            Registrato = True
+            If MyAttTemp IsNot Nothing Then
+                MyAttTemp.MyStop()
+                MyAttTemp.Dispose()
+                MyAttTemp = Nothing
+            End If
+        End If
         If gReloadAll Then
             ' The flag is cleared before the restart, so each request causes only one SwitchMode.
             gReloadAll = False

@@ -575,6 +575,14 @@ Partial Public Class MainForm
             SwitchMode()
         End Try
     End Sub
+    ''' <summary>
+    ''' Raised when the user asks to activate from the trial warning, before the control runs the
+    ''' activation itself (its Timer2); Timer3 then reads the recorded state back.
+    ''' </summary>
+    Private Sub MyAttTemp_Attiva() Handles MyAttTemp.Attiva
+        mAttRichiesta = True
+    End Sub
+    Private mAttRichiesta As Boolean
     Private Sub MyScadenzeManutenzioneForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyScadenzeManutenzioneForm.FormClosing
         Dim Salva, App, Modif As Boolean
         App = False
@@ -626,6 +634,9 @@ Partial Public Class MainForm
     End Sub
     Private Sub MyInterventiManutenzioneForm_UserActive() Handles MyInterventiManutenzioneForm.UserActive
         IniziaTimer()
+    End Sub
+    Private Sub MyInterventiManutenzioneForm_ScadenzeCambiate() Handles MyInterventiManutenzioneForm.ScadenzeCambiate
+        gReloadManut = True
     End Sub
 
     Private Sub MyConfWeb_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyConfWeb.FormClosing

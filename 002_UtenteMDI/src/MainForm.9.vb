@@ -404,7 +404,18 @@ Partial Public Class MainForm
                 InviaMailUscita(ID, Az)
             Case cIngresso.TIPO_ATTIVITA.SMS_USCITA
                 InviaSmsUscita(ID, Az)
-            Case cIngresso.TIPO_ATTIVITA.SONORO
+            Case cIngresso.TIPO_ATTIVITA.ALLARME, cIngresso.TIPO_ATTIVITA.ALLARME_AUDIO
+                If Az.Azione = cIngresso.TIPO_ATTIVITA.ALLARME_AUDIO AndAlso Az.Tipo = "Inizio" Then EseguiAzione(0, New cEventoAzione With {.Azione = cIngresso.TIPO_ATTIVITA.SONORO})
+                ' Tagged MAIL / SMS, so a failed send is retried alone and not with the other.
+                Az.Azione = cIngresso.TIPO_ATTIVITA.MAIL
+                InviaMail(ID, Az, MyIng)
+                Az.Azione = cIngresso.TIPO_ATTIVITA.SMS
+                InviaSms(ID, Az, MyIng)
+            Case cIngresso.TIPO_ATTIVITA.ECC_RELE, cIngresso.TIPO_ATTIVITA.ECC_RELE_AUDIO, cIngresso.TIPO_ATTIVITA.ECC_RELE2
+                If Az.Azione = cIngresso.TIPO_ATTIVITA.ECC_RELE_AUDIO AndAlso Az.Tipo = "Inizio" Then EseguiAzione(0, New cEventoAzione With {.Azione = cIngresso.TIPO_ATTIVITA.SONORO})
+                Az.Azione = If(Az.Tipo = "Fine Relé", cIngresso.TIPO_ATTIVITA.SPEGNI, cIngresso.TIPO_ATTIVITA.ACCENDI)
+                EseguiComando(Az)
+            Case cIngresso.TIPO_ATTIVITA.SONORO, cIngresso.TIPO_ATTIVITA.BYPASS_AUDIO
                 Try
                     MyDel = New AttivaSonoroDel(AddressOf AttivaSonoro)
                     ' Invoke runs AttivaSonoro on the thread that owns this form's handle and
@@ -414,7 +425,7 @@ Partial Public Class MainForm
                 Catch ex As Exception
                     LogMsgCALRAVEL("EseguiAzione:" & ex.Message)
                 End Try
-            Case cIngresso.TIPO_ATTIVITA.COMANDO_DISPOSITIVO, cIngresso.TIPO_ATTIVITA.COMANDO_GRUPPO_DISPOSITIVI, cIngresso.TIPO_ATTIVITA.COMANDO_USCITA
+            Case cIngresso.TIPO_ATTIVITA.COMANDO_DISPOSITIVO, cIngresso.TIPO_ATTIVITA.COMANDO_GRUPPO_DISPOSITIVI, cIngresso.TIPO_ATTIVITA.COMANDO_USCITA, cIngresso.TIPO_ATTIVITA.ACCENDI, cIngresso.TIPO_ATTIVITA.SPEGNI, cIngresso.TIPO_ATTIVITA.PULSE
                 EseguiComando(Az)
             Case cIngresso.TIPO_ATTIVITA.INVIO_STATO_EMAIL
                 InviaMailStato()

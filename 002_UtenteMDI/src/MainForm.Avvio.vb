@@ -120,6 +120,7 @@ Partial Public Class MainForm
                         cfg.Assembly.FileName = p(0).Substring(0, p(0).Length - 1)
                         cfg.Port.Type = CType(CInt(p(0).Substring(p(0).Length - 1)), Drivers.PORT_TYPE)
                         cfg.Port.Address = d.Porta
+                        cfg.Simulating = CALRAVELSimulation
                         _nodes.Add(cfg)
                         Dim a As New Vars.VarAddress
                         a.NetConfig = cfg

@@ -1,0 +1,18 @@
+#!/usr/bin/env bash
+# Starts the program as the README says: the SQL Server stand-in (data in run/db), the registry's
+# "Data Source" and "Language" pointing at it, both databases installed on first use, then the
+# desktop program under Xvfb (default) or, with "web", the web site on http://127.0.0.1:8090/.
+set -e
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+mkdir -p run/db
+mono bin/SqlServer/SqlServer.exe --data run/db --port 0 --browser-port 1434 > run/sql.log &
+trap "kill $!" EXIT
+sleep 2
+csharp -e 'var k = @"HKEY_LOCAL_MACHINE\Software\Ralravik\Telecontrollo"; Microsoft.Win32.Registry.SetValue(k, "Data Source", "STANDIN"); Microsoft.Win32.Registry.SetValue(k, "Language", "Ita.xml");'
+csharp -r:bin/UtenteMDI/ConfigurazioneDB.dll -e 'var i = new ConfigurazioneDB.cInstallDB(); i.DataSource = "STANDIN"; if (!i.InstallaDatabase()) print(i.ExMessage);'
+if [ "$1" = web ]; then
+  mono bin/WebHost/WebHost.exe --root web --address 127.0.0.1 --port 8090
+else
+  xvfb-run -a -s "-screen 0 1280x1024x24" mono bin/UtenteMDI/UtenteMDI.exe
+fi
