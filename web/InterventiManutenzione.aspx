@@ -37,6 +37,8 @@
 <asp:Panel ID="pInterventi" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
 <asp:SqlDataSource ID="SqlDataSource1" runat="server" ProviderName="System.Data.SqlClient" />
+<asp:Panel ID="pCambiaStato" runat="server">
+<asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate>
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="Label7" runat="server" />
 <asp:TextBox ID="tbDaInt" runat="server" />
@@ -58,10 +60,10 @@
 <asp:CheckBox ID="cbAltCal" runat="server" />
 <ajax:CalendarExtender ID="CalendarExtender3" runat="server" TargetControlID="tbDaInt" />
 <ajax:CalendarExtender ID="CalendarExtender4" runat="server" TargetControlID="tbAInt" />
-<asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+</ContentTemplate></asp:UpdatePanel>
 <asp:Button ID="bOkPar" runat="server" />
 <asp:Button ID="bCancelPar" runat="server" />
-<asp:Button ID="bOkParFitt" runat="server" />
-<asp:Panel ID="pCambiaStato" runat="server" />
-<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" />
+<asp:Button ID="bOkParFitt" runat="server" style="display:none" />
+</asp:Panel>
+<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" TargetControlID="bRegInt" PopupControlID="pCambiaStato" OkControlID="bOkParFitt" CancelControlID="bCancelPar" />
 </asp:Content>

@@ -13,6 +13,8 @@
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <uc:StatCtl ID="StatCtl1" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:Panel ID="Panel2" runat="server">
+<asp:UpdatePanel ID="UpPanelTempo" runat="server" UpdateMode="Conditional"><ContentTemplate>
 <asp:Label ID="lIntervallo" runat="server" />
 <asp:Label ID="lInizio" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" />
@@ -22,19 +24,22 @@
 <asp:ImageButton ID="ImageButton2" runat="server" />
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
 <ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
-<asp:UpdatePanel ID="UpPanelTempo" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+</ContentTemplate></asp:UpdatePanel>
 <asp:Button ID="bOkTempo" runat="server" />
 <asp:Button ID="bCancelTempo" runat="server" />
-<asp:Button ID="bOkTempoFitt" runat="server" />
-<asp:Panel ID="Panel2" runat="server" />
-<ajax:ModalPopupExtender ID="ModalPopupExtender2" runat="server" />
+<asp:Button ID="bOkTempoFitt" runat="server" style="display:none" />
+</asp:Panel>
+<ajax:ModalPopupExtender ID="ModalPopupExtender2" runat="server" TargetControlID="bIntervallo" PopupControlID="Panel2" OkControlID="bOkTempoFitt" CancelControlID="bCancelTempo" />
+<asp:Panel ID="Panel3" runat="server">
 <asp:Label ID="lArchivio" runat="server" />
 <asp:DropDownList ID="ddlArchivio" runat="server" />
 <asp:Button ID="bOkArchivio" runat="server" />
 <asp:Button ID="bCancelArchivio" runat="server" />
-<asp:Button ID="bOkArchivioFitt" runat="server" />
-<asp:Panel ID="Panel3" runat="server" />
-<ajax:ModalPopupExtender ID="ModalPopupExtender3" runat="server" />
+<asp:Button ID="bOkArchivioFitt" runat="server" style="display:none" />
+</asp:Panel>
+<ajax:ModalPopupExtender ID="ModalPopupExtender3" runat="server" TargetControlID="bArchivio" PopupControlID="Panel3" OkControlID="bOkArchivioFitt" CancelControlID="bCancelArchivio" />
+<asp:Panel ID="Panel1" runat="server">
+<asp:UpdatePanel ID="UpdatePanel4" runat="server" UpdateMode="Conditional"><ContentTemplate>
 <asp:Label ID="lPar" runat="server" />
 <asp:Label ID="lMin" runat="server" />
 <asp:TextBox ID="tbMin" runat="server" />
@@ -44,10 +49,10 @@
 <asp:DropDownList ID="ddlInt" runat="server" />
 <asp:Label ID="lAmp" runat="server" />
 <asp:TextBox ID="tbAmp" runat="server" />
-<asp:UpdatePanel ID="UpdatePanel4" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+</ContentTemplate></asp:UpdatePanel>
 <asp:Button ID="bOkPar" runat="server" />
 <asp:Button ID="bCancelPar" runat="server" />
-<asp:Button ID="bOkParFitt" runat="server" />
-<asp:Panel ID="Panel1" runat="server" />
-<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" />
+<asp:Button ID="bOkParFitt" runat="server" style="display:none" />
+</asp:Panel>
+<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" TargetControlID="bPar" PopupControlID="Panel1" OkControlID="bOkParFitt" CancelControlID="bCancelPar" />
 </asp:Content>

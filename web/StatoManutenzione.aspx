@@ -34,6 +34,8 @@
 <asp:Panel ID="pStato" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
 <asp:SqlDataSource ID="SqlDataSource1" runat="server" ProviderName="System.Data.SqlClient" />
+<asp:Panel ID="pCambiaStato" runat="server">
+<asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate>
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="Label7" runat="server" />
 <asp:DropDownList ID="ddlModTipo" runat="server" AutoPostBack="true" OnSelectedIndexChanged="ddlModTipo_SelectedIndexChanged" />
@@ -42,10 +44,10 @@
 <asp:CheckBox ID="cbAbilitato" runat="server" />
 <asp:CheckBox ID="cbManut" runat="server" />
 <asp:CheckBox ID="cbCal" runat="server" />
-<asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+</ContentTemplate></asp:UpdatePanel>
 <asp:Button ID="bOkPar" runat="server" />
 <asp:Button ID="bCancelPar" runat="server" />
-<asp:Button ID="bOkParFitt" runat="server" />
-<asp:Panel ID="pCambiaStato" runat="server" />
-<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" />
+<asp:Button ID="bOkParFitt" runat="server" style="display:none" />
+</asp:Panel>
+<ajax:ModalPopupExtender ID="ModalPopupExtender1" runat="server" TargetControlID="bModStato" PopupControlID="pCambiaStato" OkControlID="bOkParFitt" CancelControlID="bCancelPar" />
 </asp:Content>

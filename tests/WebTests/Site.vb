@@ -45,16 +45,21 @@ Public Class Site
         l.Start()
         Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
-        mWeb = Avvia(Path.Combine(dir, "bin", "WebHost", "WebHost.exe"), "--root """ & Path.Combine(dir, "web") & """ --address 127.0.0.1 --port " & port)
+        ' The language file the site reads, as scripts/start.sh sets it in Mono's file registry.
+        Dim reg As String = Path.Combine(mDati, "reg")
+        Directory.CreateDirectory(Path.Combine(reg, "LocalMachine", "software", "ralravik", "telecontrollo"))
+        File.WriteAllText(Path.Combine(reg, "LocalMachine", "software", "ralravik", "telecontrollo", "values.xml"), "<values><value name=""Language"" type=""string"">Ita.xml</value></values>")
+        mWeb = Avvia(Path.Combine(dir, "bin", "WebHost", "WebHost.exe"), "--root """ & Path.Combine(dir, "web") & """ --address 127.0.0.1 --port " & port, reg)
         mWeb.StandardOutput.ReadLine()
         Url = "http://127.0.0.1:" & port & "/"
     End Sub
 
-    Private Function Avvia(ByVal Exe As String, ByVal Args As String) As Process
+    Private Function Avvia(ByVal Exe As String, ByVal Args As String, Optional ByVal Registro As String = Nothing) As Process
         Dim psi As New ProcessStartInfo("mono", """" & Exe & """ " & Args)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        If Registro IsNot Nothing Then psi.EnvironmentVariables("MONO_REGISTRY_PATH") = Registro
         Return Process.Start(psi)
     End Function
 
