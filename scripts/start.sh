@@ -4,7 +4,7 @@
 # desktop program under Xvfb (default) or, with "web", the web site on http://127.0.0.1:8090/.
 set -e
 cd "$(dirname "$0")/.."
-export MONO_IOMAP=all
+export MONO_IOMAP=all HHCTRL_LOG=run/hhctrl.log
 mkdir -p run/db
 mono bin/SqlServer/SqlServer.exe --data run/db --port 0 --browser-port 1434 > run/sql.log &
 trap "kill $!" EXIT
