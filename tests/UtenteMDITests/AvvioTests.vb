@@ -144,6 +144,31 @@ Public Class AvvioTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Menu_OgniVoceApreLaSuaFinestra()
+        Dim f As MainForm = Finestra()
+        f.Show()
+        ' Toggles, run-time submenus and the disabled items aside; message boxes (Database asks
+        ' first, Sms warns of a missing port) are closed as they come.
+        Dim salta As String() = {"ToolBarToolStripMenuItem", "StatusBarToolStripMenuItem", "AnalogToolStripMenuItem", "SinotticiMenuItem", "GestioneMagazzinoToolStripMenuItem", "CALRAVELToolStripMenuItem", "ManutenzioneToolStripMenuItem"}
+        Dim chiudi As New Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
+        AddHandler chiudi.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList.ForEach(Sub(x) x.Close())
+        Dim voci As New List(Of ToolStripMenuItem)
+        For Each m As String In {"ConfiguraToolStripMenuItem", "ViewMenu", "ToolStripMenuItem2", "ToolStripMenuItem3", "ManutenzioneToolStripMenuItem"}
+            voci.AddRange(CType(Membro(f, m), ToolStripMenuItem).DropDownItems.OfType(Of ToolStripMenuItem).Where(Function(v) Not salta.Contains(v.Name)))
+        Next
+        For Each v As ToolStripMenuItem In voci
+            Dim prima As Form() = Application.OpenForms.Cast(Of Form).ToArray
+            v.PerformClick()
+            Application.DoEvents()
+            Assert.True(Application.OpenForms.Cast(Of Form).Except(prima).Any, v.Name)
+        Next
+        ' Only the summary and active-alarm windows open inside the main window; the rest are top-level.
+        Assert.Equal({"fAllarmiAttivi", "fRiepilogo"}, f.MdiChildren.Select(Function(x) x.GetType.Name).OrderBy(Function(x) x))
+        chiudi.Dispose()
+        f.Close()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If mPrima(0) IsNot Nothing Then mChiave.SetValue("Language", mPrima(0))
         If mPrima(1) IsNot Nothing Then mChiave.SetValue("Data Source", mPrima(1))
