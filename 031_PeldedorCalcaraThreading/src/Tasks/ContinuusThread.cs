@@ -58,11 +58,13 @@ namespace Peldedor.Calcara.Threading.Tasks
 		}
 
 		/// <summary>
-		/// Asks the loop to stop and waits until it has.
+		/// Asks the loop to stop and waits for it a few seconds: False when it is still running
+		/// (blocked, say, in a call to a window whose thread is the one waiting here), so the
+		/// caller may ask again instead of hanging.
 		/// </summary>
 		public bool Cancel()
 		{
-			return Cancel(Timeout.Infinite);
+			return Cancel(5000);
 		}
 
 		/// <summary>
