@@ -56,8 +56,9 @@ Partial Public Class AvvioTests
         IngressoInAllarme(cIngresso.TIPO_ATTIVITA.NESSUNA)
         Dim f As MainForm = Finestra()
         f.Show()
-        Attendi(Function() Conta(mDb.Conf, "SELECT COUNT(*) FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1'") > 0)
-        Dim num As Integer = Conta(mDb.Conf, "SELECT AA_IDAllarme FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1'")
+        ' The HI alarm's own row: a communication alarm of the same input may stand beside it.
+        Attendi(Function() Conta(mDb.Conf, "SELECT COUNT(*) FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'HI'") > 0)
+        Dim num As Integer = Conta(mDb.Conf, "SELECT AA_IDAllarme FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'HI'")
         Dim web As New ModuloGestioneComandi.cComandi With {.ConnectionString = mDb.Conf}
         Dim id As Long = web.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, New Object() {"T1", "HI", num, New GestioneUtenti.cUtente With {.ID = 7}, ""})
         Attendi(Function() web.ControllaComando(id) < 1)
