@@ -367,6 +367,7 @@ Partial Class RTGraphCtl
         If MyState.mNumAllarmi > 0 Then
 
             For j As Integer = 0 To MyState.mNumAllarmi - 1
+                mGraphClass.DisegnaAllarme(g, j)
                 Select Case j
                     Case 0
                         pAll1.BackColor = cGraphClass.IntToPen(MyState.mAllarmi(j).MyPen).Color
@@ -434,7 +435,34 @@ Partial Class RTGraphCtl
             End Try
 
             For j As Integer = 0 To MyState.mNumCanali - 1
-
+                ' The channel's blocks that overlap the window are drawn as in 013 WebGraphControl,
+                ' and its label shows the latest value drawn. A failing channel keeps its message in
+                ' ExMessage and makes the result False.
+                Dim Ultimo As String = ""
+                Try
+                    For x As Integer = 0 To 900
+                        mGraphClass.mValues(j, x) = -10000
+                    Next
+                    Dim Blocchi As New DataTable
+                    Dim da As New SqlClient.SqlDataAdapter("Select * from dbo.Blocchi where IDCanale=@IDCanale and dateadd(second,TempoCampionamento*(NumMisure-1),TempoInizio)>=@Inizio and TempoInizio<=@Fine order by TempoInizio", MyConn)
+                    da.SelectCommand.Parameters.AddWithValue("@IDCanale", MyState.mCanali(j).Nome & "")
+                    da.SelectCommand.Parameters.AddWithValue("@Inizio", temp)
+                    da.SelectCommand.Parameters.AddWithValue("@Fine", tmp)
+                    da.Fill(Blocchi)
+                    For Each Row As DataRow In Blocchi.Rows
+                        DB.InizioMisure = Row("TempoInizio")
+                        DB.NumeroMisureSenzaRedim = Row("NumMisure")
+                        DB.TempoCampionamento = Row("TempoCampionamento")
+                        DB.NumeroBlocco = Row("NumBlocco")
+                        mGraphClass.DisegnaBlocco(g, MyConn, DB, j)
+                    Next
+                    For x As Integer = 0 To 900
+                        If mGraphClass.mValues(j, x) > -10000 Then Ultimo = mGraphClass.mValues(j, x).ToString
+                    Next
+                Catch ex As Exception
+                    mExMessage = ex.Message
+                    DisegnaGrafico = False
+                End Try
 
                 Select Case j
                     Case 0
@@ -455,6 +483,7 @@ Partial Class RTGraphCtl
                         lUnitCh1.ToolTip = MyState.mCanali(j).Descrizione
 
                         lNameCh1.Text = MyState.mCanali(j).Nome
+                        lCh1.Text = Ultimo
                         lUnitCh1.Text = MyState.mCanali(j).Unita
 
                     Case 1
@@ -473,6 +502,7 @@ Partial Class RTGraphCtl
                         lUnitCh2.ToolTip = MyState.mCanali(j).Descrizione
 
                         lNameCh2.Text = MyState.mCanali(j).Nome
+                        lCh2.Text = Ultimo
                         lUnitCh2.Text = MyState.mCanali(j).Unita
 
                     Case 2
@@ -491,6 +521,7 @@ Partial Class RTGraphCtl
                         lUnitCh3.ToolTip = MyState.mCanali(j).Descrizione
 
                         lNameCh3.Text = MyState.mCanali(j).Nome
+                        lCh3.Text = Ultimo
                         lUnitCh3.Text = MyState.mCanali(j).Unita
                 End Select
             Next
