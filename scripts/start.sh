@@ -12,7 +12,7 @@ sleep 2
 csharp -e 'var k = @"HKEY_LOCAL_MACHINE\Software\Ralravik\Telecontrollo"; Microsoft.Win32.Registry.SetValue(k, "Data Source", "STANDIN"); Microsoft.Win32.Registry.SetValue(k, "Language", "Ita.xml");'
 csharp -r:bin/UtenteMDI/ConfigurazioneDB.dll -e 'var i = new ConfigurazioneDB.cInstallDB(); i.DataSource = "STANDIN"; if (!i.InstallaDatabase()) print(i.ExMessage);'
 if [ "$1" = web ]; then
-  mono bin/WebHost/WebHost.exe --root web --address 127.0.0.1 --port 8090
+  xvfb-run -a -s "-screen 0 1280x1024x24" mono bin/WebHost/WebHost.exe --root web --address 127.0.0.1 --port 8090
 else
   xvfb-run -a -s "-screen 0 1280x1024x24" mono bin/UtenteMDI/UtenteMDI.exe
 fi

@@ -13,5 +13,5 @@
 <asp:Label ID="lVar" runat="server" />
 <asp:Label ID="lVarVal" runat="server" />
 <asp:Panel ID="pVal" runat="server" />
-<asp:Image ID="Image1" runat="server" />
+<asp:Image ID="Image1" runat="server" Width="600" Height="300" />
 <asp:Panel ID="pGraph" runat="server" />
