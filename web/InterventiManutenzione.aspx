@@ -1,22 +1,22 @@
 <%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="InterventiManutenzione" %>
 <%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
-<asp:ImageButton ID="bRegInt" runat="server" />
-<asp:ImageButton ID="bCerca" runat="server" />
+<asp:ImageButton ID="bRegInt" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Registra intervento" />
+<asp:ImageButton ID="bCerca" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Cerca" />
 <asp:Label ID="Label2" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" />
-<asp:ImageButton ID="ImageButton1" runat="server" />
+<asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label3" runat="server" />
 <asp:TextBox ID="tbA" runat="server" />
 <ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
 <asp:UpdatePanel ID="UpdatePanel4" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-<asp:ImageButton ID="ImageButton2" runat="server" />
+<asp:ImageButton ID="ImageButton2" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label4" runat="server" />
 <asp:DropDownList ID="ddlTipoSonda" runat="server" AutoPostBack="true" />
 <asp:Label ID="label5" runat="server" />
 <asp:DropDownList ID="ddlID" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel2" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:ImageButton ID="bEsporta" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Esporta" />
 <asp:DropDownList ID="ddlEsporta" runat="server" />
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
@@ -31,7 +31,7 @@
     <asp:BoundField DataField="IM_CalibrazioneAlterata" HeaderText="CalibrazioneAlterata" SortExpression="IM_CalibrazioneAlterata" />
     <asp:BoundField DataField="IM_ValiditaCalibrazione" HeaderText="ValiditaCalibrazione" SortExpression="IM_ValiditaCalibrazione" />
     <asp:BoundField DataField="US_Nome" HeaderText="Nome" SortExpression="US_Nome" />
-    <asp:ButtonField ButtonType="Image" ImageUrl="~/Immagini/Note.bmp" HeaderText="Note" />
+    <asp:ButtonField ButtonType="Image" ImageUrl="~/Immagini/Note.bmp" Text="Note" HeaderText="Note" />
   </Columns>
 </asp:GridView>
 <asp:Panel ID="pInterventi" runat="server" />
@@ -42,10 +42,10 @@
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="Label7" runat="server" />
 <asp:TextBox ID="tbDaInt" runat="server" />
-<asp:ImageButton ID="ImageButton6" runat="server" />
+<asp:ImageButton ID="ImageButton6" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label8" runat="server" />
 <asp:TextBox ID="tbAInt" runat="server" />
-<asp:ImageButton ID="ImageButton7" runat="server" />
+<asp:ImageButton ID="ImageButton7" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label9" runat="server" />
 <asp:DropDownList ID="ddlInt" runat="server" AutoPostBack="true" OnSelectedIndexChanged="ddlInt_SelectedIndexChanged" />
 <asp:Label ID="Label10" runat="server" />

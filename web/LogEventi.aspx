@@ -1,14 +1,14 @@
 <%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="LogEventi" %>
 <%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
-<asp:ImageButton ID="bCerca" runat="server" />
+<asp:ImageButton ID="bCerca" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Cerca" />
 <asp:Label ID="Label2" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="ImageButton1" runat="server" />
+<asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label3" runat="server" />
 <asp:TextBox ID="tbA" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="ImageButton2" runat="server" />
-<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:ImageButton ID="ImageButton2" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
+<asp:ImageButton ID="bEsporta" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Esporta" />
 <asp:DropDownList ID="ddlEsporta" runat="server" />
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />

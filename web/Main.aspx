@@ -4,18 +4,18 @@
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
 <asp:Label ID="Label1" runat="server" />
 <asp:DropDownList ID="ddlPagina" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="bZoomIn" runat="server" />
-<asp:ImageButton ID="bZoomOut" runat="server" />
-<asp:ImageButton ID="bZoomPred" runat="server" />
-<asp:ImageButton ID="bIndietro" runat="server" />
-<asp:ImageButton ID="bAvanti" runat="server" />
-<asp:ImageButton ID="bIntervallo" runat="server" />
-<asp:ImageButton ID="bScala" runat="server" />
-<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:ImageButton ID="bZoomIn" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Zoom avanti" />
+<asp:ImageButton ID="bZoomOut" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Zoom indietro" />
+<asp:ImageButton ID="bZoomPred" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Zoom precedente" />
+<asp:ImageButton ID="bIndietro" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Indietro" />
+<asp:ImageButton ID="bAvanti" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Avanti" />
+<asp:ImageButton ID="bIntervallo" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Intervallo" />
+<asp:ImageButton ID="bScala" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Scala" />
+<asp:ImageButton ID="bEsporta" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Esporta" />
 <asp:DropDownList ID="ddlEsporta" runat="server" />
 <asp:Label ID="Label5" runat="server" />
 <asp:DropDownList ID="ddlSfondo" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="bArchivio" runat="server" />
+<asp:ImageButton ID="bArchivio" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Archivio" />
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <uc:WebGraphControl ID="MyGraph" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
@@ -39,10 +39,10 @@
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="Label8" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="CalButton1" runat="server" />
+<asp:ImageButton ID="CalButton1" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label7" runat="server" />
 <asp:TextBox ID="tbA" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="CalButton2" runat="server" />
+<asp:ImageButton ID="CalButton2" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
 <ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
 </ContentTemplate></asp:UpdatePanel>

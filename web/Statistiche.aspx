@@ -2,14 +2,14 @@
 <%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
 <%@ Register Src="~/StatCtl.ascx" TagName="StatCtl" TagPrefix="uc" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
-<asp:ImageButton ID="bCalcola" runat="server" />
+<asp:ImageButton ID="bCalcola" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calcola" />
 <asp:Label ID="Label4" runat="server" />
 <asp:DropDownList ID="ddlIng" runat="server" />
-<asp:ImageButton ID="bIntervallo" runat="server" />
-<asp:ImageButton ID="bPar" runat="server" />
-<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:ImageButton ID="bIntervallo" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Intervallo" />
+<asp:ImageButton ID="bPar" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Parametri" />
+<asp:ImageButton ID="bEsporta" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Esporta" />
 <asp:DropDownList ID="ddlEsporta" runat="server" />
-<asp:ImageButton ID="bArchivio" runat="server" />
+<asp:ImageButton ID="bArchivio" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Archivio" />
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <uc:StatCtl ID="StatCtl1" runat="server" />
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
@@ -18,10 +18,10 @@
 <asp:Label ID="lIntervallo" runat="server" />
 <asp:Label ID="lInizio" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" />
-<asp:ImageButton ID="ImageButton1" runat="server" />
+<asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="lFine" runat="server" />
 <asp:TextBox ID="tbA" runat="server" />
-<asp:ImageButton ID="ImageButton2" runat="server" />
+<asp:ImageButton ID="ImageButton2" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
 <ajax:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="tbA" />
 </ContentTemplate></asp:UpdatePanel>

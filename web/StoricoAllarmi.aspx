@@ -1,18 +1,18 @@
 <%@ Page Language="C#" MasterPageFile="~/MasterPopup.master" AutoEventWireup="false" Inherits="StoricoAllarmi" %>
 <%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="ContentPlaceHolder2" runat="server">
-<asp:ImageButton ID="bCerca" runat="server" />
+<asp:ImageButton ID="bCerca" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Cerca" />
 <asp:Label ID="Label2" runat="server" />
 <asp:TextBox ID="tbDa" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="ImageButton1" runat="server" />
+<asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label3" runat="server" />
 <asp:TextBox ID="tbA" runat="server" AutoPostBack="true" />
-<asp:ImageButton ID="ImageButton2" runat="server" />
+<asp:ImageButton ID="ImageButton2" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Calendario" />
 <asp:Label ID="Label4" runat="server" />
 <asp:DropDownList ID="ddlIng" runat="server" />
 <asp:Label ID="label5" runat="server" />
 <asp:DropDownList ID="ddlAll" runat="server" />
-<asp:ImageButton ID="bEsporta" runat="server" />
+<asp:ImageButton ID="bEsporta" runat="server" ImageUrl="~/Images/Pulsante.gif" AlternateText="Esporta" />
 <asp:DropDownList ID="ddlEsporta" runat="server" />
 <asp:UpdateProgress ID="UpdateProgress1" runat="server"><ProgressTemplate>...</ProgressTemplate></asp:UpdateProgress>
 <ajax:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="tbDa" />
@@ -28,7 +28,7 @@
     <asp:BoundField DataField="SA_Codice" HeaderText="Codice" SortExpression="SA_Codice" />
     <asp:BoundField DataField="US_Nome" HeaderText="Nome" SortExpression="US_Nome" />
     <asp:BoundField DataField="SA_Descr" HeaderText="Descr" SortExpression="SA_Descr" />
-    <asp:TemplateField HeaderText="Note"><ItemTemplate> <asp:ImageButton ID="bNote" runat="server" ImageUrl="~/Immagini/Note.bmp" ToolTip='<%# Eval("SA_Note") %>' /></ItemTemplate></asp:TemplateField>
+    <asp:TemplateField HeaderText="Note"><ItemTemplate> <asp:ImageButton ID="bNote" runat="server" ImageUrl="~/Immagini/Note.bmp" AlternateText="Note" ToolTip='<%# Eval("SA_Note") %>' /></ItemTemplate></asp:TemplateField>
   </Columns>
 </asp:GridView>
 <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
