@@ -88,7 +88,7 @@ End Class
 
 ''' <summary>A browser session: cookies, and postbacks carrying the page's hidden fields.</summary>
 Public Class Browser
-    Private ReadOnly mCookies As New CookieContainer
+    Friend ReadOnly Cookies As New CookieContainer
     Private ReadOnly mBase As String
     Public Html As String = ""
     Public Location As String = ""
@@ -116,7 +116,7 @@ Public Class Browser
 
     Private Function Invia(ByVal Page As String, ByVal Body As String) As String
         Dim r As HttpWebRequest = CType(WebRequest.Create(mBase & Page), HttpWebRequest)
-        r.CookieContainer = mCookies
+        r.CookieContainer = Cookies
         r.AllowAutoRedirect = False
         r.Timeout = 180000
         If Body IsNot Nothing Then
