@@ -450,15 +450,16 @@ Partial Public Class AllarmiAttivi
           ' skipped.
           If Riga.Cells(5).Text = "&nbsp;" Then
             Dim bNote As Boolean = False
-            ' Only an alarm with a note the user may open gets an accept command. Without a note,
-            ' its ID is just added to the reply; without access, a refusal is added.
+            ' As on the desktop: an alarm that needs no note gets an accept command at once; one whose
+            ' criticality asks for a note has its ID added to the reply, so the browser opens
+            ' Note.aspx for it; without the level to accept, a refusal is added.
             Select Case mGA.ControllaNotaAcc(Riga.Cells(3).Text, Riga.Cells(4).Text, mUt)
-              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOACC 'esiste nota ma non ho il gruppo per accedere
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOACC 'livello insufficiente per accettare
                 bNote = False
                 _result &= ";" & mNoLevel & Riga.Cells(1).Text
-              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOTA  'esiste nota e ho i permessi
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA 'nessuna nota richiesta: accetta direttamente
                 bNote = True
-              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NONOTA 'non esiste nota e devo accettare direttamente.
+              Case ConfigurazioneCanali.VariabiliGlobali.TIPO_NOTA.TN_NOTA 'nota richiesta: la chiede il browser (Note.aspx)
                 bNote = False
                 _result &= ";" & Riga.Cells(1).Text
             End Select

@@ -136,6 +136,11 @@ namespace System.Web.UI.WebControls.WebParts
             mParts.Insert(Math.Min(IndexAt(zone, zoneIndex), mParts.Count), webPart);
             mZoneOf[webPart] = zone;
             zone.PartsHolder.Controls.Add(webPart);
+            // The close button follows the part's own control (Controls(0)) from the moment the part
+            // is added, so each request rebuilds the same tree and its view state and Click line up.
+            var close = new LinkButton { ID = "close", Text = "Close", CausesValidation = false };
+            close.Click += (s, a) => CloseWebPart(webPart);
+            webPart.Controls.Add(close);
             Renumber();
             return webPart;
         }
@@ -245,18 +250,6 @@ namespace System.Web.UI.WebControls.WebParts
         {
             get { var m = WebPartManager.GetCurrentWebPartManager(Page); return new WebPartCollection(m == null ? Enumerable.Empty<WebPart>() : m.PartsIn(this)); }
         }
-        protected override void OnPreRender(EventArgs e)
-        {
-            base.OnPreRender(e);
-            var m = WebPartManager.GetCurrentWebPartManager(Page);
-            foreach (WebPart wp in WebParts)
-            {
-                if (wp.Controls.Count > 0 && wp.Controls[0] is LinkButton) continue;
-                var close = new LinkButton { ID = "close", Text = "Close", CausesValidation = false };
-                close.Click += (s, a) => m.CloseWebPart(wp);
-                wp.Controls.AddAt(0, close);
-            }
-        }
         protected override void RenderContents(HtmlTextWriter writer)
         {
             if (!string.IsNullOrEmpty(HeaderText) && WebPartManager.GetCurrentWebPartManager(Page)?.DisplayMode.Name == "Design")
@@ -264,9 +257,10 @@ namespace System.Web.UI.WebControls.WebParts
             foreach (WebPart wp in WebParts)
             {
                 writer.Write("<div class=\"webPart\" id=\"" + wp.ClientID + "\"><div class=\"webPartTitle\">" + HttpUtility.HtmlEncode(wp.Title) + " ");
-                wp.Controls[0].RenderControl(writer);
+                var close = wp.Controls.Cast<Control>().First(c => c.ID == "close");
+                close.RenderControl(writer);
                 writer.Write("</div>");
-                for (int i = 1; i < wp.Controls.Count; i++) wp.Controls[i].RenderControl(writer);
+                foreach (Control c in wp.Controls) if (c != close) c.RenderControl(writer);
                 writer.Write("</div>");
             }
         }

@@ -1,0 +1,64 @@
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+<Collection("Site")>
+Public Class DashboardTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    ''' <summary>Opens the active alarms panel, ticks the alarm Id and presses Accetta; returns the callback's reply.</summary>
+    Private Function Accetta(ByVal b As Browser, ByVal Id As Integer) As String
+        b.Login("mario", "pw1")
+        b.Get("MainView.aspx")
+        b.Post("MainView.aspx", New Dictionary(Of String, String) From {{"__EVENTTARGET", "ctl00$Menu1"}, {"__EVENTARGUMENT", "1_3"}})
+        Dim html As String = b.Get("MainView.aspx")
+        Dim ck As String = Regex.Match(html, "name=""([^""]+CheckBoxButton)"" /></td><td>" & Id & "</td>").Groups(1).Value
+        Dim uc As String = ck.Substring(0, ck.IndexOf("$GridView1$"))
+        b.Post("MainView.aspx", New Dictionary(Of String, String) From {{ck, "on"}, {uc & "$bAccetta", "Accetta"}})
+        Return b.Post("MainView.aspx", New Dictionary(Of String, String) From {{"__CALLBACKID", uc}, {"__CALLBACKPARAM", ""}})
+    End Function
+
+    Private Function NuovoAllarme(ByVal Ingresso As String) As Integer
+        Return CInt(mSite.Esegui("INSERT INTO AllarmiAttivi (AA_DataOra, AA_IDIngresso, AA_TipoAll, AA_Codice, AA_Descr, AA_Utente) VALUES (GETDATE(), '" & Ingresso & "', '" &
+            ConfigurazioneCanali.VariabiliGlobali.StringaTipoAllarme(ConfigurazioneCanali.cIngresso.TIPO_ALLARME.HI) & "', 0, 'Alta', 0); SELECT MAX(AA_IDAllarme) FROM AllarmiAttivi"))
+    End Function
+
+    <Fact>
+    Public Sub AllarmiAttivi_AccettaSenzaNotaInserisceIlComando()
+        Dim id As Integer = NuovoAllarme("A5")
+        Dim prima As Integer = CInt(mSite.Esegui("SELECT COUNT(*) FROM Comandi"))
+        Accetta(New Browser(mSite.Url), id)
+        Assert.Equal(prima + 1, CInt(mSite.Esegui("SELECT COUNT(*) FROM Comandi")))
+        Assert.Equal(CInt(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME), CInt(mSite.Esegui("SELECT CM_Comando FROM Comandi ORDER BY CM_ID DESC")))
+    End Sub
+
+    <Fact>
+    Public Sub AllarmiAttivi_NotaRichiestaLaChiedeIlBrowser()
+        mSite.Esegui("INSERT INTO Criticita (CR_ID, CR_Nome, CR_RichiediNotaAcc, CR_Invio, CR_Accetta, CR_TipoRipeti, CR_MinRipeti) VALUES (9, 'Con nota', 1, 0, 0, 0, 0)")
+        Dim c As New ConfigurazioneCanali.cConfCanali With {.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")}
+        Assert.True(c.CaricaDati(), c.ExMessage)
+        Dim n5 As New ConfigurazioneCanali.cMainIngresso With {.ID = "N5", .Abilitato = True}
+        n5.Allarme(0) = ConfigurazioneCanali.cIngresso.TIPO_ALLARME.HI
+        n5.Criticita(0) = 9
+        c.Inserisci(n5)
+        Assert.True(c.SalvaDati(), c.ExMessage)
+        Dim id As Integer = NuovoAllarme("N5")
+        Dim prima As Integer = CInt(mSite.Esegui("SELECT COUNT(*) FROM Comandi"))
+        ' The reply names the alarm, so the browser opens Note.aspx for it; no command yet.
+        Assert.Contains(";" & id, Accetta(New Browser(mSite.Url), id))
+        Assert.Equal(prima, CInt(mSite.Esegui("SELECT COUNT(*) FROM Comandi")))
+    End Sub
+
+    <Fact>
+    Public Sub StoricoAllarmi_DataVuotaMostraIlMessaggio()
+        Dim b As New Browser(mSite.Url)
+        b.Login("mario", "pw1")
+        b.Get("StoricoAllarmi.aspx")
+        Dim html As String = b.Post("StoricoAllarmi.aspx", New Dictionary(Of String, String) From {
+            {"__EVENTTARGET", "ctl00$ContentPlaceHolder2$tbDa"}, {"ctl00$ContentPlaceHolder2$tbDa", ""}})
+        Assert.Contains("alert('Data di Inizio non valida!')", html)
+    End Sub
+End Class
