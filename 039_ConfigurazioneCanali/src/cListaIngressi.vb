@@ -22,11 +22,8 @@ Public Class cListaIngressi
                         If Not mTipi.Contains(id) Then Continue While
                         Dim p As cMainIngresso = mTipi(id)
                         Dim v As Single = CSng(rd.GetValue(1))
-                        If p.TipoIngresso = cIngresso.TIPO_INGRESSO.DIGITALE Then
-                            p.DigitalValue = CByte(v)
-                        Else
-                            p.AnalogValue = v
-                        End If
+                        p.AnalogValue = v
+                        If p.TipoIngresso = cIngresso.TIPO_INGRESSO.DIGITALE Then p.DigitalValue = CByte(v)
                         p.ComResult = CInt(rd.GetValue(2))
                         If p.DataLogger AndAlso Not rd.IsDBNull(3) Then p.UltimoScarico = CDate(rd.GetValue(3))
                         p.Valido = True

@@ -146,6 +146,8 @@ Public Class DbTests
         Assert.True(v1.Valido)
         Assert.Equal(New Date(2026, 12, 15, 10, 30, 0), v1.UltimoScarico)
         Assert.Equal(CByte(1), v2.DigitalValue)
+        ' The web pages show AnalogValue for every input.
+        Assert.Equal(1.0F, v2.AnalogValue)
         Assert.Equal(3, v2.ComResult)
     End Sub
 
