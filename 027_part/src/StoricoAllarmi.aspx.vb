@@ -73,16 +73,19 @@ Partial Public Class StoricoAllarmi
 
         If IsDate(Trim(tbDa.Text)) Then
             Da = CDate(Trim(tbDa.Text))
+            ViewState("Da") = Da
         Else
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mInInv)
-            ' On an invalid date the previous SelectCommand is kept and only the message is shown.
-            Exit Sub
+            ' On an invalid date the message is shown and the last valid date of this page is used
+            ' again, so the query keeps its previous range.
+            Da = CDate(ViewState("Da"))
         End If
         If IsDate(Trim(tbA.Text)) Then
             DT = CDate(Trim(tbA.Text))
+            ViewState("A") = DT
         Else
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mFineInv)
-            Exit Sub
+            DT = CDate(ViewState("A"))
         End If
 
         ' The custom format puts the day before the month, so the literal reads year-day-month;
