@@ -178,7 +178,8 @@ Public Class fWebCam
             ' A successful download clears any earlier error text.
             If Label1.Visible = True Then Label1.Visible = False
             Dim FullImage As Image
-            FullImage = Image.FromStream(ms)
+            ' A copy, because Mono draws nothing of a decoded frame shown at its own size.
+            FullImage = New Bitmap(Image.FromStream(ms))
             ' The window is sized only to the first image. deltaSize is the frame and title bar
             ' around the picture box. For example, a 300x300 window around a 292x266 box gives
             ' 8x34, so a 640x480 image makes the window 648x514.
