@@ -20,6 +20,11 @@ Namespace My
             Me.MainForm = My.Forms.MainForm
         End Sub
 
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
+        Protected Overrides Sub OnCreateSplashScreen()
+            Me.SplashScreen = My.Forms.MySplash
+        End Sub
+
         Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
         End Sub
 
