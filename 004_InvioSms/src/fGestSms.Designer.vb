@@ -118,7 +118,6 @@ Partial Class fGestSms
         Me.dgwSms.Name = "dgwSms"
         Me.dgwSms.ReadOnly = True
         Me.dgwSms.RowHeadersVisible = False
-        Me.dgwSms.RowTemplate.Height = 16
         Me.dgwSms.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgwSms.Size = New System.Drawing.Size(352, 170)
         Me.dgwSms.TabIndex = 7

@@ -146,7 +146,6 @@ Partial Class fMailConf
         Me.dgwMail.Name = "dgwMail"
         Me.dgwMail.ReadOnly = True
         Me.dgwMail.RowHeadersVisible = False
-        Me.dgwMail.RowTemplate.Height = 16
         Me.dgwMail.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgwMail.Size = New System.Drawing.Size(353, 179)
         Me.dgwMail.TabIndex = 8
