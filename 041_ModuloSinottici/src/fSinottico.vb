@@ -151,7 +151,8 @@ Public Class fSinottico
                     If mIngressi Is Nothing OrElse Not mIngressi.Tipi.Contains(el.ID) Then Continue For
                     Dim ing As cMainIngresso = mIngressi.Tipi(el.ID)
                     If Not ing.Abilitato OrElse Not Visibile(ing.Gruppi) Then Continue For
-                    Dim l As New Label With {.AutoSize = True, .BorderStyle = BorderStyle.FixedSingle, .Tag = el.ID, .ContextMenuStrip = cmsIngresso}
+                    ' Mono sizes a bordered label's height without room for a GDI text line, and then draws none.
+                    Dim l As New Label With {.AutoSize = True, .BorderStyle = BorderStyle.FixedSingle, .UseCompatibleTextRendering = True, .Tag = el.ID, .ContextMenuStrip = cmsIngresso}
                     tip.SetToolTip(l, ing.Descrizione)
                     mEtichette(el.ID) = l
                     c = l
