@@ -79,6 +79,7 @@ Partial Class fStoricoAllarmi
         '
         Me.tbInizio.Name = "tbInizio"
         Me.tbInizio.Size = New System.Drawing.Size(100, 25)
+        Me.tbInizio.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'ToolStripLabel2
         '
@@ -90,6 +91,7 @@ Partial Class fStoricoAllarmi
         '
         Me.tbFine.Name = "tbFine"
         Me.tbFine.Size = New System.Drawing.Size(100, 25)
+        Me.tbFine.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'ToolStripLabel3
         '

@@ -101,6 +101,7 @@ Partial Class fManutenzione
         '
         Me.tbDa.Name = "tbDa"
         Me.tbDa.Size = New System.Drawing.Size(100, 25)
+        Me.tbDa.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'lA
         '
@@ -112,6 +113,7 @@ Partial Class fManutenzione
         '
         Me.tbA.Name = "tbA"
         Me.tbA.Size = New System.Drawing.Size(100, 25)
+        Me.tbA.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'lTipo
         '

@@ -98,6 +98,7 @@ Partial Class fStato
         '
         Me.tbDa.Name = "tbDa"
         Me.tbDa.Size = New System.Drawing.Size(100, 25)
+        Me.tbDa.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'lA
         '
@@ -109,6 +110,7 @@ Partial Class fStato
         '
         Me.tbA.Name = "tbA"
         Me.tbA.Size = New System.Drawing.Size(100, 25)
+        Me.tbA.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'lTipo
         '

@@ -68,6 +68,7 @@ Partial Class fLog
         '
         Me.tbInizio.Name = "tbInizio"
         Me.tbInizio.Size = New System.Drawing.Size(100, 25)
+        Me.tbInizio.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'l2
         '
@@ -79,6 +80,7 @@ Partial Class fLog
         '
         Me.tbFine.Name = "tbFine"
         Me.tbFine.Size = New System.Drawing.Size(100, 25)
+        Me.tbFine.TextBox.MinimumSize = New System.Drawing.Size(140, 0)
         '
         'ToolStripSeparator1
         '
