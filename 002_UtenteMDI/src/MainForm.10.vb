@@ -250,7 +250,7 @@ Partial Public Class MainForm
                         MyRec.Descr = MyIng.Descrizione
                     End If
 
-                    If MyIng.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Then
+                    If MyIng.TipoIngresso <> cIngresso.TIPO_INGRESSO.DIGITALE Then
                         MyRec.Value = MyIng.AnalogValue
                     Else
                         MyRec.Value = MyIng.DigitalValue
@@ -463,7 +463,7 @@ Partial Public Class MainForm
             If Ing.Abilitato Then
                 If Ing.Valido Then
                     If Ing.ComResult = 0 Then
-                        If Ing.TipoIngresso = cIngresso.TIPO_INGRESSO.ANALOGICO Then
+                        If Ing.TipoIngresso <> cIngresso.TIPO_INGRESSO.DIGITALE Then
                             ' When the input has labels, the value is shown as its label
                             ' instead of the number.
                             If Ing.ListaEtichette.Tipi.Count > 0 Then

@@ -759,6 +759,7 @@ Partial Public Class MainForm
             MyConfVis = New ConfigurazioneCanali.fConfTrend()
             MyConfVis.ConnectionString = VariabiliGlobali.ConnStrConf
             MyConfVis.Utente = mUtente
+            MyConfVis.Classe.AbilitaGruppi = mAbGruppi
             If mLang IsNot Nothing Then MyConfVis.UpdateLanguage(mLang)
             MyConfVis.Show()
             MyConfVis.CaricaDati()
@@ -773,6 +774,7 @@ Partial Public Class MainForm
             MyConfSin = New Modulo_Sinottici.fConfSinottici
             MyConfSin.ConnectionString = VariabiliGlobali.ConnStrConf
             MyConfSin.Utente = mUtente
+            MyConfSin.AbilitaGruppi = mAbGruppi
             MyConfSin.SaveDirectory = Application.StartupPath
             If mLang IsNot Nothing Then MyConfSin.UpdateLanguage(mLang)
             MyConfSin.Show()

@@ -288,8 +288,7 @@ Partial Public Class MainForm
             Else
                 ' With user management off there may be no logged-in user, so the form gets a new
                 ' user at AMMINISTRATORE level and full rights.
-                MyScadenzeManutenzioneForm.Utente = New cUtente
-                MyScadenzeManutenzioneForm.Utente.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE
+                MyScadenzeManutenzioneForm.Utente = New cUtente With {.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE}
             End If
             MyScadenzeManutenzioneForm.Show()
             MyScadenzeManutenzioneForm.CaricaDati()

@@ -98,9 +98,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' One node per configured device and one variable per enabled measured input. The input's
-    ''' FullAddress is the CALRAVEL address: driver file and port type, port, model, device
-    ''' address and variable ID.
+    ''' One node per configured device and one variable per enabled measured input and enabled
+    ''' output. The FullAddress is the CALRAVEL address: driver file and port type, port, model,
+    ''' device address and variable ID.
     ''' </summary>
     Private Sub CreaNodi()
         Dim disp As New cListaDispositivi With {.ConnectionString = ConnStrConf}
@@ -109,37 +109,51 @@ Partial Public Class MainForm
         _nodes = New CALRAVEL.Nodes.Nodes
         gBigPolling = 0
         For Each ing As cMainIngresso In ListaIngressi.Tipi.Values
-            If Not ing.Abilitato Or ing.TipoIngresso > cIngresso.TIPO_INGRESSO.DIGITALE Then Continue For
-            Try
-                Dim p() As String = ing.FullAddress.Split(CALRAVEL.Globals.Lang.FULL_ADDRESS_SEP)
-                If p.Length <> 5 Then Throw New Exception(mIndNull)
-                For Each d As cDispositivo In disp.Tipi.Values
-                    If d.Modello = p(2) AndAlso d.Porta = p(1) AndAlso d.Indirizzo.ToString = p(3) Then
-                        Dim cfg As New Drivers.NetConfig
-                        cfg.Assembly.FilePath = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar
-                        cfg.Assembly.FileName = p(0).Substring(0, p(0).Length - 1)
-                        cfg.Port.Type = CType(CInt(p(0).Substring(p(0).Length - 1)), Drivers.PORT_TYPE)
-                        cfg.Port.Address = d.Porta
-                        cfg.Simulating = CALRAVELSimulation
-                        _nodes.Add(cfg)
-                        Dim a As New Vars.VarAddress
-                        a.NetConfig = cfg
-                        a.DeviceModel = d.Modello
-                        a.DeviceAddress = d.Indirizzo.ToString
-                        a.ID = p(4)
-                        Dim v As Vars.Var = _nodes.Add(a)
+            CreaVar(ing, disp)
+        Next
+        For Each usc As cUscita In ListaUscite.Tipi.Values
+            CreaVar(usc, disp)
+        Next
+        _nodes.Online = True
+    End Sub
+
+    ''' <summary>
+    ''' The variable of one input or output on the configured device its FullAddress names; only
+    ''' inputs are polled, every TempoCampionamento seconds.
+    ''' </summary>
+    Private Sub CreaVar(ByVal s As cSonda, ByVal disp As cListaDispositivi)
+        If Not s.Abilitato Or s.TipoIngresso > cIngresso.TIPO_INGRESSO.DIGITALE Then Return
+        Try
+            Dim p() As String = s.FullAddress.Split(CALRAVEL.Globals.Lang.FULL_ADDRESS_SEP)
+            If p.Length <> 5 Then Throw New Exception(mIndNull)
+            For Each d As cDispositivo In disp.Tipi.Values
+                If d.Modello = p(2) AndAlso d.Porta = p(1) AndAlso d.Indirizzo = p(3) Then
+                    Dim cfg As New Drivers.NetConfig
+                    cfg.Assembly.FilePath = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar
+                    cfg.Assembly.FileName = p(0).Substring(0, p(0).Length - 1)
+                    cfg.Port.Type = CType(CInt(p(0).Substring(p(0).Length - 1)), Drivers.PORT_TYPE)
+                    cfg.Port.Address = d.Porta
+                    cfg.Simulating = CALRAVELSimulation
+                    _nodes.Add(cfg)
+                    Dim a As New Vars.VarAddress
+                    a.NetConfig = cfg
+                    a.DeviceModel = d.Modello
+                    a.DeviceAddress = d.Indirizzo
+                    a.ID = p(4)
+                    Dim v As Vars.Var = _nodes.Add(a)
+                    Dim ing As cIngresso = TryCast(s, cIngresso)
+                    If ing IsNot Nothing Then
                         v.Interval = ing.TempoCampionamento
                         v.VarMon = Vars.VAR_MON.VM_CHANGED
                         gBigPolling = Math.Max(gBigPolling, ing.TempoCampionamento)
                     End If
-                Next
-                If Not _nodes.Vars.Contains(ing.FullAddress) Then Throw New Exception(mErrCarDisp)
-            Catch ex As Exception
-                LogMsg(mErrCreaVar & ing.ID & ": " & ex.Message)
-                gLog = True
-            End Try
-        Next
-        _nodes.Online = True
+                End If
+            Next
+            If Not _nodes.Vars.Contains(s.FullAddress) Then Throw New Exception(mErrCarDisp)
+        Catch ex As Exception
+            LogMsg(mErrCreaVar & s.ID & ": " & ex.Message)
+            gLog = True
+        End Try
     End Sub
 
     Private Sub Carica(ByVal Esito As Boolean, ByVal Msg As String, ByVal ExMessage As String)

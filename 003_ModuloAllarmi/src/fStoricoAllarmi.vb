@@ -118,11 +118,11 @@ Public Class fStoricoAllarmi
         ' The combo entries use mTutti as it is at this moment. UpdateLanguage has to run before
         ' Load, or before a new CaricaDati, for them to show the translated text.
         cbAll.Items.Add(mTutti)
-        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.HI))
-        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Hi_Pre))
-        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.LO))
-        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Lo_Pre))
-        cbAll.Items.Add(StringaTipoAllarme(cIngresso.TIPO_ALLARME.Errore_Com))
+        cbAll.Items.Add("H")
+        cbAll.Items.Add("HH")
+        cbAll.Items.Add("L")
+        cbAll.Items.Add("LL")
+        cbAll.Items.Add("C")
         cbAll.SelectedIndex = 0
 
         CaricaListaIngressi()

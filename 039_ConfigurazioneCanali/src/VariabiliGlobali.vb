@@ -17,7 +17,7 @@ Public Module VariabiliGlobali
         TN_NOACC = 2
     End Enum
 
-    Private mAllStr() As String = {"", "HI", "PHI", "LO", "PLO", "COM"}
+    Private mAllStr() As String = {"", "H", "HH", "L", "LL", "C"}
     Private mAttStr() As String = {"Nessuna", "Allarme", "Allarme Audio", "Bypass Audio", "Eccita Relè", "Eccita Relè Audio", "Eccita Relè 2", "Imposta Valore", _
         "Mail", "Sms", "Mail Uscita", "Sms Uscita", "Sonoro", "Comando Dispositivo", "Comando Gruppo Dispositivi", "Comando Uscita", _
         "Accendi", "Spegni", "Impulso", "Invio Stato Mail", "Invio Stato Sms", "Invio Stato Blog", "Avviso Manutenzione Mail", "Avviso Manutenzione Sms", "Reset Totalizzatore"}

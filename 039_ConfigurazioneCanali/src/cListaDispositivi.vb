@@ -11,7 +11,7 @@ Public Class cDispositivo
     Private mNome As String = ""
     Private mModello As String = ""
     Private mPorta As String = ""
-    Private mIndirizzo As Integer
+    Private mIndirizzo As String = ""
 
     Public Property Nome() As String
         Get
@@ -37,11 +37,11 @@ Public Class cDispositivo
             mPorta = value
         End Set
     End Property
-    Public Property Indirizzo() As Integer
+    Public Property Indirizzo() As String
         Get
             Return mIndirizzo
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As String)
             mIndirizzo = value
         End Set
     End Property
@@ -106,14 +106,14 @@ Public Class cListaDispositivi
         p.Nome = r("DI_Nome").ToString.Trim
         p.Modello = r("DI_Modello").ToString.Trim
         p.Porta = r("DI_Porta").ToString.Trim
-        p.Indirizzo = CInt(r("DI_Indirizzo"))
+        p.Indirizzo = r("DI_Indirizzo").ToString.Trim
     End Sub
 
     Protected Overrides Sub CompilaParametri(ByVal p As cDispositivo, ByVal c As SqlCommand)
         c.Parameters.Add("@Nome", SqlDbType.VarChar, 50).Value = p.Nome
         c.Parameters.Add("@Modello", SqlDbType.VarChar, 50).Value = p.Modello
         c.Parameters.Add("@Porta", SqlDbType.VarChar, 50).Value = p.Porta
-        c.Parameters.Add("@Indirizzo", SqlDbType.Int).Value = p.Indirizzo
+        c.Parameters.Add("@Indirizzo", SqlDbType.VarChar, 50).Value = p.Indirizzo
     End Sub
 
 End Class

@@ -8,6 +8,7 @@ Public Class fConfTrendClass
 
     Private mListaIngressi As New cConfCanali
     Private mUtente As GestioneUtenti.cUtente
+    Private mAbilitaGruppi As Boolean
 
     Private mErrCar As String = "Errore nel caricamento delle pagine trend. "
     Private mErrSalva As String = "Errore nel salvataggio delle pagine trend. "
@@ -26,6 +27,14 @@ Public Class fConfTrendClass
         End Get
         Set(ByVal value As GestioneUtenti.cUtente)
             mUtente = value
+        End Set
+    End Property
+    Public Property AbilitaGruppi() As Boolean
+        Get
+            Return mAbilitaGruppi
+        End Get
+        Set(ByVal value As Boolean)
+            mAbilitaGruppi = value
         End Set
     End Property
 
@@ -51,6 +60,7 @@ Public Class fConfTrendClass
     Protected Overrides Sub CustomNuovo(ByVal MyCollObj As cPaginaTrend, ByVal fNI As fPaginaDlg)
         fNI.ListaIngressi = mListaIngressi
         fNI.Utente = mUtente
+        fNI.AbilitaGruppi = mAbilitaGruppi
     End Sub
     Protected Overrides Function CustomModifica(ByVal MyCollObj As cPaginaTrend, ByVal fNI As fPaginaDlg) As Boolean
         CustomNuovo(MyCollObj, fNI)

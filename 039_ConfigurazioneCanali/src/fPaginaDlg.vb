@@ -11,6 +11,7 @@ Public Class fPaginaDlg
     Private mNuovo As Boolean = True
     Private mListaIngressi As New cConfCanali
     Private mUtente As GestioneUtenti.cUtente
+    Private mAbilitaGruppi As Boolean
     Private Shared mColori() As String = {"Black", "Blue", "Red", "Green", "Orange", "Magenta", "Cyan", "Brown", "Gray", "Purple", "Gold", "DarkGreen"}
 
     Private mDescrNulla As String = "La descrizione non può essere vuota"
@@ -41,6 +42,11 @@ Public Class fPaginaDlg
             mUtente = value
         End Set
     End Property
+    Public WriteOnly Property AbilitaGruppi() As Boolean
+        Set(ByVal value As Boolean)
+            mAbilitaGruppi = value
+        End Set
+    End Property
 
     Public Function MyShowDialog(ByVal iNuovo As Boolean) As DialogResult Implements IMyDlgForm(Of cPaginaTrend).MyShowDialog
         mNuovo = iNuovo
@@ -67,7 +73,7 @@ Public Class fPaginaDlg
             col.Items.Clear()
             col.Items.Add(mNessuno)
             For Each ing As cIngresso In mListaIngressi.Tipi.Values
-                If mUtente Is Nothing OrElse mUtente.AppartieneForza(ing.Gruppi) Then col.Items.Add(ing.ID)
+                If Not mAbilitaGruppi OrElse mUtente Is Nothing OrElse mUtente.AppartieneForza(ing.Gruppi) Then col.Items.Add(ing.ID)
             Next
         Next
         For Each col As DataGridViewComboBoxColumn In New DataGridViewComboBoxColumn() {colColore, colAllColore}

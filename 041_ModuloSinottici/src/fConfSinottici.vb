@@ -16,6 +16,14 @@ Public Class fConfSinottici
             Contenuto.Utente = value
         End Set
     End Property
+    Public Property AbilitaGruppi() As Boolean
+        Get
+            Return Contenuto.AbilitaGruppi
+        End Get
+        Set(ByVal value As Boolean)
+            Contenuto.AbilitaGruppi = value
+        End Set
+    End Property
     Public Property SaveDirectory() As String
         Get
             Return Contenuto.SaveDirectory

@@ -11,6 +11,7 @@ Public Class fConfSinotticiClass
     Private mListaIngressi As New cConfCanali
     Private mListaUscite As New cConfUscite
     Private mUtente As GestioneUtenti.cUtente
+    Private mAbilitaGruppi As Boolean
     Private mSaveDirectory As String = ""
 
     Private mErrCar As String = "Errore nel caricamento dei sinottici. "
@@ -30,6 +31,14 @@ Public Class fConfSinotticiClass
         End Get
         Set(ByVal value As GestioneUtenti.cUtente)
             mUtente = value
+        End Set
+    End Property
+    Public Property AbilitaGruppi() As Boolean
+        Get
+            Return mAbilitaGruppi
+        End Get
+        Set(ByVal value As Boolean)
+            mAbilitaGruppi = value
         End Set
     End Property
     Public Property SaveDirectory() As String
@@ -70,6 +79,7 @@ Public Class fConfSinotticiClass
         fNI.ListaUscite = mListaUscite
         fNI.Sinottici = MyTableColl
         fNI.Utente = mUtente
+        fNI.AbilitaGruppi = mAbilitaGruppi
         fNI.SaveDirectory = mSaveDirectory
     End Sub
     Protected Overrides Function CustomModifica(ByVal MyCollObj As cSinottico, ByVal fNI As fSinotticoDlg) As Boolean

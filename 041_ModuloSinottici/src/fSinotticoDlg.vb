@@ -4,7 +4,7 @@ Imports ConfigurazioneCanali
 ''' <summary>
 ''' Edits one synoptic page: its name, its background image (copied into SaveDirectory\Immagini)
 ''' and its elements, placed by choosing one and clicking on the image. Inputs and outputs are
-''' offered only if the user belongs to their groups (all of them with no user).
+''' offered only if the user belongs to their groups (all of them with groups off or no user).
 ''' </summary>
 Public Class fSinotticoDlg
     Implements IMyDlgForm(Of cSinottico)
@@ -15,6 +15,7 @@ Public Class fSinotticoDlg
     Private mListaUscite As New cConfUscite
     Private mSinottici As New cListaSinottici
     Private mUtente As GestioneUtenti.cUtente
+    Private mAbilitaGruppi As Boolean
     Private mSaveDirectory As String = ""
     Private Shared mAzioni() As cIngresso.TIPO_ATTIVITA = {cIngresso.TIPO_ATTIVITA.ACCENDI, cIngresso.TIPO_ATTIVITA.SPEGNI, cIngresso.TIPO_ATTIVITA.PULSE}
 
@@ -54,6 +55,11 @@ Public Class fSinotticoDlg
             mUtente = value
         End Set
     End Property
+    Public WriteOnly Property AbilitaGruppi() As Boolean
+        Set(ByVal value As Boolean)
+            mAbilitaGruppi = value
+        End Set
+    End Property
     Public WriteOnly Property SaveDirectory() As String
         Set(ByVal value As String)
             mSaveDirectory = value
@@ -63,6 +69,10 @@ Public Class fSinotticoDlg
     Public Function MyShowDialog(ByVal iNuovo As Boolean) As DialogResult Implements IMyDlgForm(Of cSinottico).MyShowDialog
         mNuovo = iNuovo
         Return ShowDialog()
+    End Function
+
+    Private Function Visibile(ByVal iGruppi As SortedList) As Boolean
+        Return Not mAbilitaGruppi OrElse mUtente Is Nothing OrElse mUtente.AppartieneForza(iGruppi)
     End Function
 
     Private Function Cartella() As String
@@ -107,7 +117,7 @@ Public Class fSinotticoDlg
         Select Case CType(cbTipo.SelectedIndex, cElementoSinottico.TIPO_ELEMENTO)
             Case cElementoSinottico.TIPO_ELEMENTO.INGRESSO
                 For Each ing As cIngresso In mListaIngressi.Tipi.Values
-                    If mUtente Is Nothing OrElse mUtente.AppartieneForza(ing.Gruppi) Then cbID.Items.Add(ing.ID)
+                    If Visibile(ing.Gruppi) Then cbID.Items.Add(ing.ID)
                 Next
             Case cElementoSinottico.TIPO_ELEMENTO.SINOTTICO
                 For Each s As String In mSinottici.Tipi.Keys
@@ -115,7 +125,7 @@ Public Class fSinotticoDlg
                 Next
             Case cElementoSinottico.TIPO_ELEMENTO.COMANDO
                 For Each usc As cUscita In mListaUscite.Tipi.Values
-                    If mUtente Is Nothing OrElse mUtente.AppartieneForza(usc.Gruppi) Then cbID.Items.Add(usc.ID)
+                    If Visibile(usc.Gruppi) Then cbID.Items.Add(usc.ID)
                 Next
         End Select
         If cbID.Items.Count > 0 Then cbID.SelectedIndex = 0

@@ -39,12 +39,16 @@ Public Class FinestreTests
     Public Sub StoricoAllarmi_FiltraPerTipo()
         mGest.AggiornaValoreIngresso("T1", 40, 0, "", Now)
         mGest.ControlIngAll()
-        Assert.True(mGest.AccettaAllarme("T1", Now, "HI", mGest.Tipi("T1").IDAll(0), New cUtente With {.ID = 0}, ""))
+        Assert.True(mGest.AccettaAllarme("T1", Now, "H", mGest.Tipi("T1").IDAll(0), New cUtente With {.ID = 0}, ""))
         Using f As New fStoricoAllarmi With {.ConnectionString = mDb.Conf}
             f.Show()
             Dim g As DataGridView = Ctl(Of DataGridView)(f, "dgwStorico")
             Assert.Equal(1, g.Rows.Count)
             Dim ts As ToolStrip = Ctl(Of ToolStrip)(f, "ToolStrip1")
+            ' The filter's codes (H, HH, L, LL, C) are the ones the alarm was written with.
+            CType(ts.Items("cbAll"), ToolStripComboBox).SelectedIndex = 1
+            CType(ts.Items("ApriToolStripButton1"), ToolStripButton).PerformClick()
+            Assert.Equal(1, g.Rows.Count)
             CType(ts.Items("cbAll"), ToolStripComboBox).SelectedIndex = 3
             CType(ts.Items("ApriToolStripButton1"), ToolStripButton).PerformClick()
             Assert.Equal(0, g.Rows.Count)

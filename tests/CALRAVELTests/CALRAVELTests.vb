@@ -118,6 +118,18 @@ Public Class CALRAVELTests
     End Sub
 
     <Fact>
+    Public Sub LinkedReadPassesAFailedReadOnToItsVar()
+        Dim dev As TestDevice = LoneDevice()
+        dev.Memory.Remove(1)
+        Dim v2 As Var = dev.Vars.ItemFromID(CShort(2))
+        Dim t1 As New TestTask(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, dev, dev.Vars.ItemFromID(CShort(1)), Nothing)
+        Dim t2 As New TestTask(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, dev, v2, Nothing)
+        t1.RunSync()
+        t2.ReadLinkedResult(t1)
+        Assert.Same(t1.Command.Exception, v2.Exception)
+    End Sub
+
+    <Fact>
     Public Sub QueueAbortsOnlyTheTasksOfOneDevice()
         Dim devA As TestDevice = LoneDevice()
         Dim devB As New TestDevice

@@ -115,7 +115,7 @@ Public Class DbTests
         Next
         Assert.True(c.SalvaDati(), c.ExMessage)
         Dim d1 As New cListaDispositivi With {.ConnectionString = mDb.ConnStr}
-        d1.Inserisci(New cDispositivo With {.Nome = "VR", .Modello = "DM_VR18", .Porta = "/dev/ttyS0"})
+        d1.Inserisci(New cDispositivo With {.Nome = "VR", .Modello = "DM_VR18", .Porta = "/dev/ttyS0", .Indirizzo = "+393330001111"})
         d1.Inserisci(New cDispositivo With {.Nome = "LR", .Modello = "DM_1400", .Porta = "127.0.0.1:502"})
         Assert.True(d1.SalvaDati(), d1.ExMessage)
 
@@ -128,6 +128,8 @@ Public Class DbTests
         Dim d2 As New cListaDispositivi With {.ConnectionString = mDb.ConnStr, .BloccoDispositivi = True, .UnicoDispositivo = "DM_VR18"}
         Assert.True(d2.CaricaDati(), d2.ExMessage)
         Assert.Equal(New Object() {"VR"}, d2.Tipi.Keys.Cast(Of Object).ToArray())
+        ' A phone number is a device address too (D9111).
+        Assert.Equal("+393330001111", CType(d2.Tipi("VR"), cDispositivo).Indirizzo)
     End Sub
 
     <Fact>

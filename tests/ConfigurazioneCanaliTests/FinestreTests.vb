@@ -22,7 +22,7 @@ Public Class FinestreTests
             Ctl(Of TextBox)(dlg, "tbFormula").Text = "T1*2"
             Ctl(Of ComboBox)(dlg, "cbTipo").SelectedIndex = cIngresso.TIPO_INGRESSO.FORMULA
             With Ctl(Of DataGridView)(dlg, "dgwAllarmi").Rows(0)
-                .Cells(1).Value = "HI" : .Cells(2).Value = "8" : .Cells(3).Value = "120"
+                .Cells(1).Value = "H" : .Cells(2).Value = "8" : .Cells(3).Value = "120"
                 .Cells(5).Value = StringaTipoAttività(cIngresso.TIPO_ATTIVITA.ECC_RELE)
             End With
             Ctl(Of Button)(dlg, "OK_Button").PerformClick()
@@ -53,6 +53,19 @@ Public Class FinestreTests
             Assert.Equal(2, g.Rows.Count)
             Assert.Equal(StringaTipoAllarme(cIngresso.TIPO_ALLARME.HI), g.Rows(0).Cells(1).Value)
             Assert.Equal(5, g.Rows(1).Cells(0).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DialogoPagina_ConGruppiSpentiOffreGliIngressi()
+        Dim l As New cConfCanali
+        Dim i As New cMainIngresso With {.ID = "T1"}
+        i.Gruppi.Clear() : i.Gruppi.Add("5", CShort(5))
+        l.Inserisci(i)
+        Using dlg As New fPaginaDlg With {.ListaIngressi = l, .Utente = New GestioneUtenti.cUtente}
+            dlg.Show()
+            Dim col As DataGridViewComboBoxColumn = CType(Ctl(Of DataGridView)(dlg, "dgwCanali").Columns("colIngresso"), DataGridViewComboBoxColumn)
+            Assert.True(col.Items.Contains("T1"))
         End Using
     End Sub
 

@@ -58,7 +58,7 @@ Public Class InstallDBTests
             Dim c As New SqlCommand("INSERT_ALLARMIATTIVI", cnn) With {.CommandType = CommandType.StoredProcedure}
             c.Parameters.AddWithValue("@DataOra", "2026-15-12 10:00:00")
             c.Parameters.AddWithValue("@IDIngresso", "T1")
-            c.Parameters.AddWithValue("@TipoAll", "HI")
+            c.Parameters.AddWithValue("@TipoAll", "H")
             c.Parameters.AddWithValue("@Codice", 0)
             c.Parameters.AddWithValue("@Descr", "")
             c.Parameters.Add("@NumAll", SqlDbType.Int).Direction = ParameterDirection.Output

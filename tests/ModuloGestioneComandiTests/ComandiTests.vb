@@ -25,7 +25,7 @@ Public Class ComandiTests
         Dim cs As String = Avvia()
         Dim web As New cComandi With {.ConnectionString = cs}
         Dim desktop As New cComandi With {.ConnectionString = cs}
-        Dim args() As Object = {"ING01", "HI", 7, New Date(2024, 3, 5, 10, 0, 0), ""}
+        Dim args() As Object = {"ING01", "H", 7, New Date(2024, 3, 5, 10, 0, 0), ""}
 
         Dim id As Long = web.InserisciComando(cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, args)
         Assert.True(id > 0, web.ExMessage)

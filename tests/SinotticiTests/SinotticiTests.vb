@@ -88,6 +88,24 @@ Public Class SinotticiTests
     End Sub
 
     <Fact>
+    Public Sub DialogoSinottico_ConGruppiSpentiOffreIngressiEUscite()
+        Dim ingressi As New cConfCanali
+        ingressi.Inserisci(Ingresso("T1", "5", 0))
+        Dim uscite As New cConfUscite
+        Dim u As New cUscita With {.ID = "R1"}
+        u.Gruppi.Add("5", CShort(5))
+        uscite.Inserisci(u)
+        Using f As New fSinotticoDlg With {.ListaIngressi = ingressi, .ListaUscite = uscite, .Utente = New GestioneUtenti.cUtente}
+            f.Show()
+            Dim cbTipo As ComboBox = CType(f.Controls.Find("cbTipo", True)(0), ComboBox)
+            Dim cbID As ComboBox = CType(f.Controls.Find("cbID", True)(0), ComboBox)
+            Assert.Equal({"T1"}, cbID.Items.Cast(Of String))
+            cbTipo.SelectedIndex = cElementoSinottico.TIPO_ELEMENTO.COMANDO
+            Assert.Equal({"R1"}, cbID.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImpostazioniWeb_SalvateERiletteDaCSettings()
         Dim conn As String = ConnConf()
         Dim s As New WebConf.cSettings With {.ConnectionString = conn}

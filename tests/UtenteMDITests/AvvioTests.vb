@@ -118,7 +118,8 @@ Public Class AvvioTests
         Try
             Assert.StartsWith("listening", dev.StandardOutput.ReadLine())
             Dim d As New cListaDispositivi With {.ConnectionString = mDb.Conf}
-            d.Inserisci(New cDispositivo With {.Nome = "VR", .Modello = "DM_VR18", .Porta = "127.0.0.7:502", .Indirizzo = 1})
+            d.Inserisci(New cDispositivo With {.Nome = "VR", .Modello = "DM_VR18", .Porta = "127.0.0.7:502", .Indirizzo = "1"})
+            d.Inserisci(New cDispositivo With {.Nome = "VR3", .Modello = "DM_VR18", .Porta = "127.0.0.7:502", .Indirizzo = "3"})
             Assert.True(d.SalvaDati(), d.ExMessage)
             Dim l As New cListaIngressi With {.ConnectionString = mDb.Conf, .MaxIngressi = 10}
             Dim ind As String = "VR18WrapperLib.dll3à127.0.0.7:502àDM_VR18à1àVAR_ANALOGINPUT_2"
@@ -128,11 +129,19 @@ Public Class AvvioTests
             Assert.True(l.SalvaDati(), l.ExMessage)
             UtenteMDI.VariabiliGlobali.ListaIngressi.ConnectionString = mDb.Conf
             Assert.True(UtenteMDI.VariabiliGlobali.ListaIngressi.CaricaDati())
+            ' An output gets its variable too, also on a device with no input.
+            Dim usc As String = ind.Replace("à1à", "à3à").Replace("VAR_ANALOGINPUT_2", "VAR_DIGITALOUTPUT_1")
+            Dim u As New cConfUscite With {.ConnectionString = mDb.Conf}
+            u.Inserisci(New cUscita With {.ID = "U1", .Dispositivo = "DM_VR18", .FullAddress = usc})
+            Assert.True(u.SalvaDati(), u.ExMessage)
+            UtenteMDI.VariabiliGlobali.ListaUscite.ConnectionString = mDb.Conf
+            Assert.True(UtenteMDI.VariabiliGlobali.ListaUscite.CaricaDati())
 
             Dim f As MainForm = Finestra()
             GetType(MainForm).GetMethod("CreaNodi", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
             Dim nodi As CALRAVEL.Nodes.Nodes = CType(Membro(f, "_nodes"), CALRAVEL.Nodes.Nodes)
             Assert.False(nodi.Vars.Contains(ind.Replace("à1à", "à2à")))
+            Assert.True(nodi.Vars.Contains(usc))
             Dim v As CALRAVEL.Nodes.Vars.Var = nodi.Vars(ind)
             Attendi(Function() v.ValueIsValid OrElse v.Exception IsNot Nothing)
             Assert.True(v.ValueIsValid, If(v.Exception Is Nothing, "", v.Exception.Message))
@@ -166,6 +175,27 @@ Public Class AvvioTests
         ' Only the summary and active-alarm windows open inside the main window; the rest are top-level.
         Assert.Equal({"fAllarmiAttivi", "fRiepilogo"}, f.MdiChildren.Select(Function(x) x.GetType.Name).OrderBy(Function(x) x))
         chiudi.Dispose()
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComponiTestoStato_IngressoFormula_DaIlSuoValore()
+        UtenteMDI.VariabiliGlobali.ListaIngressi = New cListaIngressi
+        UtenteMDI.VariabiliGlobali.ListaIngressi.Inserisci(New cMainIngresso With {.ID = "F1", .TipoIngresso = cIngresso.TIPO_INGRESSO.FORMULA, .Valido = True, .ComResult = 0, .AnalogValue = 25})
+        Dim f As MainForm = Finestra()
+        GetType(MainForm).GetProperty("ModuloAllarmi", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, New ModuloAllarmi.cGestioneAllarmi)
+        Dim args As Object() = {"", "%i %v", "", New String() {}, New SortedList() {}}
+        GetType(MainForm).GetMethod("ComponiTestoStato", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+        Assert.Equal({"F1 25"}, CType(args(3), String()))
+    End Sub
+
+    <Fact>
+    Public Sub Scadenze_SenzaGestioneUtenti_SiPossonoModificare()
+        Dim f As MainForm = Finestra()
+        f.Show()
+        GetType(MainForm).GetMethod("ApriScadenzeManutenzione", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Dim s As Form = CType(Membro(f, "MyScadenzeManutenzioneForm"), Form)
+        Assert.True(s.Controls.Find("tsConfCanali", True)(0).Enabled)
         f.Close()
     End Sub
 

@@ -42,8 +42,8 @@ Partial Public Class AvvioTests
             f.Show()
             Attendi(Function() Directory.Exists(Path.Combine(maildir, "new")) AndAlso Directory.GetFiles(Path.Combine(maildir, "new")).Length > 0 AndAlso File.Exists(rec))
             f.Close()
-            Assert.Contains("Ingresso T1, Allarme HI", File.ReadAllText(Directory.GetFiles(Path.Combine(maildir, "new")).Single()))
-            Assert.Equal({"{""number"": ""+393331112222"", ""text"": ""Ingresso T1, Allarme HI""}"}, File.ReadAllLines(rec))
+            Assert.Contains("Ingresso T1, Allarme H", File.ReadAllText(Directory.GetFiles(Path.Combine(maildir, "new")).Single()))
+            Assert.Equal({"{""number"": ""+393331112222"", ""text"": ""Ingresso T1, Allarme H""}"}, File.ReadAllLines(rec))
         Finally
             Ferma(smtp)
             Ferma(modem)
@@ -57,10 +57,10 @@ Partial Public Class AvvioTests
         Dim f As MainForm = Finestra()
         f.Show()
         ' The HI alarm's own row: a communication alarm of the same input may stand beside it.
-        Attendi(Function() Conta(mDb.Conf, "SELECT COUNT(*) FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'HI'") > 0)
-        Dim num As Integer = Conta(mDb.Conf, "SELECT AA_IDAllarme FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'HI'")
+        Attendi(Function() Conta(mDb.Conf, "SELECT COUNT(*) FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'H'") > 0)
+        Dim num As Integer = Conta(mDb.Conf, "SELECT AA_IDAllarme FROM AllarmiAttivi WHERE AA_IDIngresso = 'T1' AND AA_TipoAll = 'H'")
         Dim web As New ModuloGestioneComandi.cComandi With {.ConnectionString = mDb.Conf}
-        Dim id As Long = web.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, New Object() {"T1", "HI", num, New GestioneUtenti.cUtente With {.ID = 7}, ""})
+        Dim id As Long = web.InserisciComando(ModuloGestioneComandi.cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, New Object() {"T1", "H", num, New GestioneUtenti.cUtente With {.ID = 7}, ""})
         Attendi(Function() web.ControllaComando(id) < 1)
         f.Close()
         Assert.Equal(0, web.ControllaComando(id))

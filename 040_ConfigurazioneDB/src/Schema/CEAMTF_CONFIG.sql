@@ -241,7 +241,7 @@ CREATE TABLE dbo.Dispositivi (
     DI_Nome nvarchar(50) NOT NULL PRIMARY KEY,
     DI_Modello nvarchar(50) NULL,
     DI_Porta nvarchar(50) NULL,
-    DI_Indirizzo int NULL
+    DI_Indirizzo nvarchar(50) NULL
 )
 GO
 
@@ -667,7 +667,7 @@ CREATE PROCEDURE dbo.INSERT_DISPOSITIVI
     @Nome nvarchar(50),
     @Modello nvarchar(50),
     @Porta nvarchar(50),
-    @Indirizzo int
+    @Indirizzo nvarchar(50)
 AS
 BEGIN
     SET NOCOUNT ON;

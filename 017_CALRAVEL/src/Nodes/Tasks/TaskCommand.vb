@@ -134,6 +134,7 @@ Namespace Nodes.Tasks
                     Me._success = False
                     Me._ex = New CALRAVELException(ex)
                 Finally
+                    If Me._ex IsNot Nothing Then Me.SetExceptionEx(Me._ex)
                     'Finally is important here to cancel immediatly the pending pull.
                     Me._linkExecuted = True
                 End Try
