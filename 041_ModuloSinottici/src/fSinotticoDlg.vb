@@ -71,10 +71,6 @@ Public Class fSinotticoDlg
         Return ShowDialog()
     End Function
 
-    Private Function Visibile(ByVal iGruppi As SortedList) As Boolean
-        Return Not mAbilitaGruppi OrElse mUtente Is Nothing OrElse mUtente.AppartieneForza(iGruppi)
-    End Function
-
     Private Function Cartella() As String
         Return IO.Path.Combine(mSaveDirectory, "Immagini")
     End Function
@@ -117,7 +113,7 @@ Public Class fSinotticoDlg
         Select Case CType(cbTipo.SelectedIndex, cElementoSinottico.TIPO_ELEMENTO)
             Case cElementoSinottico.TIPO_ELEMENTO.INGRESSO
                 For Each ing As cIngresso In mListaIngressi.Tipi.Values
-                    If Visibile(ing.Gruppi) Then cbID.Items.Add(ing.ID)
+                    If Not mAbilitaGruppi OrElse mUtente Is Nothing OrElse mUtente.AppartieneForza(ing.Gruppi) Then cbID.Items.Add(ing.ID)
                 Next
             Case cElementoSinottico.TIPO_ELEMENTO.SINOTTICO
                 For Each s As String In mSinottici.Tipi.Keys
@@ -125,7 +121,7 @@ Public Class fSinotticoDlg
                 Next
             Case cElementoSinottico.TIPO_ELEMENTO.COMANDO
                 For Each usc As cUscita In mListaUscite.Tipi.Values
-                    If Visibile(usc.Gruppi) Then cbID.Items.Add(usc.ID)
+                    If Not mAbilitaGruppi OrElse mUtente Is Nothing OrElse mUtente.AppartieneForza(usc.Gruppi) Then cbID.Items.Add(usc.ID)
                 Next
         End Select
         If cbID.Items.Count > 0 Then cbID.SelectedIndex = 0
