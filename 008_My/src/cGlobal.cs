@@ -201,8 +201,8 @@ public class cGlobal : ClassiBase.ILanguage
   {
     int ISec;
 
-    // IsNumeric also accepts decimals, which ToInteger rounds, as well as negative values.
-    if (!Microsoft.VisualBasic.Information.IsNumeric(tbsec.Text.Trim()))
+    // IsNumeric also accepts decimals, which ToInteger rounds. Negative values are refused.
+    if (!Microsoft.VisualBasic.Information.IsNumeric(tbsec.Text.Trim()) || Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(tbsec.Text.Trim()) < 0)
     {
       VisMess(mSecondi, T, MyPage);
     }
