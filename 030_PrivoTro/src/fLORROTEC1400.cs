@@ -34,8 +34,8 @@ namespace PrivoTro {
     public class fLORROTEC1400 : DeviceWindow {
         private string _filename = "";
         /// <summary>
-        /// Set only by Destroy. After that, DoWork only disables the export controls, and the frame
-        /// and paint handlers stop drawing the indicator.
+        /// Set only by Destroy. After that, DoWork only clears the parser's export name and disables
+        /// the export controls, and the frame and paint handlers stop drawing the indicator.
         /// </summary>
         private bool _unloading = false;
 
@@ -154,6 +154,7 @@ namespace PrivoTro {
 
         private void DoWork(bool killfile) {
             if (_unloading) {
+                 ((DriverLORROTEC)_device.Parent.Parent.Driver).Parser1400.ExportFileName = string.Empty;
                  chkExport.Enabled = false;    
                  btnBrowse.Enabled = false;
                  return;

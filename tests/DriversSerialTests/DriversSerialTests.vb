@@ -151,6 +151,35 @@ Public Class Lorrotec1400Tests
         End Try
     End Sub
 
+    ' The window's closing question ("The data export will be stopped") is answered OK: the export
+    ' file is then closed, with the frames it got.
+    <Fact>
+    Public Sub ClosingTheWindowStopsTheExport()
+        Dim export As String = Path.GetTempFileName()
+        Using d As New SerialDevice("lorrotec", Frames("15.03.2024"))
+            Dim o2 As Var = d.AddVar(Library, "Model1400", "1", "VAR_O2")
+            d.Nodes.Online = True
+            Assert.True(SerialDevice.WaitFor(Function() Equals(o2.Value, 3.2)))
+            Dim w As Form = CType(o2.Parent.DeviceWindow, Form)
+            w.Show()
+            w.GetType().GetField("_filename", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, export)
+            CType(w.Controls.Find("chkExport", True)(0), CheckBox).Checked = True
+            ' The driver reads the port every 2 seconds; the window's events are handled meanwhile.
+            Dim until As Date = Now.AddSeconds(4.5)
+            Do While Now < until
+                Application.DoEvents()
+            Loop
+            Dim answer As New Timer With {.Interval = 200}
+            AddHandler answer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.OK)
+            answer.Start()
+            w.Close()
+            answer.Stop()
+            Dim written As String = File.ReadAllText(export)
+            Assert.StartsWith("Date Time", written)
+            Assert.Contains(vbTab & "3.2", written)
+        End Using
+    End Sub
+
     Private Class Listener
         Inherits TraceListener
         Private ReadOnly _lines As List(Of String)
