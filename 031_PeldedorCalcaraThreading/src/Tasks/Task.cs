@@ -186,15 +186,18 @@ namespace Peldedor.Calcara.Threading.Tasks
         {
             get
             {
-                //if the task is already complete then return a completed handle.
-                if (_taskIsExecuted.WaitOne(0,false) || _cmd.Cancel.WaitOne(0,false))
+                lock (_thisLock)
                 {
-                    TaskAsyncResult tarReturn = new TaskAsyncResult();
-                    tarReturn.Complete(false, _cmd.Success, _cmd.Exception);
-                    return tarReturn;
+                    //if the task is already complete then return a completed handle.
+                    if (_taskIsExecuted.WaitOne(0,false) || _cmd.Cancel.WaitOne(0,false))
+                    {
+                        TaskAsyncResult tarReturn = new TaskAsyncResult();
+                        tarReturn.Complete(false, _cmd.Success, _cmd.Exception);
+                        return tarReturn;
+                    }
+                    // Otherwise the result is completed when ExecuteCmd finishes.
+                    return GetNewAsyncResult;
                 }
-                // Otherwise the result is completed when ExecuteCmd finishes.
-                return GetNewAsyncResult;
             }
         }
         /// <summary>
@@ -204,7 +207,7 @@ namespace Peldedor.Calcara.Threading.Tasks
         {
             get
             {
-                lock (_tarList)
+                lock (_thisLock)
                 {
                     TaskAsyncResult tarReturn = new TaskAsyncResult();
                     _tarList.Add(tarReturn);
