@@ -89,14 +89,14 @@ namespace Peldedor.Calcara.Threading.Tasks {
 					We have a specific task instance that 
 					we do not want to execute again.
 				 */
-				if (_task.Executed) {
-					return _task.AsyncResult;
-				}
-
 				TaskAsyncResult newTar;
 
 				// The lock guards the list while a new result is registered.
 				lock (_tarList) {
+					if (_task.Executed) {
+						return _task.AsyncResult;
+					}
+
 					newTar = new TaskAsyncResult();
 					_tarList.Add(newTar);
 
@@ -142,13 +142,15 @@ namespace Peldedor.Calcara.Threading.Tasks {
 		public void Complete(bool completedSynchronously) {
 			// Every result handed out before this call gets the same success flag and exception
 			// from the task's command. Null entries are skipped.
-			foreach (var tar in _tarList) {
-				if (tar != null) {
-					tar.Complete(
-						completedSynchronously,
-						_task.Command.Success, 
-						_task.Command.Exception
-					);
+			lock (_tarList) {
+				foreach (var tar in _tarList) {
+					if (tar != null) {
+						tar.Complete(
+							completedSynchronously,
+							_task.Command.Success, 
+							_task.Command.Exception
+						);
+					}
 				}
 			}
 		}
