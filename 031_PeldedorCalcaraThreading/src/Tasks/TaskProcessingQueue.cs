@@ -163,6 +163,7 @@ namespace Peldedor.Calcara.Threading.Tasks {
 
 			_stopProcess.Reset();
 			_processIsStopped.Reset();
+			_working = true;
 
 			// A thread cannot be started twice, so each Run needs a new one.
 			_processThread = new Thread(new ThreadStart(ProcessQueueWork));
@@ -210,9 +211,8 @@ namespace Peldedor.Calcara.Threading.Tasks {
 
 			Tracer.Trace(t.TaskProcessingQueue, "Start Working");
 
-			// This keeps a second worker from entering the loop while one is already marked as
-			// working.
-			if (_working) {
+			// This keeps any thread other than the current worker from entering the loop.
+			if (_processThread != Thread.CurrentThread) {
 				return;
 			}
 
@@ -265,16 +265,16 @@ namespace Peldedor.Calcara.Threading.Tasks {
 
 			Tracer.Trace(t.TaskProcessingQueue, "Stop Working");
 
+			if (_stopProcess != null) {
+				// This leaves the stop request cleared for the next Run.
+				_stopProcess.Reset();
+			}
+
 			// This is cleared before signalling stopped, so anyone released by that signal sees no
 			// running worker.
 			_working = false;
 			if (_processIsStopped != null) {
 				_processIsStopped.Set();
-			}
-
-			if (_stopProcess != null) {
-				// This leaves the stop request cleared for the next Run.
-				_stopProcess.Reset();
 			}
 
 		} // </Work>
