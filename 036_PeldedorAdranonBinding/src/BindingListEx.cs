@@ -120,7 +120,7 @@ namespace Peldedor.Adranon.Binding
         {
             // The argument false means only the data is refreshed, because the property shape has
             // not changed.
-            _bs.ResetBindings(false);
+            if (_bs != null) { _bs.ResetBindings(false); }
             if (_changed != null)
             {
                 // On an add, the old and new values are both the added item.
@@ -272,6 +272,7 @@ namespace Peldedor.Adranon.Binding
                 list.Sort(pc);
 
                 _isSorted = true;
+                OnListChanged(new ListChangedEventArgs(ListChangedType.Reset, -1));
             }
             else
             {
@@ -318,7 +319,11 @@ namespace Peldedor.Adranon.Binding
                 int result;
 
                 // if values implement IComparable 
-                if (xValue is IComparable)
+                if (xValue == null)
+                    result = (yValue == null) ? 0 : -1;
+                else if (yValue == null)
+                    result = 1;
+                else if (xValue is IComparable)
                     result = ((IComparable)xValue).CompareTo(yValue);
                 else if (xValue.Equals(yValue))      // if values don't implement IComparable but are equivalent 
                     result = 0;
