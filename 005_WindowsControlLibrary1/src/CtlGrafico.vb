@@ -1489,7 +1489,7 @@ Public Class CtlGrafico
         Dim dx, y, j As Integer
         Dim dy As Double
         Dim img As Image
-        Dim iprev, iafter As Integer
+        Dim iAltezza, iLarghezza As Integer
         Dim gr As Graphics
         Dim bm As Bitmap
 
@@ -1503,9 +1503,9 @@ Public Class CtlGrafico
         ' The previous image is redrawn one pixel to the left, which scrolls the chart. Each tick
         ' adds one new column at x = Width - 1.
         gr.DrawImage(img, New Point(-1, 0))
-        iprev = panGraph.Size.Height
-        iafter = panGraph.Size.Width
-        dy = iprev / 10
+        iAltezza = panGraph.Size.Height
+        iLarghezza = panGraph.Size.Width
+        dy = iAltezza / 10
         mPenGrid.Width = 0.7
         mPenGrid.DashStyle = Drawing2D.DashStyle.Dash
         mPenGrid.DashPattern = New Single() {3, 3}
@@ -1517,7 +1517,7 @@ Public Class CtlGrafico
         ' tick draws no dot.
         If mPatternHor < 3 Then
             For j = 1 To 9
-                gr.FillRectangle(mPenGrid.Brush, iafter - 1, y, 1, 1)
+                gr.FillRectangle(mPenGrid.Brush, iLarghezza - 1, y, 1, 1)
                 y = (j + 1) * dy
             Next
         End If
@@ -1527,9 +1527,9 @@ Public Class CtlGrafico
         ' mPatternVer counts 1..dx. A vertical grid line is drawn when it reaches dx, and the date
         ' and time label one tick earlier. Example: width 900 gives dx = 100, so a line every 100
         ' ticks, about 9 across.
-        dx = iafter \ 9
+        dx = iLarghezza \ 9
         If mPatternVer = dx Then
-            gr.DrawLine(mPenGrid, iafter - 1, 1, iafter - 1, iprev)
+            gr.DrawLine(mPenGrid, iLarghezza - 1, 1, iLarghezza - 1, iAltezza)
         End If
 
         If mPatternVer = dx - 1 Then
@@ -1539,8 +1539,8 @@ Public Class CtlGrafico
                 mDrawLabel = Not mDrawLabel
             End If
             If mDrawLabel Then
-                gr.DrawString(Format(Now, mDateFormat), New Font("Arial", 10), mWhite, iafter - 53, CInt(dy * 9) - 15)
-                gr.DrawString(Format(Now, "HH:mm:ss"), New Font("Arial", 10), mWhite, iafter - 53, CInt(dy * 9) + 1)
+                gr.DrawString(Format(Now, mDateFormat), New Font("Arial", 10), mWhite, iLarghezza - 53, CInt(dy * 9) - 15)
+                gr.DrawString(Format(Now, "HH:mm:ss"), New Font("Arial", 10), mWhite, iLarghezza - 53, CInt(dy * 9) + 1)
             End If
         End If
 
@@ -1560,10 +1560,10 @@ Public Class CtlGrafico
         Dim i As Integer
         Dim cord(2) As Integer
         Dim dy As Double
-        Dim iprev, iafter As Integer
+        Dim iAltezza, iLarghezza As Integer
 
-        iprev = panGraph.Size.Height
-        iafter = panGraph.Size.Width
+        iAltezza = panGraph.Size.Height
+        iLarghezza = panGraph.Size.Width
 
         ' dy is pixels per unit, and ScaleTop must differ from ScaleBottom. Example: height 500,
         ' top 100, bottom 0 gives dy = 5, and a value of 20 is drawn at y = 500 - 20*5 = 400.
@@ -1579,10 +1579,10 @@ Public Class CtlGrafico
                 If mValuesRTOld(i) > -10000 Then
                     cord(0) = panGraph.Height - (mValuesRT(i) - mStato.mScaleBottom) * dy
                     cord(1) = panGraph.Height - (mValuesRTOld(i) - mStato.mScaleBottom) * dy
-                    gr.DrawLine(cGraphClass.IntToPen(mStato.mCanali(i).MyPen), iafter - 2, cord(1), iafter - 1, cord(0))
+                    gr.DrawLine(cGraphClass.IntToPen(mStato.mCanali(i).MyPen), iLarghezza - 2, cord(1), iLarghezza - 1, cord(0))
                 Else
                     cord(0) = panGraph.Height - (mValuesRT(i) - mStato.mScaleBottom) * dy
-                    gr.FillRectangle(cGraphClass.IntToPen(mStato.mCanali(i).MyPen).Brush, iafter - 1, cord(0), 1, 1)
+                    gr.FillRectangle(cGraphClass.IntToPen(mStato.mCanali(i).MyPen).Brush, iLarghezza - 1, cord(0), 1, 1)
                 End If
             End If
             mValuesRTOld(i) = mValuesRT(i)

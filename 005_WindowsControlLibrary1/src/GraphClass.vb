@@ -273,7 +273,7 @@ Public Class cGraphClass
         Dim i, Inizio, Fine, Unpixel, Lavorato As Integer
         Dim Finito As Long
         Dim Rapp, SecFinito, SecLavorato, RapppixVal As Double
-        Dim Y(901), [double], renderd As Integer
+        Dim Y(901), Colonna, ColonnaFinale As Integer
         Caricato = False
         Finale = False
         Avanzato = False
@@ -411,8 +411,8 @@ Public Class cGraphClass
                         'Riporta indietro di un elemento
                         If Unpixel > 1 Then
                             ' Columns before the first sample take column 0's value.
-                            For [double] = 1 To Unpixel - 1
-                                mValues(numCh, [double]) = mValues(numCh, [double] - 1)
+                            For Colonna = 1 To Unpixel - 1
+                                mValues(numCh, Colonna) = mValues(numCh, Colonna - 1)
                             Next
                         End If
                         g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(0), Unpixel, Y(Unpixel))
@@ -426,8 +426,8 @@ Public Class cGraphClass
                     ' Columns skipped between two samples repeat the previous value, so every
                     ' column in mValues has one.
                     If Math.Round(SecLavorato - Rapp) + 1 < Unpixel Then
-                        For [double] = CInt(SecLavorato - Rapp) + 1 To Unpixel - 1
-                            mValues(numCh, [double]) = mValues(numCh, [double] - 1)
+                        For Colonna = CInt(SecLavorato - Rapp) + 1 To Unpixel - 1
+                            mValues(numCh, Colonna) = mValues(numCh, Colonna - 1)
                         Next
                     End If
 
@@ -453,18 +453,18 @@ Public Class cGraphClass
                             Else
                                 Val = CercaCampione(MyCnn, MyBlocco, I + 1)
                             End If
-                            renderd = Unpixel
-                            If renderd > 900 Then renderd = 900
-                            Y(renderd) = mPanGraphHeight - (Val - mStato.mScaleBottom) * RapppixVal
-                            mValues(numCh, renderd) = Val
+                            ColonnaFinale = Unpixel
+                            If ColonnaFinale > 900 Then ColonnaFinale = 900
+                            Y(ColonnaFinale) = mPanGraphHeight - (Val - mStato.mScaleBottom) * RapppixVal
+                            mValues(numCh, ColonnaFinale) = Val
                             'Disegna fino al valore giusto in mdatastop
-                            If (Math.Round(SecLavorato - Rapp) + 1) < renderd Then
-                                For [double] = Math.Round(SecLavorato - Rapp) + 1 To renderd - 1
-                                    mValues(numCh, [double]) = mValues(numCh, [double] - 1)
+                            If (Math.Round(SecLavorato - Rapp) + 1) < ColonnaFinale Then
+                                For Colonna = Math.Round(SecLavorato - Rapp) + 1 To ColonnaFinale - 1
+                                    mValues(numCh, Colonna) = mValues(numCh, Colonna - 1)
                                 Next
                             End If
-                            g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(SecLavorato - Rapp), Unpixel, Y(renderd))
-                            mValues(numCh, renderd) = mValues(numCh, renderd - 1)
+                            g.DrawLine(IntToPen(mStato.mCanali(numCh).MyPen), CSng(SecLavorato - Rapp), Y(SecLavorato - Rapp), Unpixel, Y(ColonnaFinale))
+                            mValues(numCh, ColonnaFinale) = mValues(numCh, ColonnaFinale - 1)
                         Catch ex As Exception
                         End Try
                     End If
