@@ -80,13 +80,13 @@ Partial Public Class cGestioneAllarmi
         Get
             ' Reading the property clears the flag, so each change is reported to only one
             ' reader.
-            Dim myQueue As Boolean = mCambiataListaAttivi
+            Dim myFlag As Boolean = mCambiataListaAttivi
             mMutAtt.WaitOne()
             If mCambiataListaAttivi = True Then
                 mCambiataListaAttivi = False
             End If
             mMutAtt.ReleaseMutex()
-            Return myQueue
+            Return myFlag
         End Get
         Set(ByVal value As Boolean)
             mCambiataListaAttivi = value
@@ -95,13 +95,13 @@ Partial Public Class cGestioneAllarmi
     Public Property NuovoAllarme() As Boolean
         Get
             ' Same read-and-clear rule as CambiataListaAttivi.
-            Dim myQueue As Boolean = mNuovoAllarme
+            Dim myFlag As Boolean = mNuovoAllarme
             mMutNewAl.WaitOne()
             If mNuovoAllarme = True Then
                 mNuovoAllarme = False
             End If
             mMutNewAl.ReleaseMutex()
-            Return myQueue
+            Return myFlag
         End Get
         Set(ByVal value As Boolean)
             mMutNewAl.WaitOne()

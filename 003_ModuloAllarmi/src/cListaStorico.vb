@@ -7,7 +7,7 @@ Public Class cListaStorico
     Private mFine As Date
     Private mIngresso As String
     Private mAllarme As String
-    Private tempInt As Integer = 1
+    Private mProssimoID As Integer = 1
     Private mSort As String
     Private mTutti As String
 
@@ -60,10 +60,10 @@ Public Class cListaStorico
 
     Public Overrides Function CaricaDati() As Boolean
         Dim ris As Boolean = True
-        tempInt = 1
+        mProssimoID = 1
 
         Dim comando As String
-        Dim ing, all As String
+        Dim strInizio, strFine As String
         Dim isIng, isAll As String
         isIng = ""
         isAll = ""
@@ -76,10 +76,10 @@ Public Class cListaStorico
             isAll = "' and SA_TipoAll='" & Replace(mAllarme, "'", "''")
         End If
 
-        ing = MyClass.mInizio.ToString("yyyy-dd-MM HH:mm:ss").Replace(".", ":")
-        all = MyClass.mFine.ToString("yyyy-dd-MM HH:mm:ss").Replace(".", ":")
+        strInizio = MyClass.mInizio.ToString("yyyy-dd-MM HH:mm:ss").Replace(".", ":")
+        strFine = MyClass.mFine.ToString("yyyy-dd-MM HH:mm:ss").Replace(".", ":")
 
-        comando = "SELECT SA_DataOra,SA_IDIngresso,SA_TipoAll,SA_DataOraAcc,SA_DataOraFine,SA_Codice,SA_Descr,US_Nome,SA_Note FROM StoricoAllarmi inner join Utenti on SA_Utente=US_ID where SA_DataOra >= '" & ing & "' and SA_DataOra<= ' " & all & isIng & isAll & "' " & mSort
+        comando = "SELECT SA_DataOra,SA_IDIngresso,SA_TipoAll,SA_DataOraAcc,SA_DataOraFine,SA_Codice,SA_Descr,US_Nome,SA_Note FROM StoricoAllarmi inner join Utenti on SA_Utente=US_ID where SA_DataOra >= '" & strInizio & "' and SA_DataOra<= ' " & strFine & isIng & isAll & "' " & mSort
         SelectQuery = comando
         ris = MyBase.CaricaDati
         Return ris
@@ -99,7 +99,7 @@ Public Class cListaStorico
         With p
             'una volta giunto qui, i campi vengono riempiti
 
-            .ID = tempInt
+            .ID = mProssimoID
             .TempoInizio = myRow("SA_DataOra")
             .Ingresso = myRow("SA_IDIngresso").ToString.Trim
             .TipoAllarme = StringToAllarm(myRow("SA_TipoAll").ToString.Trim)
@@ -134,7 +134,7 @@ Public Class cListaStorico
                 .Note = myRow("SA_Note").ToString.Trim
             End If
 
-            tempInt += 1
+            mProssimoID += 1
 
         End With
     End Sub
