@@ -1461,7 +1461,7 @@ Partial Public Class cGestioneAllarmi
     End Function
 
 
-#Region "Revisione 3.3 Bug 1129 stato allarmi "
+#Region "Stato allarmi"
     Public Function IsAllarm(ByVal iId As String) As Boolean
         Dim myreturn As Boolean = False
         If MyBase.Tipi.Contains(iId) Then
@@ -1577,7 +1577,7 @@ Partial Public Class cGestioneAllarmi
         Return myreturn
     End Function
 #End Region
-#Region "REVISIONE 3.5 Bug 1335"
+#Region "Ripetizioni allarme"
     Public Function ControllaRipetizioni(ByRef MyIngAll As cIngAll) As Boolean
         Dim myreturn As Boolean = True
         'errore com come allarme indep!
