@@ -141,18 +141,14 @@ Public Class cGraphClass
     ''' <returns>Penna ottenuta dalla conversione</returns>
     Public Shared Function IntToPen(ByVal MyInt As Integer) As Pen
         ' Each call returns a new Pen, which the caller has to dispose.
-        Dim A As Pen
-        A = New Pen(Color.FromArgb(MyInt))
-        Return A
+        Return New Pen(Color.FromArgb(MyInt))
     End Function
 
     ''' <summary>Trasforma una penna in un intero</summary>
     ''' <param name="MyPen">Penna da trasformare</param>
     ''' <returns>Intero associato alla penna</returns>
     Public Shared Function PenToInt(ByVal MyPen As Pen) As Integer
-        Dim A As Integer
-        A = MyPen.Color.ToArgb()
-        Return A
+        Return MyPen.Color.ToArgb()
     End Function
 
     ''' <summary>

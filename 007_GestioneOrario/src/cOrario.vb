@@ -64,9 +64,7 @@ Imports System.Collections.Specialized
     End Function
 
     Public Function ReperibileAdesso() As Boolean
-        Dim mAdesso As Date = Now
-
-        Return Reperibile(mAdesso)
+        Return Reperibile(Now)
     End Function
 
     Public Function CloneMe() As Object Implements System.ICloneable.Clone
