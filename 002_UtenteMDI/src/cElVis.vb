@@ -249,7 +249,7 @@ Public Class cVis
                     If mAbilitaVisPers Then
                         par.Value = CInt(mUtente.ID)
                     Else
-                        par.Value = CInt(1)
+                        par.Value = 1
                     End If
                     par = comm.Parameters.Add("@ID", SqlDbType.VarChar, 50)
                     par.Value = deInt.ID
