@@ -466,13 +466,13 @@ Partial Public Class AllarmiAttivi
             If bNote Then
               ID = -1
               bEseguito = True
-              Dim robba(4) As Object
-              robba(0) = Riga.Cells(3).Text
-              robba(1) = Riga.Cells(4).Text
-              robba(2) = CType(Riga.Cells(1).Text, Integer)
-              robba(3) = mUt
-              robba(4) = ""
-              ID = mGC.InserisciComando(cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, robba)
+              Dim ParametriComando(4) As Object
+              ParametriComando(0) = Riga.Cells(3).Text
+              ParametriComando(1) = Riga.Cells(4).Text
+              ParametriComando(2) = CType(Riga.Cells(1).Text, Integer)
+              ParametriComando(3) = mUt
+              ParametriComando(4) = ""
+              ID = mGC.InserisciComando(cComando.TIPO_COMANDO.TC_ACCETTAZIONE_ALLARME, ParametriComando)
 
             End If
           End If

@@ -230,7 +230,7 @@ Partial Class RTGraphCtl
         End Try
     End Function
 
-    Private Function VisualizzaGrafico(ByVal par As Boolean) As Boolean
+    Private Function VisualizzaGrafico(ByVal Print As Boolean) As Boolean
 
         ' The sizes are never zero here because ControllaDimensioni substitutes defaults. A
         ' zero-size Bitmap would throw.
@@ -239,7 +239,7 @@ Partial Class RTGraphCtl
 
             DisegnaGriglia(g)
 
-            VisualizzaGrafico = DisegnaGrafico(g, par)
+            VisualizzaGrafico = DisegnaGrafico(g, Print)
 
         End Using
         ' Graph.ashx serves this chart, and Scala.ashx the scale of the same state, from the session.
@@ -307,15 +307,15 @@ Partial Class RTGraphCtl
 
     Private Function DisegnaGrafico(ByVal g As Graphics, ByVal Print As Boolean) As Boolean
         Dim DB As New StruttureDati.cBlocco
-        Dim tmp As String
-        Dim temp As String
+        Dim StrFine As String
+        Dim StrInizio As String
 
         ' In .NET ":" in a custom format is the culture's time separator. The Replace turns a "."
         ' separator back into ":". The day comes before the month in this format.
-        temp = MyState.mDataInizio.ToString("yyyy-dd-MM HH:mm:ss")
-        temp = temp.Replace(".", ":")
-        tmp = MyState.mDataFine.ToString("yyyy-dd-MM HH:mm:ss")
-        tmp = tmp.Replace(".", ":")
+        StrInizio = MyState.mDataInizio.ToString("yyyy-dd-MM HH:mm:ss")
+        StrInizio = StrInizio.Replace(".", ":")
+        StrFine = MyState.mDataFine.ToString("yyyy-dd-MM HH:mm:ss")
+        StrFine = StrFine.Replace(".", ":")
         DisegnaGrafico = True
 
         ' The alarm legends split the graph width equally with integer division. For example,
@@ -446,8 +446,8 @@ Partial Class RTGraphCtl
                     Dim Blocchi As New DataTable
                     Dim da As New SqlClient.SqlDataAdapter("Select * from dbo.Blocchi where IDCanale=@IDCanale and dateadd(second,TempoCampionamento*(NumMisure-1),TempoInizio)>=@Inizio and TempoInizio<=@Fine order by TempoInizio", MyConn)
                     da.SelectCommand.Parameters.AddWithValue("@IDCanale", MyState.mCanali(j).Nome & "")
-                    da.SelectCommand.Parameters.AddWithValue("@Inizio", temp)
-                    da.SelectCommand.Parameters.AddWithValue("@Fine", tmp)
+                    da.SelectCommand.Parameters.AddWithValue("@Inizio", StrInizio)
+                    da.SelectCommand.Parameters.AddWithValue("@Fine", StrFine)
                     da.Fill(Blocchi)
                     For Each Row As DataRow In Blocchi.Rows
                         DB.InizioMisure = Row("TempoInizio")

@@ -366,7 +366,7 @@ Public Class WebGraphControl
     ''' Draws the grid and trend into one bitmap, publishes it as an image, passes the zoom and
     ''' start to the script, and saves the state. Print hides the per-channel value labels.
     ''' </summary>
-    Private Function VisualizzaGrafico(ByVal par As Boolean) As Boolean
+    Private Function VisualizzaGrafico(ByVal Print As Boolean) As Boolean
         ' Sizes come from ControllaDimensioni, which must run first, because with zero sizes the
         ' Bitmap constructor throws.
         Dim tempBm As Bitmap = New Bitmap(Me.tempPanGraphWidth, Me.tempPanGraphHeight)
@@ -378,7 +378,7 @@ Public Class WebGraphControl
             Me.DisegnaGriglia(g)
 
             'Grafico
-            tempOk = Me.DisegnaGrafico(g, par)
+            tempOk = Me.DisegnaGrafico(g, Print)
 
             'Salva il grafico come immagine temporanea in una dir publica
             Dim ri As Integer = MyRand.Next
@@ -530,8 +530,8 @@ Public Class WebGraphControl
         Dim Blocco As New StruttureDati.cBlocco
         Dim tempNumBlocchi, tempTempo As Integer
         Dim tempQuery As String
-        Dim tempMacro, tempMicro As Integer
-        Dim tempStrMacro, tempStr As String
+        Dim tempNumCanale, tempCanale As Integer
+        Dim tempIndirizzo, tempStr As String
         ' Year-day-month order, with the time separator forced to ":" (in a custom format ":"
         ' stands for the culture's separator, which can be "."). The value goes to SQL Server as
         ' text, so it is parsed under the connection's date format, and this order must match that
@@ -632,24 +632,24 @@ Public Class WebGraphControl
                 Exit Function
             End Try
 
-            For tempMicro = 0 To Me.MyState.mNumCanali - 1
+            For tempCanale = 0 To Me.MyState.mNumCanali - 1
                 Try
                     'Reset dei valori letti precedentemente
                     For tempTempo = 0 To 900
-                        Me.mGraphClass.mValues(tempMicro, tempTempo) = -10000
+                        Me.mGraphClass.mValues(tempCanale, tempTempo) = -10000
                     Next
                     Dim myDs As New DataSet()
                     Dim myDap As New SqlClient.SqlDataAdapter()
 
                     If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_INDCAN Then
-                        tempStr = Me.MyState.mCanali(tempMicro).Nome
+                        tempStr = Me.MyState.mCanali(tempCanale).Nome
                         ' Nome must have the form "address - number". The character before the
                         ' dash and the one after it are dropped. Example: "A1 - 3" gives address
                         ' "A1" and channel 3. Without a dash IndexOf returns -1, Substring throws,
                         ' and only this channel fails.
                         tempInt = tempStr.IndexOf("-")
-                        tempStrMacro = tempStr.Substring(0, tempInt - 1)
-                        tempMacro = CInt(tempStr.Substring(tempInt + 2, tempStr.Length - tempInt - 2))
+                        tempIndirizzo = tempStr.Substring(0, tempInt - 1)
+                        tempNumCanale = CInt(tempStr.Substring(tempInt + 2, tempStr.Length - tempInt - 2))
 
                         'Creo una strringa ed un command - metodo corretto di eseguire il codice
                         tempQuery = "Select * from dbo.Blocchi where Indirizzo=@Indirizzo" & _
@@ -663,11 +663,11 @@ Public Class WebGraphControl
                     End If
                     myDap.SelectCommand = New SqlClient.SqlCommand(tempQuery, Mycn)
                     If MyState.mTipoCerca = CtlState.TIPO_CERCA.TC_INDCAN Then
-                        myDap.SelectCommand.Parameters.AddWithValue("@Indirizzo", tempStrMacro)
-                        myDap.SelectCommand.Parameters.AddWithValue("@NumCanale", CStr(tempMacro))
+                        myDap.SelectCommand.Parameters.AddWithValue("@Indirizzo", tempIndirizzo)
+                        myDap.SelectCommand.Parameters.AddWithValue("@NumCanale", CStr(tempNumCanale))
                     Else
                         ' Appending "" turns a Nothing name into an empty string.
-                        myDap.SelectCommand.Parameters.AddWithValue("@IDCanale", Me.MyState.mCanali(tempMicro).Nome & "")
+                        myDap.SelectCommand.Parameters.AddWithValue("@IDCanale", Me.MyState.mCanali(tempCanale).Nome & "")
                     End If
                     myDap.SelectCommand.Parameters.AddWithValue("@Inizio", tempInizio)
                     myDap.SelectCommand.Parameters.AddWithValue("@Fine", tempFine)
@@ -688,10 +688,10 @@ Public Class WebGraphControl
                         ' block. When no block is found, Unita is left unchanged.
                         If tempInt >= myDs.Tables("Blocchi").Rows.Count - 2 Then mUM = Trim(Row("UM"))
                         'Modifica la M.U. in funzione dell'ultimo blocco caricato
-                        Me.MyState.mCanali(tempMicro).Unita = mUM
+                        Me.MyState.mCanali(tempCanale).Unita = mUM
 
-                        'Manda la classe che si occupa di disegnare x il canale tempMicro
-                        mGraphClass.DisegnaBlocco(g, Mycn, Blocco, tempMicro)
+                        'Manda la classe che si occupa di disegnare x il canale tempCanale
+                        mGraphClass.DisegnaBlocco(g, Mycn, Blocco, tempCanale)
                         tempInt += 1
                     Next
 
@@ -701,20 +701,20 @@ Public Class WebGraphControl
                     ' so a position in the string is a slot index. Example: "12.5;;13;" covers
                     ' slots 0–2 with slot 1 empty.
                     For tempPasso As Integer = 0 To 900
-                        If mGraphClass.mValues(tempMicro, tempPasso) > -10000 Then
-                            ' And evaluates both sides, so mEtichette(tempMicro) must be set even
+                        If mGraphClass.mValues(tempCanale, tempPasso) > -10000 Then
+                            ' And evaluates both sides, so mEtichette(tempCanale) must be set even
                             ' when value labels are off.
-                            If Me.MyState.mValoriEtichette And Me.MyState.mEtichette(tempMicro).Tipi.Count > 0 Then
+                            If Me.MyState.mValoriEtichette And Me.MyState.mEtichette(tempCanale).Tipi.Count > 0 Then
 
-                                tempLab += Me.MyState.mEtichette(tempMicro).Etichetta(mGraphClass.mValues(tempMicro, tempPasso))
+                                tempLab += Me.MyState.mEtichette(tempCanale).Etichetta(mGraphClass.mValues(tempCanale, tempPasso))
                             Else
-                                tempLab += mGraphClass.mValues(tempMicro, tempPasso).ToString
+                                tempLab += mGraphClass.mValues(tempCanale, tempPasso).ToString
                             End If
                         End If
                         tempLab += ";"
                     Next
 
-                    Select Case tempMicro
+                    Select Case tempCanale
                         Case 0 : Me.GraphScript.Ch1Values = tempLab
                         Case 1 : Me.GraphScript.Ch2Values = tempLab
                         Case 2 : Me.GraphScript.Ch3Values = tempLab
@@ -725,56 +725,56 @@ Public Class WebGraphControl
                     mExMessage = ex.Message
                 End Try
 
-                Select Case tempMicro
+                Select Case tempCanale
                     Case 0
-                        pCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        pCh1.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lCh1.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
+                        pCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        pCh1.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lCh1.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
                         If Print Then
                             lCh1.Visible = False
                         Else
                             lCh1.Visible = True
                         End If
-                        lNameCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lNameCh1.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lUnitCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lUnitCh1.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lNameCh1.Text = Me.MyState.mCanali(tempMicro).Nome
-                        lUnitCh1.Text = Me.MyState.mCanali(tempMicro).Unita
+                        lNameCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lNameCh1.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lUnitCh1.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lUnitCh1.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lNameCh1.Text = Me.MyState.mCanali(tempCanale).Nome
+                        lUnitCh1.Text = Me.MyState.mCanali(tempCanale).Unita
                     Case 1
-                        pCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        pCh2.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lCh2.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
+                        pCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        pCh2.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lCh2.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
                         If Print Then
                             lCh2.Visible = False
                         Else
                             lCh2.Visible = True
                         End If
-                        lNameCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lNameCh2.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lUnitCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lUnitCh2.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lNameCh2.Text = Me.MyState.mCanali(tempMicro).Nome
-                        lUnitCh2.Text = Me.MyState.mCanali(tempMicro).Unita
+                        lNameCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lNameCh2.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lUnitCh2.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lUnitCh2.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lNameCh2.Text = Me.MyState.mCanali(tempCanale).Nome
+                        lUnitCh2.Text = Me.MyState.mCanali(tempCanale).Unita
                     Case 2
-                        pCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        pCh3.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lCh3.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
+                        pCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        pCh3.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lCh3.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
                         If Print Then
                             lCh3.Visible = False
                         Else
                             lCh3.Visible = True
                         End If
 
-                        lNameCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lNameCh3.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lUnitCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempMicro).MyPen).Color
-                        lUnitCh3.ToolTip = Me.MyState.mCanali(tempMicro).Descrizione
-                        lNameCh3.Text = Me.MyState.mCanali(tempMicro).Nome
-                        lUnitCh3.Text = Me.MyState.mCanali(tempMicro).Unita
+                        lNameCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lNameCh3.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lUnitCh3.BackColor = WindowsControlLibrary1.cGraphClass.IntToPen(Me.MyState.mCanali(tempCanale).MyPen).Color
+                        lUnitCh3.ToolTip = Me.MyState.mCanali(tempCanale).Descrizione
+                        lNameCh3.Text = Me.MyState.mCanali(tempCanale).Nome
+                        lUnitCh3.Text = Me.MyState.mCanali(tempCanale).Unita
                 End Select
 
             Next
@@ -898,10 +898,10 @@ Public Class WebGraphControl
         Dim tempDataInizio As Date
         Dim tempInd() As Integer = {1, 1, 1}
         Dim tempSelect As String
-        Dim tempPeriodo As Integer
+        Dim tempTrend As Integer
         Dim tempInt As Integer
         Dim Strs As String
-        Dim tempCan As String = "", tempHar As String = ""
+        Dim tempCondCanali As String = "", tempCondTempo As String = ""
         Dim tempOk As Boolean = True
         Dim tempStrInizio, tempStrFine As String
 
@@ -925,7 +925,7 @@ Public Class WebGraphControl
                 tempStrFine = Format(tempDataFine, "yyyy-dd-MM HH:mm:ss")
                 tempStrFine = tempStrFine.Replace(".", ":")
 
-                tempHar = " and dateadd(second,blocchi.TempoCampionamento*(Misure.IndiceBlocco-1),Blocchi.TempoInizio)>=@Inizio" & _
+                tempCondTempo = " and dateadd(second,blocchi.TempoCampionamento*(Misure.IndiceBlocco-1),Blocchi.TempoInizio)>=@Inizio" & _
                     " and dateadd(second,blocchi.TempoCampionamento*(Misure.IndiceBlocco-1),Blocchi.TempoInizio)<=@Fine "
 
                 Select Case Me.MyState.mNumCanali
@@ -933,11 +933,11 @@ Public Class WebGraphControl
                         ' With no channels the report gets no data source and no summary.
                         Return tempOk
                     Case 1
-                        tempCan = "IDCanale=@Can0 And "
+                        tempCondCanali = "IDCanale=@Can0 And "
                     Case 2
-                        tempCan = "((IDCanale=@Can0) or (IDCanale=@Can1)) And "
+                        tempCondCanali = "((IDCanale=@Can0) or (IDCanale=@Can1)) And "
                     Case 3
-                        tempCan = "((IDCanale=@Can0) or (IDCanale=" & _
+                        tempCondCanali = "((IDCanale=@Can0) or (IDCanale=" & _
                             "@Can1) or (IDCanale=@Can2)) And "
                 End Select
                 ' Sample time is the block start plus TempoCampionamento*(IndiceBlocco-1) seconds,
@@ -945,7 +945,7 @@ Public Class WebGraphControl
                 ' 10:00:10. Both ends of the range are included, and rows of all channels come
                 ' mixed, ordered by time.
                 tempSelect = "select Tempo = dateadd(second,blocchi.TempoCampionamento*(Misure.IndiceBlocco-1),Blocchi.TempoInizio), Valore, IDCanale  from Blocchi inner join Misure on " & _
-                tempCan & " Blocchi.NumBlocco=Misure.NumBlocco " & tempHar & " order by Tempo"
+                tempCondCanali & " Blocchi.NumBlocco=Misure.NumBlocco " & tempCondTempo & " order by Tempo"
 
                 Dim myDs As New DataSet()
                 Dim myDap As New SqlClient.SqlDataAdapter(tempSelect, Mycn)
@@ -1043,12 +1043,12 @@ Public Class WebGraphControl
         Strs = ""
         ' Strs is never empty here, so ", " comes before every trend entry, including the first.
         Strs = mDal & Format(tempDataInizio, mDateFormat & " HH:mm:ss") & mAl & Format(tempDataFine, mDateFormat & " HH:mm:ss")
-        For tempPeriodo = 0 To Me.MyState.mNumCanali - 1
+        For tempTrend = 0 To Me.MyState.mNumCanali - 1
             If Strs <> "" Then Strs += ", "
-            If Me.MyState.mCanali(tempPeriodo).Unita = "" Then
-                Strs += "Trend " & CStr(tempPeriodo + 1) & ": " & Me.MyState.mCanali(tempPeriodo).Nome & " "
+            If Me.MyState.mCanali(tempTrend).Unita = "" Then
+                Strs += "Trend " & CStr(tempTrend + 1) & ": " & Me.MyState.mCanali(tempTrend).Nome & " "
             Else
-                Strs += "Trend " & CStr(tempPeriodo + 1) & ": " & Me.MyState.mCanali(tempPeriodo).Nome & " (" & Me.MyState.mCanali(tempPeriodo).Unita & ") "
+                Strs += "Trend " & CStr(tempTrend + 1) & ": " & Me.MyState.mCanali(tempTrend).Nome & " (" & Me.MyState.mCanali(tempTrend).Unita & ") "
             End If
         Next
         crAll.SummaryInfo.ReportComments = Strs
