@@ -78,8 +78,7 @@ Partial Public Class AllarmiAttivi
       Request.AppendLine("$get('" & UpdateProgress1.ClientID & "').style.display = 'none';")
       Request.AppendLine("}")
       Request.AppendLine("}")
-      Dim s As String = Request.ToString
-      cs.RegisterStartupScript(Me.GetType, "MyRequest", s, True)
+      cs.RegisterStartupScript(Me.GetType, "MyRequest", Request.ToString, True)
     End If
 
 
@@ -277,24 +276,21 @@ Partial Public Class AllarmiAttivi
 #Region "I Web Part"
   Public Property CatalogIconImageUrl() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.CatalogIconImageUrl
     Get
-      Dim s As String = ""
-      Return s
+      Return ""
     End Get
     Set(ByVal Value As String)
     End Set
   End Property
   Public Property Description() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.Description
     Get
-      Dim s As String = ""
-      Return s
+      Return ""
     End Get
     Set(ByVal Value As String)
     End Set
   End Property
   Public ReadOnly Property Subtitle() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.Subtitle
     Get
-      Dim s As String = ""
-      Return s
+      Return ""
     End Get
   End Property
   Public Property Title() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.Title
@@ -306,16 +302,14 @@ Partial Public Class AllarmiAttivi
   End Property
   Public Property TitleIconImageUrl() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.TitleIconImageUrl
     Get
-      Dim s As String = ""
-      Return s
+      Return ""
     End Get
     Set(ByVal Value As String)
     End Set
   End Property
   Public Property TitleUrl() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.TitleUrl
     Get
-      Dim s As String = ""
-      Return s
+      Return ""
     End Get
     Set(ByVal Value As String)
     End Set

@@ -231,8 +231,7 @@ Partial Public Class RiepilogoIngressi
 
     Property Description() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.Description
         Get
-            Dim S As String = ""
-            Return S
+            Return ""
         End Get
         Set(ByVal Value As String)
         End Set
@@ -240,8 +239,7 @@ Partial Public Class RiepilogoIngressi
 
     ReadOnly Property Subtitle() As String Implements System.Web.UI.WebControls.WebParts.IWebPart.Subtitle
         Get
-            Dim S As String = ""
-            Return S
+            Return ""
         End Get
     End Property
 
