@@ -228,9 +228,9 @@ Partial Public Class AllarmiAttivi
               bCond = False
               s = s & "where "
               ' Single quotes are doubled because the ID is placed inside the SQL text.
-              strCond = "[AA_IDIngresso]='" & Replace(CStr(curIng.ID), "'", "''") & "'"
+              strCond = "[AA_IDIngresso]='" & Replace(curIng.ID, "'", "''") & "'"
             Else
-              strCond = strCond & " or [AA_IDIngresso]='" & Replace(CStr(curIng.ID), "'", "''") & "'"
+              strCond = strCond & " or [AA_IDIngresso]='" & Replace(curIng.ID, "'", "''") & "'"
             End If
           End If
         Next

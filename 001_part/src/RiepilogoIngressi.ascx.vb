@@ -53,7 +53,7 @@ Partial Public Class RiepilogoIngressi
         ' rebuilt.
         If NumCanali > 0 Then
             NumSottoscala = Math.Sqrt(NumCanali)
-            NumObj0 = CInt(Math.Floor(CDbl(NumSottoscala)))
+            NumObj0 = CInt(Math.Floor(NumSottoscala))
             If NumSottoscala = NumObj0 Then
                 mColumns = NumObj0
             Else
@@ -270,7 +270,7 @@ Partial Public Class RiepilogoIngressi
         Get
             ' Any exception is swallowed, and the default Unit is returned instead.
             Try
-                Return CType(MyTable.Width, System.Web.UI.WebControls.Unit)
+                Return MyTable.Width
             Catch ex As System.Exception
 
             End Try
@@ -299,7 +299,7 @@ Partial Public Class RiepilogoIngressi
     <System.Web.UI.WebControls.WebParts.Personalizable(), System.Web.UI.WebControls.WebParts.WebBrowsable()> Property Height() As System.Web.UI.WebControls.Unit
         Get
             Try
-                Return CType(MyTable.Height, System.Web.UI.WebControls.Unit)
+                Return MyTable.Height
             Catch ex As System.Exception
 
             End Try

@@ -32,7 +32,7 @@ Partial Public Class ChangePassword
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         MyMaster = CType(Master, MasterLogin)
 
-        If Not CType(MyMaster.MyGlobal.mLang, ClassiBase.cLanguage) Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
+        If Not MyMaster.MyGlobal.mLang Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
     End Sub
 
     Protected Sub Page_LoadComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LoadComplete
@@ -77,7 +77,7 @@ Partial Public Class ChangePassword
             If MyUtente.IntervalloScadenza > 0 Then MyUtente.TempoScadenza = Now.AddDays(MyUtente.IntervalloScadenza)
             MyUtente.Modificato = True
 
-            If Not CType(MyMaster.MyGlobal.mLang, ClassiBase.cLanguage) Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
+            If Not MyMaster.MyGlobal.mLang Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
 
             If Not MyMaster.MyGlobal.ListaUtenti.ModificaPassword(MyUtente) Then
                 MyMaster.MyGlobal.VisMess(mErrCambiaPass & MyMaster.MyGlobal.ListaUtenti.ExMessage, Me.GetType, Page)

@@ -82,7 +82,7 @@ Partial Public Class StatoManutenzione
                 If MyMaster.MyGlobal.gAbUtenti Then
                     ' Only levels above LU_OPERATORE may open the state change; without user
                     ' management the button is always enabled.
-                    If CType(MyMaster.MyGlobal.gUtente.Livello, GestioneUtenti.cUtente.LIVELLO_UTENTE) > GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
+                    If MyMaster.MyGlobal.gUtente.Livello > GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
                         bModStato.Enabled = True
                     Else
                         bModStato.Enabled = False
@@ -137,13 +137,13 @@ Partial Public Class StatoManutenzione
         If Not ddlTipoSonda.Text.Trim = mTutti Then
             ' Item 0 is the "all" entry, so the list index is one above the type code: index 1
             ' filters SN_TipoSonda=0.
-            mTipoFind = " and SN_TipoSonda=" & CInt(ddlTipoSonda.SelectedIndex - 1) & " "
+            mTipoFind = " and SN_TipoSonda=" & (ddlTipoSonda.SelectedIndex - 1) & " "
         End If
         If ddlID.Text.Trim = mTutti Then
             If MyMaster.MyGlobal.gAbGruppi Then
                 ' The ID restriction is built only when this condition holds; otherwise no ID
                 ' condition is added and every sensor in the range is listed.
-                If Not (CType(MyMaster.MyGlobal.gUtente, GestioneUtenti.cUtente).Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo) Then
+                If Not (MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo) Then
                     mListaIngressi.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                     mListaIngressi.CaricaDati()
                     For Each mT In mListaIngressi.Tipi.Values

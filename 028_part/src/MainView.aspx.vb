@@ -221,7 +221,7 @@ Public Class MainView
         provider = System.Web.UI.WebControls.WebParts.PersonalizationAdministration.Provider
         Dim _type As Type = provider.GetType()
         Dim _flds As System.Reflection.FieldInfo = _type.GetField("_connectionString", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.IgnoreCase Or System.Reflection.BindingFlags.NonPublic)
-        _flds.SetValue(provider, CStr(MyMaster.MyGlobal.gConnStrConf))
+        _flds.SetValue(provider, MyMaster.MyGlobal.gConnStrConf)
     End Sub
 
     Protected Sub WebPartManager1_WebPartsConnecting(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.WebParts.WebPartConnectionsCancelEventArgs) Handles WebPartManager1.WebPartsConnecting
