@@ -463,18 +463,18 @@ Partial Class Main
     End Sub
 
     Private Sub CambiaArchivio()
-        Dim tmpNome As String
+        Dim NomeArchivio As String
         Dim myTime As Date
         If mCambiaArchivio Then Exit Sub
         mCambiaArchivio = True
         MyGraph.PubCaricaStato()
 
 
-        tmpNome = ddlArchivio.SelectedItem.ToString
-        mArchive = tmpNome
+        NomeArchivio = ddlArchivio.SelectedItem.ToString
+        mArchive = NomeArchivio
         ' The first list entry is the live database name. Choosing it leaves the connection string
         ' as it is. Any other name replaces every occurrence of that name in it.
-        mMyConnStr = MyMaster.MyGlobal.gConnStr.Replace("CEAMTF", tmpNome)
+        mMyConnStr = MyMaster.MyGlobal.gConnStr.Replace("CEAMTF", NomeArchivio)
 
         myTime = Now
 
@@ -483,21 +483,21 @@ Partial Class Main
             ' "240315103000" the text becomes "15/03/24 10:30:00", parsed with the current
             ' culture. A name shorter than 19 characters, such as the first list entry, or an
             ' unparseable result throws and leaves myTime at Now.
-            Dim Svec As String = System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern
+            Dim DataStr As String = System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern
             Dim Sep As String = System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.TimeSeparator
 
-            Svec = Svec.Replace("dd", "d")
-            Svec = Svec.Replace("MM", "M")
-            Svec = Svec.Replace("yyyy", "yy")
+            DataStr = DataStr.Replace("dd", "d")
+            DataStr = DataStr.Replace("MM", "M")
+            DataStr = DataStr.Replace("yyyy", "yy")
 
             ' The archive name carries its timestamp at fixed zero-based offsets: two-digit year
             ' at 7-8, month 9-10, day 11-12, then hour, minute and second at 13-18. The
             ' placeholders are replaced in the order d, M, yy, and the inserted digits cannot
             ' clash with the letters replaced later.
-            Svec = Svec.Replace("d", tmpNome.Substring(11, 2))
-            Svec = Svec.Replace("M", tmpNome.Substring(9, 2))
-            Svec = Svec.Replace("yy", tmpNome.Substring(7, 2))
-            myTime = Svec & " " & tmpNome.Substring(13, 2) & Sep & tmpNome.Substring(15, 2) & Sep & tmpNome.Substring(17, 2)
+            DataStr = DataStr.Replace("d", NomeArchivio.Substring(11, 2))
+            DataStr = DataStr.Replace("M", NomeArchivio.Substring(9, 2))
+            DataStr = DataStr.Replace("yy", NomeArchivio.Substring(7, 2))
+            myTime = DataStr & " " & NomeArchivio.Substring(13, 2) & Sep & NomeArchivio.Substring(15, 2) & Sep & NomeArchivio.Substring(17, 2)
         Catch ex As Exception
 
         End Try
