@@ -185,10 +185,10 @@ Public Class cComandi
                 Dim sqlparam As SqlParameter
 
                 sqlparam = Cmd.Parameters.Add("@ID", SqlDbType.BigInt)
-                sqlparam.Value = CLng(ID)
+                sqlparam.Value = ID
 
                 sqlparam = Cmd.Parameters.Add("@Risultato", SqlDbType.Int)
-                sqlparam.Value = CInt(Res)
+                sqlparam.Value = Res
 
                 Cmd.ExecuteNonQuery()
 
