@@ -17,7 +17,7 @@ Public Class cListaManut
     Private mIngresso As String
     Private mTipoSonda As Integer
 
-    Private tempInt As Integer = 1
+    Private mNumRiga As Integer = 1
 
     Private mSort As String = " order by IM_TempoInizio desc"
     Private mTutti As String = "TUTTI"
@@ -102,7 +102,7 @@ Public Class cListaManut
 
         ' Reset so Num restarts at 1 on every filtered load, and RiempiCampi adds one per row. The
         ' overload below does not reset it, so its rows continue the previous count.
-        tempInt = 1
+        mNumRiga = 1
 
         Dim strSel, sonStr, ingrStr As String
         ingrStr = ""
@@ -159,7 +159,7 @@ Public Class cListaManut
     ''' </summary>
     Protected Overrides Sub RiempiCampi(ByVal p As cManut, ByVal myRow As System.Data.DataRow)
         With p
-            .Num = tempInt
+            .Num = mNumRiga
 
             .TempoInizio = myRow.Item("IM_TempoInizio")
             .TempoFine = myRow.Item("IM_TempoFine")
@@ -174,7 +174,7 @@ Public Class cListaManut
             .Note = myRow.Item("IM_Note").ToString.Trim
         End With
 
-        tempInt += 1
+        mNumRiga += 1
     End Sub
 
     ''' <summary>

@@ -15,7 +15,7 @@ Public Class cListaScadenze
     ''' Running row number given to each loaded deadline as Num. CaricaDati resets it to 1, so
     ''' numbering follows the SM_Tempo order of the last load.
     ''' </summary>
-    Private tempInt As Integer = 1
+    Private mNumRiga As Integer = 1
     Private mProssimaManutenzione As cScadenza
     Private mProssimaCalibrazione As cScadenza
     ''' <summary>
@@ -95,7 +95,7 @@ Public Class cListaScadenze
 
         With p
 
-            .Num = tempInt
+            .Num = mNumRiga
             .Tempo = myRow.Item("SM_Tempo")
             .TipoSonda = myRow.Item("SM_TipoSonda")
             .ID = myRow.Item("SM_ID").ToString.Trim
@@ -106,12 +106,12 @@ Public Class cListaScadenze
                 .UltimaNotifica = myRow.Item("NM_UltimaNotifica")
             End If
 
-            tempInt += 1
+            mNumRiga += 1
 
         End With
     End Sub
     Public Overloads Overrides Function CaricaDati() As Boolean
-        tempInt = 1
+        mNumRiga = 1
         ' The left outer join keeps deadlines that were never notified. Ordering by SM_Tempo makes
         ' Num grow with the due time.
         SelectQuery = "SELECT SM_Tempo,SM_TipoSonda,SM_ID,SM_TipoScadenza,NM_UltimaNotifica FROM ScadenzeManutenzione left outer join NotificaManutenzione on SM_TipoSonda=NM_TipoSonda and SM_ID=NM_ID and SM_TipoScadenza=NM_TipoScadenza order by SM_Tempo"
@@ -265,9 +265,9 @@ Public Class cListaScadenze
 
                     Case VariabiliGlobali.TIPO_SONDA.TS_OUTPUT
                         If mListaUscite.Tipi.Contains(MyScad.ID) Then
-                            Dim mySimile As cUscita = mListaUscite.Tipi(MyScad.ID)
-                            If mySimile.Abilitato Then
-                                GestisciScadenzeManutenzione(MyScad, mySimile)
+                            Dim MyUscita As cUscita = mListaUscite.Tipi(MyScad.ID)
+                            If MyUscita.Abilitato Then
+                                GestisciScadenzeManutenzione(MyScad, MyUscita)
 
                             End If
                         End If

@@ -25,7 +25,7 @@ Public Class cListaStato
     ''' </summary>
     Private mTipoSonda As Integer
 
-    Private tempInt As Integer = 1
+    Private mNumRiga As Integer = 1
     ''' <summary>
     ''' Appended to the query exactly as given. It must start with a space and be a valid ORDER BY
     ''' clause.
@@ -113,7 +113,7 @@ Public Class cListaStato
     Public Overloads Overrides Function CaricaDati() As Boolean
         Dim Res As Boolean = True
 
-        tempInt = 1
+        mNumRiga = 1
         Dim MyQuery As String
 
         Dim MyQuerySonda As String = ""
@@ -164,7 +164,7 @@ Public Class cListaStato
     Protected Overrides Sub RiempiCampi(ByVal p As cStato, ByVal myRow As System.Data.DataRow)
         With p
 
-            .Num = tempInt
+            .Num = mNumRiga
             .Tempo = myRow.Item("SN_Tempo")
             .TipoSonda = myRow.Item("SN_TipoSonda")
             .ID = myRow.Item("SN_ID").ToString.Trim
@@ -172,7 +172,7 @@ Public Class cListaStato
             .Valore = myRow.Item("SN_Valore")
             .Utente = myRow.Item("US_Nome").ToString.Trim
 
-            tempInt += 1
+            mNumRiga += 1
 
         End With
     End Sub

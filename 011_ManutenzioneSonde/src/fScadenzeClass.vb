@@ -276,8 +276,8 @@ Public Class fScadenzeClass
                 End If
             Else
                 If mListaUscite.Tipi.Contains(MyCollObj.ID) Then
-                    Dim myIng As cUscita = mListaUscite.Tipi(MyCollObj.ID)
-                    If mUtente.AppartieneForza(myIng.Gruppi) Then
+                    Dim myUsc As cUscita = mListaUscite.Tipi(MyCollObj.ID)
+                    If mUtente.AppartieneForza(myUsc.Gruppi) Then
                         AbGr = True
                     End If
                 End If
@@ -380,13 +380,13 @@ Public Class fScadenzeClass
         fNI.AbilitaGruppi = mListaGruppi.AbilitaGruppi
     End Sub
     Protected Overrides Function CustomModifica(ByVal MyCollObj As cScadenza, ByVal fNI As ScadenzaDlg) As Boolean
-        Dim maux As Boolean = MyBase.CustomModifica(MyCollObj, fNI)
+        Dim ok As Boolean = MyBase.CustomModifica(MyCollObj, fNI)
         ' Returns False without setting up the dialog when the base refuses the edit.
-        If Not maux Then Exit Function
+        If Not ok Then Exit Function
         fNI.ConnectionString = ConnectionString
         fNI.Utente = mUtente
         fNI.AbilitaGruppi = mListaGruppi.AbilitaGruppi
-        Return maux
+        Return ok
     End Function
     Protected Overrides Sub CustomCopia(ByVal MyCollObj As cScadenza, ByVal fNI As ScadenzaDlg)
         MyBase.CustomCopia(MyCollObj, fNI)
