@@ -119,10 +119,7 @@ Public Class cManut
     ''' the copy does not change the original.
     ''' </summary>
     Public Function Clone() As cManut
-        Dim Aux As cManut
-        Aux = Me.MemberwiseClone
-
-        Return Aux
+        Return Me.MemberwiseClone
     End Function
 
     ''' <summary>

@@ -186,9 +186,8 @@ Public Class fManutenzione
     ''' <param name="iMan">Oggetto da mostrare in griglia.</param>
     ''' <remarks></remarks>
     Private Sub ScriviElementoGriglia(ByVal iMan As cManut)
-        Dim IMans = iMan
         With dgwInterventi.Rows
-            .Add(New Object() {IMans.TempoInizio.ToString(mDateFormat & " HH:mm:ss"), IMans.TempoFine.ToString(mDateFormat & " HH:mm:ss"), StringaTipoSonda(IMans.TipoSonda), IMans.ID, StringaTipoIntervento(IMans.TipoIntervento), IMans.CalibrazioneAlterata, IMans.ValiditaCalibrazione, IMans.Utente, IMans.Note})
+            .Add(New Object() {iMan.TempoInizio.ToString(mDateFormat & " HH:mm:ss"), iMan.TempoFine.ToString(mDateFormat & " HH:mm:ss"), StringaTipoSonda(iMan.TipoSonda), iMan.ID, StringaTipoIntervento(iMan.TipoIntervento), iMan.CalibrazioneAlterata, iMan.ValiditaCalibrazione, iMan.Utente, iMan.Note})
         End With
     End Sub
 
@@ -304,9 +303,8 @@ Public Class fManutenzione
         RaiseEvent UserActive()
 
         Dim MyRep As New cEsporta
-        Dim myRep2 As New crManut
         Dim MyRepDoc As CrystalDecisions.CrystalReports.Engine.ReportDocument
-        MyRepDoc = myRep2
+        MyRepDoc = New crManut
         PopolaCollection(MyRepDoc)
 
         ' These literals match the designer items in cbEsporta. UpdateLanguage does not translate

@@ -383,8 +383,7 @@ Public Class fStato
             ' The collection is filled before the dialog, so it exists even if the user cancels.
             ' The Finally block clears it in every case.
             PopolaCollection(cr)   'Popolo La Collection
-            Dim DRes As DialogResult = pdSt.ShowDialog
-            If DRes = DialogResult.OK Then
+            If pdSt.ShowDialog = DialogResult.OK Then
                 cr.PrintOptions.PrinterName = pdSt.PrinterSettings.PrinterName
                 cr.PrintToPrinter(pdSt.PrinterSettings.Copies, pdSt.PrinterSettings.Collate, pdSt.PrinterSettings.FromPage, pdSt.PrinterSettings.ToPage)
             End If
