@@ -10,7 +10,7 @@ Public Class fScadenze
             Contenuto.Utente = value
             ' Only levels 2 and 3 enable channel configuration; every other level disables it.
             ' value must not be Nothing, since Livello is read directly.
-            If value.Livello = 2 Or value.Livello = 3 Then
+            If value.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_SUPERVISORE Or value.Livello = GestioneUtenti.cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE Then
                 tsConfCanali.Enabled = True
                 msConfCanali.Enabled = True
             Else

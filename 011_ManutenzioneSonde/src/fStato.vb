@@ -214,7 +214,7 @@ Public Class fStato
         mListaStato.Utente = mUtente
         mListaStato.ConnectionString = mConnectionString
         ' Only levels above 1 may change a status.
-        If mUtente.Livello > 1 Then
+        If mUtente.Livello > cUtente.LIVELLO_UTENTE.LU_OPERATORE Then
             bCambiaStato.Enabled = True
         Else
             bCambiaStato.Enabled = False
