@@ -56,8 +56,7 @@ Public Class fLogin
         Dim MyUtClass As cGen
 
         If cbNome.SelectedIndex < 0 Then Exit Sub
-        Dim MyStr As String = cbNome.Items(cbNome.SelectedIndex).ToString
-        MyUt = mListaUt.Tipi(MyStr)
+        MyUt = mListaUt.Tipi(cbNome.Items(cbNome.SelectedIndex).ToString)
 
         If mCambia Then     'se fa il cambia password
             If MyUt.Password = Trim(tPassword.Text) Then    'se la vecchia password è corretta
