@@ -225,20 +225,20 @@ Public Class fStatistiche
                     Else
                         ' Mean and deviation use the channel's decimal places. Minimum and maximum
                         ' are shown as stored.
-                        lMediaVal.Text = FormatNumber(CType(tRow("Media"), Double), (CType(tIng.Decimali, Integer))) & " " & tIng.UM
+                        lMediaVal.Text = FormatNumber(CType(tRow("Media"), Double), tIng.Decimali) & " " & tIng.UM
                     End If
 
                     If IsDBNull(tRow("DevSt")) Then
                         lDevVal.Text = ""
                     Else
-                        lDevVal.Text = FormatNumber(CType(tRow("DevSt"), Double), (CType(tIng.Decimali, Integer))) & " " & tIng.UM
+                        lDevVal.Text = FormatNumber(CType(tRow("DevSt"), Double), tIng.Decimali) & " " & tIng.UM
                     End If
 
                     If IsDBNull(tRow("Var")) Then
                         lVarVal.Text = ""
                     Else
                         ' The variance is shown without the unit, because it is in squared units.
-                        lVarVal.Text = FormatNumber(CType(tRow("Var"), Double), (CType(tIng.Decimali, Integer)))
+                        lVarVal.Text = FormatNumber(CType(tRow("Var"), Double), tIng.Decimali)
                     End If
                     Exit For
                 Next
