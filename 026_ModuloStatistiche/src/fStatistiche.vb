@@ -364,7 +364,7 @@ Public Class fStatistiche
                 ' The data connection string must contain the literal "CEAMTF" for another archive
                 ' to be selected. Otherwise mConnStr stays unchanged.
                 mConnStr = mConnectionStringData.Replace("CEAMTF", tNewArch)
-                Dim nInizio As Date = Now
+                Dim nDataArchivio As Date = Now
                 Try
                     Dim DateFormat As String = My.Application.Culture.DateTimeFormat.ShortDatePattern
                     Dim sDateTime As String = My.Application.Culture.DateTimeFormat.TimeSeparator
@@ -380,15 +380,14 @@ Public Class fStatistiche
                     DateFormat = DateFormat.Replace("M", tNewArch.Substring(9, 2))
                     DateFormat = DateFormat.Replace("yy", tNewArch.Substring(7, 2))
                     ' For a name too short to hold a timestamp, such as "CEAMTF", Substring
-                    ' throws; the empty Catch then leaves nInizio at Now.
-                    nInizio = CType(DateFormat & " " & tNewArch.Substring(13, 2) & sDateTime & tNewArch.Substring(15, 2) & sDateTime & tNewArch.Substring(17, 2), Date)
+                    ' throws; the empty Catch then leaves nDataArchivio at Now.
+                    nDataArchivio = CType(DateFormat & " " & tNewArch.Substring(13, 2) & sDateTime & tNewArch.Substring(15, 2) & sDateTime & tNewArch.Substring(17, 2), Date)
                 Catch ex As Exception
                 End Try
-                ' The time range becomes the 24 hours ending at the archive's timestamp. The local
-                ' names are swapped: nFine is the start of the range.
-                Dim nFine As Date = nInizio.AddDays(-1)
-                mFine = nInizio
-                mInizio = nFine
+                ' The time range becomes the 24 hours ending at the archive's timestamp.
+                Dim nInizioIntervallo As Date = nDataArchivio.AddDays(-1)
+                mFine = nDataArchivio
+                mInizio = nInizioIntervallo
                 Cursor = Cursors.Default
             End If
         Else
