@@ -521,7 +521,7 @@ Public Class cInvioMail
                     MyBase.StoredProcedure = "insert_ListaMail"
                     MyBase.Parametro = "@Mail"
                     MyBase.StoredProcedureGruppi = "INSERT_MAILGRUPPI"
-                    MyBase.TipoParametro = 0
+                    MyBase.TipoParametro = TIPO_PARAMETRO.TP_INTEGER
                     res = MyBase.SalvaDati
                 End If
             End If
