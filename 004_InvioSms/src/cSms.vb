@@ -588,23 +588,15 @@ Public Class cSms
 
     Protected Overrides Function DeleteQueryGruppi(ByVal p As cSingleSms) As String
 
-        Dim myrow As String
-
-        myrow = "delete from SmsGruppi where SG_Numero = " & p.ID
-
-        Return myrow
+        Return "delete from SmsGruppi where SG_Numero = " & p.ID
 
     End Function
 
     Protected Overrides Function QueryGruppi(ByVal p As cSingleSms) As String
 
-        Dim myquery As String
-
         ' Only groups marked active are loaded, so a number's links to inactive groups are ignored
         ' when its groups are read.
-        myquery = "SELECT * FROM SmsGruppi inner join Gruppi on SG_Gruppo=GR_ID where SG_Numero='" & p.ID & "' and GR_Attivo='true'"
-
-        Return myquery
+        Return "SELECT * FROM SmsGruppi inner join Gruppi on SG_Gruppo=GR_ID where SG_Numero='" & p.ID & "' and GR_Attivo='true'"
 
     End Function
 
