@@ -45,7 +45,7 @@ Public Class fGestSms
         End Get
     End Property
 
-    Private Sub fConfTrend2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub fGestSms_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Passing e lets Contenuto cancel the close.
         Contenuto.BaseFormClosing(e)
     End Sub
@@ -53,7 +53,7 @@ Public Class fGestSms
     ''' <summary>
     ''' Contenuto works on these controls, so they are handed over here on Load.
     ''' </summary>
-    Private Sub fConfTrend2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fGestSms_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Contenuto.Dgw = dgwSms
         Contenuto.StatusLabel = StatusLabel()
         Contenuto.Porta = cbPorta
