@@ -236,33 +236,33 @@ Partial Public Class fMailConfClass
     Protected Overrides Sub CustomNuovoOk(ByVal fNI As fMailDlg)
         Dim Inserisci As Boolean = False
 
-        Dim myDacc As New cSingleMail
+        Dim myMail As New cSingleMail
 
-        myDacc = fNI.CustomObj
+        myMail = fNI.CustomObj
 
         ' Addresses are the key in Tipi. An active duplicate is refused with a message. An
         ' inactive one, left behind by a delete, is removed and replaced by the new object, which
         ' keeps the old ID.
-        If Me.MyTableColl.Tipi.Contains(myDacc.Indirizzo) Then
-            Dim OldDacc As cSingleMail = Me.MyTableColl.Tipi.Item(myDacc.Indirizzo)
-            If OldDacc.Attivo Then
+        If Me.MyTableColl.Tipi.Contains(myMail.Indirizzo) Then
+            Dim OldMail As cSingleMail = Me.MyTableColl.Tipi.Item(myMail.Indirizzo)
+            If OldMail.Attivo Then
                 MsgBox(mIndPres, MsgBoxStyle.Information, mMsgBoxTitle)
             Else
-                myDacc.ID = OldDacc.ID
+                myMail.ID = OldMail.ID
                 Inserisci = True
-                Me.MyTableColl.Tipi.Remove(OldDacc.Indirizzo)
+                Me.MyTableColl.Tipi.Remove(OldMail.Indirizzo)
             End If
         Else
             ' Count includes inactive entries, because deleting only clears Attivo. Example: 3
             ' entries, one deleted, gives the next ID 4.
-            myDacc.ID = MyTableColl.Tipi.Count + 1
+            myMail.ID = MyTableColl.Tipi.Count + 1
             Inserisci = True
         End If
 
 
         If Inserisci Then
             mMod = True
-            MyTableColl.Inserisci(myDacc)
+            MyTableColl.Inserisci(myMail)
         End If
         ' The grid is refreshed even when nothing was inserted.
         RefreshGrid()
