@@ -73,20 +73,20 @@ Imports System.IO
     ''' also returns Def.
     ''' </summary>
     Public Function CercaVoce(ByVal Voice As String, ByVal Def As String) As String
-        Dim SewSec As Boolean = False
+        Dim CercaInGenerali As Boolean = False
         CercaVoce = Def
         Try
             If Not mSec Is Nothing Then
                 If mSec.ContainsKey(Voice) Then
                     CercaVoce = mSec.Item(Voice).Valore
                 Else
-                    SewSec = True
+                    CercaInGenerali = True
                 End If
             Else
-                SewSec = True
+                CercaInGenerali = True
             End If
 
-            If SewSec Then
+            If CercaInGenerali Then
                 If Me.ContainsKey("Generali") Then
                     Dim csec As cLangSection = Me.Item("Generali")
                     If csec.ContainsKey(Voice) Then
