@@ -23,7 +23,7 @@ Public Class fWebCam
     ''' <summary>
     ''' Handle passed to every local-stream call on cWebCam. Network mode never uses it.
     ''' </summary>
-    Private mHandler As Integer
+    Private mHwnd As Integer
     ' Parametri Da Impostare
     Public Property Device() As Integer
         Get
@@ -108,7 +108,7 @@ Public Class fWebCam
             Timer1.Interval = 100
             Timer1.Start()
         Else
-            If Not mWebCam.OpenStream(mDevice, PictureBox1, mHandler, mRate) Then
+            If Not mWebCam.OpenStream(mDevice, PictureBox1, mHwnd, mRate) Then
                 Label1.Visible = True
                 Label1.Text = mWebCam.ExMessage
             End If
@@ -138,11 +138,11 @@ Public Class fWebCam
 
     Private Sub fWebCam_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Network mode only needs its timer stopped. Local mode must close the stream through
-        ' mHandler.
+        ' mHwnd.
         If mIsNetwork Then
             Timer1.Stop()
         Else
-            mWebCam.CloseStream(mHandler)
+            mWebCam.CloseStream(mHwnd)
         End If
     End Sub
 
@@ -150,7 +150,7 @@ Public Class fWebCam
         ' Only the local stream is resized by cWebCam. Network images are scaled by the picture
         ' box's StretchImage mode.
         If Not mIsNetwork Then
-            If mWebCam.ResizeStream(mHandler, PictureBox1) Then
+            If mWebCam.ResizeStream(mHwnd, PictureBox1) Then
                 If Label1.Visible = True Then Label1.Visible = False
             Else
                 Label1.Visible = True
@@ -234,7 +234,7 @@ Public Class fWebCam
                     If mIsNetwork Then
                         PictureBox1.Image.Save(sImageName, System.Drawing.Imaging.ImageFormat.Bmp)
                     Else
-                        mWebCam.SaveImageWindow(mHandler, sImageName)
+                        mWebCam.SaveImageWindow(mHwnd, sImageName)
                     End If
                 Catch ex As Exception
                 End Try
