@@ -168,9 +168,7 @@ Partial Public Class IstCtl
             pDocIsto.DefaultPageSettings = ps
             pdIsto.Document = pDocIsto
 
-            Dim Result As DialogResult = pdIsto.ShowDialog()
-
-            If Result = Windows.Forms.DialogResult.OK Then
+            If pdIsto.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' Print document
                 pDocIsto.Print()
             End If
