@@ -218,13 +218,11 @@ Public Class fLog
         Dim crAll As New crLog
         Dim Title As String = ""
 
-        Dim result As DialogResult
         RaiseEvent UserActive()
         Try
             PopolaCollection(crAll)
 
-            result = pdLog.ShowDialog()
-            If result = DialogResult.OK Then
+            If pdLog.ShowDialog() = DialogResult.OK Then
                 crAll.PrintOptions.PrinterName = pdLog.PrinterSettings.PrinterName
                 ' The printer and page range come from the dialog; nothing prints when it is
                 ' cancelled.
