@@ -139,8 +139,7 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
     ''' changes, so saving an untouched list does not trigger the Applica prompt.
     ''' </summary>
     Public Overridable Sub Salva(ByVal e As System.EventArgs)
-        Dim result As Boolean = MyTableColl.SalvaDati()
-        If result = True Then
+        If MyTableColl.SalvaDati() = True Then
             StatusLabel.Text = mElSalva
             If mMod Then
                 mModificato = True
@@ -192,7 +191,6 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
     ''' stored unless the dialog returns OK.
     ''' </summary>
     Public Overridable Sub Nuovo(ByVal e As System.EventArgs)
-        Dim result As DialogResult
         Dim obj As New T1
         Dim dlg As New T3
         CustomNuovo(obj, dlg)
@@ -200,8 +198,7 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
         If mLang IsNot Nothing Then
             dlg.UpdateLanguage(mLang)
         End If
-        result = dlg.MyShowDialog(True)
-        If result = DialogResult.OK Then
+        If dlg.MyShowDialog(True) = DialogResult.OK Then
             CustomNuovoOk(dlg)
         End If
     End Sub
@@ -213,7 +210,6 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
     Public Overridable Sub Modifica(ByVal e As System.EventArgs)
         Dim dlg As New T3
         Dim obj As T1
-        Dim result As DialogResult
         Dim res As Boolean = False
         If Dgw.SelectedRows.Count > 0 Then
             obj = MyTableColl.Tipi.Item(IdRiga())
@@ -222,8 +218,7 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
             If mLang IsNot Nothing Then
                 dlg.UpdateLanguage(mLang)
             End If
-            result = dlg.MyShowDialog(False)
-            If result = DialogResult.OK Then
+            If dlg.MyShowDialog(False) = DialogResult.OK Then
                 ' With an unchanged key the record is replaced in place. A changed key is refused
                 ' if already taken; otherwise the old entry is removed and the clone is inserted
                 ' under the new key.
@@ -258,7 +253,6 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
     ''' appears.
     ''' </summary>
     Public Overridable Sub Copia(ByVal e As System.EventArgs)
-        Dim result As DialogResult
         Dim obj As New T1
         Dim dlg As New T3
         If Dgw.SelectedRows.Count > 0 Then
@@ -268,8 +262,7 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
             If mLang IsNot Nothing Then
                 dlg.UpdateLanguage(mLang)
             End If
-            result = dlg.MyShowDialog(True)
-            If result = DialogResult.OK Then
+            If dlg.MyShowDialog(True) = DialogResult.OK Then
                 CustomCopiaOk(dlg)
             End If
         End If
@@ -277,15 +270,13 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
 
     Public Overridable Sub Elimina(ByVal e As System.EventArgs)
         Dim obj As T1
-        Dim res As MsgBoxResult
 
         If Dgw.SelectedRows.Count > 0 Then
             obj = MyTableColl.Tipi.Item(IdRiga())
             ' CustomElimina can veto the deletion before the user is asked. CustomFooterEliminato
             ' runs while the record is still in the collection.
             If Not CustomElimina(obj) Then Exit Sub
-            res = MsgBox(mStringElimina, MsgBoxStyle.Question + MsgBoxStyle.YesNo, mMsgBoxTitle)
-            If res = MsgBoxResult.Yes Then
+            If MsgBox(mStringElimina, MsgBoxStyle.Question + MsgBoxStyle.YesNo, mMsgBoxTitle) = MsgBoxResult.Yes Then
                 CustomFooterEliminato(obj)
                 CustomEliminato(obj)
             End If
