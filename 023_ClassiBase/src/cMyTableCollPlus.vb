@@ -87,8 +87,7 @@ Public MustInherit Class cMyTableCollPlus(Of T1 As {IMyCollObj(Of T2), New}, T2 
             Try
                 ' creo DataSet e DataAdapter
                 Dim dSet As New DataSet
-                Dim sSQL As String = mSelectQuery
-                Dim daArt As New SqlDataAdapter(sSQL, oSqlConn)
+                Dim daArt As New SqlDataAdapter(mSelectQuery, oSqlConn)
                 ' carico il DataSet prendendo i dati dalla Select
                 daArt.Fill(dSet, "MyColl")
                 ' svuoto la collection (ottimizzazione di routine B/O)
@@ -96,8 +95,7 @@ Public MustInherit Class cMyTableCollPlus(Of T1 As {IMyCollObj(Of T2), New}, T2 
                 ' ora va spostato l'insieme di records  nella Collection 
                 '   il DataSet
                 Dim xRow As DataRow
-                Dim dRowArt As DataRowCollection = dSet.Tables("MyColl").Rows
-                For Each xRow In dRowArt
+                For Each xRow In dSet.Tables("MyColl").Rows
                     ' The New constraint on T1 lets each row get a fresh item here.
                     Dim objTemp As New T1
                     ' carico i campi con PK (serve anche ereditare per utilizzare 
