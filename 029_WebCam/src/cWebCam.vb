@@ -303,10 +303,7 @@ Public Class cWebCam
                 End If
             End If
 
-            Dim b() As Byte
-            b = mClient.DownloadData(New Uri(iImage))
-
-            ms = New System.IO.MemoryStream(b)
+            ms = New System.IO.MemoryStream(mClient.DownloadData(New Uri(iImage)))
         Catch ex As Exception
             isContinue = False
             mExMessage = ex.Message
