@@ -252,8 +252,7 @@ Public Class cInvioMail
                         ' an empty body. Each send has its own Try so one failure does not stop
                         ' the others.
                         Try
-                            Dim MyMail As MailMessage = New MailMessage(mSenderAccount, item.Indirizzo, Intestazione, TestoSommario)
-                            emailClient.Send(MyMail)
+                            emailClient.Send(New MailMessage(mSenderAccount, item.Indirizzo, Intestazione, TestoSommario))
                         Catch Enew As Exception
                             mExMessage = Enew.Message
                             res = False
@@ -270,8 +269,7 @@ Public Class cInvioMail
                 For Each item In Me.mTipi.Values
                     If item.Attivo Then
                         Try
-                            Dim MyMail As MailMessage = New MailMessage(mSenderAccount, item.Indirizzo, Intestazione, TestoSommario)
-                            emailClient.Send(MyMail)
+                            emailClient.Send(New MailMessage(mSenderAccount, item.Indirizzo, Intestazione, TestoSommario))
                         Catch Enew As Exception
                             mExMessage = Enew.Message
                             res = False
@@ -309,8 +307,7 @@ Public Class cInvioMail
                 InviaMail = True
             End If
             If InviaMail Then
-                Dim Mymessage As MailMessage = New MailMessage(mSenderAccount, MyMail.Indirizzo, mSoggetto, text)
-                emailClient.Send(Mymessage)
+                emailClient.Send(New MailMessage(mSenderAccount, MyMail.Indirizzo, mSoggetto, text))
             End If
         Catch e As Exception
             mExMessage = e.Message
