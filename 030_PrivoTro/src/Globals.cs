@@ -13,7 +13,7 @@ namespace PrivoTro
 			{
 				// Any configuration that allows idle is rejected; a null return means the
 				// configuration may be used.
-				return new CALRAVELException((CALRAVEL_ERR)(-2147219989), new string[]{ "Idle not allowed"});
+				return new CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, new string[]{ "Idle not allowed"});
 			}
 			return null;
 		}

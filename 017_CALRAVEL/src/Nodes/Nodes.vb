@@ -225,7 +225,7 @@ Namespace Nodes
                     ' A failed lookup is replaced by a CALRAVELException carrying the full address.
                     theVar = drvDevice.Vars.Item(TheVarAddress.FullAddress)
                 Catch ex As Exception
-                    Throw New Exceptions.CALRAVELException(CType(-2147219983, Exceptions.CALRAVEL_ERR), TheVarAddress.FullAddress)
+                    Throw New Exceptions.CALRAVELException(Exceptions.CALRAVEL_ERR.ERR_UNSUPPORTED_VAR, TheVarAddress.FullAddress)
                 End Try
 
             Catch ex As Exception

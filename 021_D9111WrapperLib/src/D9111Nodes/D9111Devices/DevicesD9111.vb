@@ -29,7 +29,7 @@ Namespace D9111Nodes.D9111Devices
                         objD9111 = New DeviceAnalogD9111
                     Case Else
                         ' Only DM_D9111 is accepted; any other model string fails here.
-                        Throw New CALRAVELException(CType(-2147219986, CALRAVEL_ERR))
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_UNSUPPORTED_DEVICE)
                 End Select
                 ' Init runs before the device joins the collection.
                 objD9111.Init(Me, TheVarAddress)

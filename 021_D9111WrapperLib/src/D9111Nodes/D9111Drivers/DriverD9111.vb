@@ -102,7 +102,7 @@ Namespace D9111Nodes.D9111Drivers
                                 arrOutPar(i) = 0
                             Next
                             If oMyD9111.ReadAlarms(_serial) Then
-                                _errNumber = CType(0, CALRAVEL_ERR)
+                                _errNumber = CALRAVEL_ERR.ERR_SUCCESS
                                 _errDescr = ""
                                 For i As Integer = 0 To 7
                                     arrOutPar(i) = oMyD9111.AnalogHighAlarmsByte(i)
@@ -158,7 +158,7 @@ Namespace D9111Nodes.D9111Drivers
                             Else
                                 ' Any failed exchange reports the same code; the text comes from
                                 ' the unit object's exception.
-                                _errNumber = CType(-2147219981, CALRAVEL_ERR)
+                                _errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                                 _errDescr = oMyD9111.MyEx.Message
                             End If
                         Case VARS_D9111.VAR_DIGITALOUTPUT_1
@@ -172,7 +172,7 @@ Namespace D9111Nodes.D9111Drivers
                             Select Case oMyCommand.Action
                                 Case TASK_ACTION.TA_GET_VAR, TASK_ACTION.TA_POLL_VAR
                                     Dim j As Integer
-                                    _errNumber = CType(0, CALRAVEL_ERR)
+                                    _errNumber = CALRAVEL_ERR.ERR_SUCCESS
                                     _errDescr = ""
                                     For j = 0 To 7
                                         arrOutPar(j) = oMyD9111.DigitalOutputByte(j)
@@ -184,38 +184,38 @@ Namespace D9111Nodes.D9111Drivers
                                     ' unit accepts it.
                                     oMyD9111.DigitalOutput(outpNum) = outpSet
                                     If oMyD9111.SetDigitalOutput(_serial) Then
-                                        _errNumber = CType(0, CALRAVEL_ERR)
+                                        _errNumber = CALRAVEL_ERR.ERR_SUCCESS
                                         _errDescr = ""
                                         For i As Integer = 0 To 7
                                             oMyCommand.Var.Parent.Parent.Parent.Settings.PutSetting(devName & "/VAR_DIGITALOUTPUT_" & (i + 1), CShort(oMyD9111.DigitalOutputByte(i)))
                                         Next
                                     Else
-                                        _errNumber = CType(-2147219981, CALRAVEL_ERR)
+                                        _errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                                         _errDescr = oMyD9111.MyEx.Message
                                     End If
                             End Select
                         Case VARS_D9111.VAR_RESET
                             If oMyD9111.SendReset(_serial) Then
-                                _errNumber = CType(0, CALRAVEL_ERR)
+                                _errNumber = CALRAVEL_ERR.ERR_SUCCESS
                                 _errDescr = ""
                             Else
-                                _errNumber = CType(-2147219981, CALRAVEL_ERR)
+                                _errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                                 _errDescr = oMyD9111.MyEx.Message
                             End If
                     End Select
 
                     ' Retry counts extra attempts: with Retry 3, the fourth failure throws.
                     ' Cancellation is checked only between failed attempts.
-                    If _errNumber = 0 Then Exit Do
+                    If _errNumber = CALRAVEL_ERR.ERR_SUCCESS Then Exit Do
                     lErrCount = lErrCount + 1
                     If lErrCount > oMyTimeouts.Retry Then
-                        _errNumber = CType(-2147219981, CALRAVEL_ERR)
-                        Throw New CALRAVELException(CType(-2147219981, CALRAVEL_ERR))
+                        _errNumber = CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
                     End If
                     If oMyCommand.Cancel.WaitOne(0, False) Then
-                        _errNumber = CType(-2147219988, CALRAVEL_ERR)
-                        _errDescr = CALRAVELException.ErrCodeMessage(CType(-2147219988, CALRAVEL_ERR))
-                        Throw New CALRAVELException(CType(-2147219988, CALRAVEL_ERR))
+                        _errNumber = CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED
+                        _errDescr = CALRAVELException.ErrCodeMessage(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED)
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED)
                     End If
                 Loop
                 ' Only read and poll return the 24-byte array; other actions leave RtnArgs empty.
@@ -251,7 +251,7 @@ Namespace D9111Nodes.D9111Drivers
                 Return True
             Catch ex As Exception
                 NetTrace.Tracer.Trace(t.D9111Driver, TraceLevel.Error, ex.Message)
-                _errNumber = CType(-2147219982, CALRAVEL_ERR)
+                _errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION
                 _errDescr = ex.Message
                 ' Disconnect resets the state flags; if closing also fails, it overwrites the
                 ' error set here.
@@ -265,7 +265,7 @@ Namespace D9111Nodes.D9111Drivers
                 If _serial.IsOpen Then _serial.Close()
                 NetTrace.Tracer.Trace(t.D9111Driver, TraceLevel.Info, "Disconnected")
             Catch ex As Exception
-                _errNumber = CType(-2147219982, CALRAVEL_ERR)
+                _errNumber = CALRAVEL_ERR.ERR_DRIVER_CONNECTION
                 _errDescr = ex.Message
             Finally
                 ' The flags are reset in Finally so they are cleared even when Close throws.

@@ -141,7 +141,7 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
                     ret = TaskAdd(task, TASK_PRIORITY.TASK_PRIORITY_NORMAL);
                     break;
                 default:
-                    throw new CALRAVELException((CALRAVEL_ERR)(-2147219989), new string[]{ "ReadVar undefined Var"});
+                    throw new CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, new string[]{ "ReadVar undefined Var"});
             }
             return ret;
         }
@@ -198,12 +198,12 @@ namespace PrivoTro.NodesLORROTEC.DevicesLORROTEC
                             // The measurement list here has to match the lists in ReadVar and
                             // ReadTasksAreLinked; a var missing from this one is queued but then
                             // fails at execution.
-                            throw new CALRAVELException((CALRAVEL_ERR)(-2147219989), new string[]{ "undefined Var"});
+                            throw new CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, new string[]{ "undefined Var"});
                     }
                     break;
 
                 default:
-                    throw new CALRAVELException((CALRAVEL_ERR)(-2147219989), new string[]{ "undefined Action"});
+                    throw new CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, new string[]{ "undefined Action"});
             }
         }                
         #endregion

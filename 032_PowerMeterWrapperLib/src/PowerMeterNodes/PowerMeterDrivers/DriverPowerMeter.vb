@@ -49,7 +49,7 @@ Public Class DriverPowerMeter
 
                     If .ReadAllProcessValue = True Then
 
-                        _errNumber = 0
+                        _errNumber = CALRAVEL_ERR.ERR_SUCCESS
                         _errDescr = ""
 
                         ' One read returns all 36 measurements, indexes 0 to 35, delivered

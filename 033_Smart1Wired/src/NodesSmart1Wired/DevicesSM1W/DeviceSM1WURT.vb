@@ -74,7 +74,7 @@ Public Class DeviceSM1WURT
 
             Case Else
                 ' Any other var is rejected with the same error code used in NetRequest.
-                Throw New CALRAVELException(CType(-2147219989L, CALRAVEL_ERR), "ReadVar undefined Var")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "ReadVar undefined Var")
         End Select
     End Function
 
@@ -127,11 +127,11 @@ Public Class DeviceSM1WURT
                         SetVarValueByNetRequest(VARS_SM1W.VAR_URT_HEATHER_STATUS, heatherStatus)
 
                     Case Else
-                        Throw New CALRAVELException(CType(-2147219989L, CALRAVEL_ERR), "undefined Var")
+                        Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "undefined Var")
                 End Select
 
             Case Else
-                Throw New CALRAVELException(CType(-2147219989L, CALRAVEL_ERR), "undefined Action")
+                Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "undefined Action")
         End Select
     End Sub
 

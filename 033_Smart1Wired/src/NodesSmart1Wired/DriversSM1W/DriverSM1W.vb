@@ -163,7 +163,7 @@ Public Class DriverSM1W
 			Me._errNumber = Me.PicCommand(oProtocol, b, oCmd, oArgs, oData)
 
 			' PicCommand reports failures as return codes, so only a zero code leaves the loop.
-			If Me._errNumber = 0 Then Exit While
+			If Me._errNumber = CALRAVEL_ERR.ERR_SUCCESS Then Exit While
 
 			iTries = iTries + 1
 			If iTries > oProtocol.Retry Then

@@ -25,7 +25,7 @@ Namespace VR18Nodes.TasksVR18
                 Case TASK_ACTION.TA_SET_VAR
                     ts = New TaskCommandVR18Simple(driver, device, [var], False)
                 Case Else
-                    Throw New CALRAVELException(CType(&H800405EB, CALRAVEL_ERR), "Task Action")
+                    Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "Task Action")
             End Select
 
             ' The action is also stored on the command, so the command alone tells what the task

@@ -49,7 +49,7 @@ Namespace VR18Nodes.VR18Device
 					' Any VARS_VR18 member not listed above, including any member added to the
 					' enum later, ends up here, so a new readable channel must also be added to
 					' the Case list.
-					Throw New CALRAVELException(CType(-2147219989L, CALRAVEL_ERR), "ReadVar undefined Var")
+					Throw New CALRAVELException(CALRAVEL_ERR.ERR_INVALID_FIELD_VAL, "ReadVar undefined Var")
 			End Select
 			' tRes is only assigned in the listed branch, and every other path throws, so this
 			' never returns an unassigned result.

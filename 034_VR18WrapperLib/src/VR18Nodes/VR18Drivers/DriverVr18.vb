@@ -117,7 +117,7 @@ Namespace VR18Nodes.VR18Drivers
                     Else
                         ' The unit's own message is kept in _errDescr, and the same code is thrown
                         ' so the framework sees the failure.
-                        _errNumber = &H800405F3
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                         _errDescr = VR18Counter.ExMessage
 
                         Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
@@ -141,7 +141,7 @@ Namespace VR18Nodes.VR18Drivers
                         Next
 
                     Else
-                        _errNumber = &H800405F3
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                         _errDescr = VR18Counter.ExMessage
 
                         Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
@@ -163,7 +163,7 @@ Namespace VR18Nodes.VR18Drivers
                         Next
 
                     Else
-                        _errNumber = &H800405F3
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
                         _errDescr = VR18Counter.ExMessage
                         ' CW_SDAC_ERR_DRIVER_COMMUNICATION_FAILURE 
                         Throw New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_TIMEOUT)
@@ -201,7 +201,7 @@ Namespace VR18Nodes.VR18Drivers
             Catch ex As Exception
                 Peldedor.Galvalia.NetTrace.Tracer.Trace(t.VR18Driver, TraceLevel.Error, ex.Message)
 
-                _errNumber = &H800405F2
+                _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_CONNECTION
                 _errDescr = ex.Message
                 Disconnect()
                 Return False
