@@ -42,9 +42,9 @@ Public Class DriverPowerMeter
 
             ' Args(0) names the requested variable; only VAR_LINEVOLTAGE_IN1 reads the meter, any
             ' other value leaves RtnArgs empty.
-            Dim ddd As PowerMeterWrapperLib.PowerMeterNodes.PowerMeterDevices.VARS_POWERMETER = CType(CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).Args(0), PowerMeterWrapperLib.PowerMeterNodes.PowerMeterDevices.VARS_POWERMETER)
+            Dim requestedVar As PowerMeterWrapperLib.PowerMeterNodes.PowerMeterDevices.VARS_POWERMETER = CType(CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).Args(0), PowerMeterWrapperLib.PowerMeterNodes.PowerMeterDevices.VARS_POWERMETER)
 
-            Select Case ddd
+            Select Case requestedVar
                 Case VARS_POWERMETER.VAR_LINEVOLTAGE_IN1
 
                     If .ReadAllProcessValue = True Then
@@ -72,7 +72,7 @@ Public Class DriverPowerMeter
             ' Cleared first so the command carries only this request's result.
             CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).RtnArgs.Clear()
 
-            Select Case ddd
+            Select Case requestedVar
                 Case VARS_POWERMETER.VAR_LINEVOLTAGE_IN1
                     CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).RtnArgs.Add(FanModule)
             End Select
