@@ -125,7 +125,7 @@ Public Class DriverSM1W
 #Region "Rete"
 
 	Protected Overrides Sub NetRequest(ByVal args As Peldedor.Calcara.Threading.Tasks.TaskCommandEventArgs)
-		Dim b As Byte
+		Dim deviceAddress As Byte
 		Dim oTC As CALRAVEL.Nodes.Tasks.TaskCommand = Nothing
 		Dim oCmd(1) As Byte
 		Dim iTries As Integer = 0
@@ -139,7 +139,7 @@ Public Class DriverSM1W
 
 		Dim oVar As VarAddress = oTC.Var.Address
 		' CByte throws for a device address outside 0 to 255.
-		b = CByte(oVar.DeviceAddress)
+		deviceAddress = CByte(oVar.DeviceAddress)
 		Dim oProtocol As CALRAVEL.Nodes.Drivers.ProtocolConfigTimeouts = oTC.ProtocolConfig.Timeouts
 
 		_serial.ReadTimeout = oProtocol.ReadTimeoutMsecs
@@ -160,7 +160,7 @@ Public Class DriverSM1W
 		'****CICLO DEL RITENTO inizo
 		While True
 			'Chiamata alla procedura di comunicazione dati dalla porta seriale
-			Me._errNumber = Me.PicCommand(oProtocol, b, oCmd, oArgs, oData)
+			Me._errNumber = Me.PicCommand(oProtocol, deviceAddress, oCmd, oArgs, oData)
 
 			' PicCommand reports failures as return codes, so only a zero code leaves the loop.
 			If Me._errNumber = CALRAVEL_ERR.ERR_SUCCESS Then Exit While
@@ -196,7 +196,7 @@ Public Class DriverSM1W
 		Dim iPos As Integer
 		Dim buffer(255) As Byte
 		Dim iDataLength As Short
-		Dim bOk As Boolean, mybffr2() As Byte, trasm() As Byte, serNumb As Byte, lunx As Byte, bccTheor As Byte
+		Dim bOk As Boolean, mybffr2() As Byte, trasm() As Byte, innerLength As Byte, bccReceived As Byte, bccTheor As Byte
 		Dim iL As Integer
 
 		_errNumber = CALRAVEL_ERR.ERR_INTERNAL
@@ -303,21 +303,21 @@ Public Class DriverSM1W
 			'Decofifica la stringa ricevuta se tutto č ok
 			'------------------------------------------------------------
 			'analizza la risposta
-			serNumb = CByte(buffer(1))
-			lunx = CByte(0)
+			innerLength = CByte(buffer(1))
+			bccReceived = CByte(0)
 			' The received outer BCC sits at index N + 3.
-			lunx = (CByte(buffer(serNumb + 3)))
-			bccTheor = (CByte(bcc(buffer, 1, serNumb + 2)))
+			bccReceived = (CByte(buffer(innerLength + 3)))
+			bccTheor = (CByte(bcc(buffer, 1, innerLength + 2)))
 			ReDim mybffr2(1)
 
-			If bccTheor <> lunx Then
+			If bccTheor <> bccReceived Then
 				_errDescr = "Errore di ricezione"
 				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			End If
 			'------------------------------------------------------------
-			ReDim trasm(serNumb - 1)
+			ReDim trasm(innerLength - 1)
 
-			For iL = 0 To (serNumb - 1)
+			For iL = 0 To (innerLength - 1)
 				trasm(iL) = buffer(iL + 3)
 			Next
 
@@ -332,10 +332,10 @@ Public Class DriverSM1W
 				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			Else
 				iDataLength = CByte(trasm(0))
-				lunx = CByte(trasm(3 + iDataLength))
+				bccReceived = CByte(trasm(3 + iDataLength))
 				bccTheor = bcc(trasm, 0, iDataLength + 2)
 
-				If bccTheor <> lunx Then
+				If bccTheor <> bccReceived Then
 					_errDescr = "Errore di ricezione"
 					Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 				Else
