@@ -276,7 +276,7 @@ Namespace D9111Nodes.D9111Device
                                 ' Args(0) must be read here, before WriteOutput clears and refills
                                 ' cmd.Args. CBool turns 0 into False and any other number into
                                 ' True.
-                                Value = CBool(CType(cmd, TaskCommand).Args(0))
+                                Value = CBool(cmd.Args(0))
 
                                 ' If the driver request throws, the exception leaves NetRequest
                                 ' before the variable is updated, so the stored value only changes
@@ -306,7 +306,7 @@ Namespace D9111Nodes.D9111Device
             Dim bytes() As Byte
             ' The driver reply is taken from RtnArgs(0) and must be a Byte array. Any other type
             ' fails this CType with an InvalidCastException.
-            bytes = CType(CType(cmd, TaskCommand).RtnArgs(0), Byte())
+            bytes = CType(cmd.RtnArgs(0), Byte())
             inputs = bytes
 
             ' Traces 24 values with 1-based labels, so "Value 1" is byte 0. This loop also throws
@@ -325,7 +325,7 @@ Namespace D9111Nodes.D9111Device
             'Lee la entrada
             SimpleReadRequest(VARS_D9111.VAR_DIGITALOUTPUT_1, cmd)
             Dim bytes() As Byte
-            bytes = CType(CType(cmd, TaskCommand).RtnArgs(0), Byte())
+            bytes = CType(cmd.RtnArgs(0), Byte())
             inputs = bytes
 
             ' "Value 1" here is byte 0, the state of output 1.

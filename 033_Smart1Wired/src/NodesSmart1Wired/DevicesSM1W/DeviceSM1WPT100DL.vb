@@ -185,11 +185,11 @@ Namespace NodesSmart1Wired.DevicesSM1W
                         Case VARS_SM1W.VAR_MEAN_INTERVAL_SECS
                             ' Args(0) has to be read before WriteMeanInterval or WriteDLTime runs,
                             ' because both clear cmd.Args and refill it with the protocol payload.
-                            Dim Value As Double = CDbl(DirectCast(cmd, CALRAVEL.Nodes.Tasks.TaskCommand).Args(0))
+                            Dim Value As Double = CDbl(cmd.Args(0))
                             WriteMeanInterval(Value, cmd)
                             SetVarValueByNetRequest(cmd.Var, Value)
                         Case VARS_SM1W.VAR_DL_TIME
-                            Dim Value As Date = CDate(DirectCast(cmd, CALRAVEL.Nodes.Tasks.TaskCommand).Args(0))
+                            Dim Value As Date = CDate(cmd.Args(0))
                             WriteDLTime(Value, cmd)
                             SetVarValueByNetRequest(cmd.Var, Value)
                         Case Else
@@ -505,7 +505,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
             ' Byte order is seconds, minutes, hours. For 1 h 30 min the bytes are {0, 30, 1}.
             X = New Byte() {CByte(Seconds), CByte(Minutes), CByte(Hours)}
 
-            With CType(cmd, TaskCommand).Args
+            With cmd.Args
                 .Clear()
                 .Add(varWrite)
                 .Add(X)

@@ -303,11 +303,11 @@ Public Class DriverSM1W
 			'Decofifica la stringa ricevuta se tutto č ok
 			'------------------------------------------------------------
 			'analizza la risposta
-			innerLength = CByte(buffer(1))
+			innerLength = buffer(1)
 			bccReceived = CByte(0)
 			' The received outer BCC sits at index N + 3.
-			bccReceived = (CByte(buffer(innerLength + 3)))
-			bccTheor = (CByte(bcc(buffer, 1, innerLength + 2)))
+			bccReceived = buffer(innerLength + 3)
+			bccTheor = bcc(buffer, 1, innerLength + 2)
 			ReDim mybffr2(1)
 
 			If bccTheor <> bccReceived Then
@@ -321,8 +321,8 @@ Public Class DriverSM1W
 				trasm(iL) = buffer(iL + 3)
 			Next
 
-			mybffr2(0) = CByte(trasm(2))
-			mybffr2(1) = CByte(trasm(1))
+			mybffr2(0) = trasm(2)
+			mybffr2(1) = trasm(1)
 
 
 			' Any other command code in the reply, NAK included, is a failure.
@@ -331,8 +331,8 @@ Public Class DriverSM1W
 				_errDescr = "Errore di ricezione"
 				Return CALRAVEL_ERR.ERR_DRIVER_RECEIVE
 			Else
-				iDataLength = CByte(trasm(0))
-				bccReceived = CByte(trasm(3 + iDataLength))
+				iDataLength = trasm(0)
+				bccReceived = trasm(3 + iDataLength)
 				bccTheor = bcc(trasm, 0, iDataLength + 2)
 
 				If bccTheor <> bccReceived Then
