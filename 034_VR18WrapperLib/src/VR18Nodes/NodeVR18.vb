@@ -86,7 +86,7 @@ Namespace VR18Nodes
                                                                    tDevice, _
                                                                    var)
                                 ' Every poll read is queued at priority 0.
-                                Me.TaskAdd(taskToAdd, CType(0, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY))
+                                Me.TaskAdd(taskToAdd, Peldedor.Calcara.Threading.Tasks.TASK_PRIORITY.TASK_PRIORITY_NORMAL)
                             End If
                         End If
                     Next

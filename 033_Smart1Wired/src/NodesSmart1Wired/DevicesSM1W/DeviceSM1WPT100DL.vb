@@ -473,7 +473,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
             ' 41 is the EnumID given to VAR_MEAN_INTERVAL_SECS in CreateVars, so this write uses
             ' that var's protocol settings.
-            cmd.ProtocolConfig = _vars.ItemFromID(CShort(41)).ProtocolConfig
+            cmd.ProtocolConfig = _vars.ItemFromID(CShort(VARS_SM1W.VAR_MEAN_INTERVAL_SECS)).ProtocolConfig
             cmd.DriverRequest(TeA)
 
         End Sub
@@ -511,7 +511,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 .Add(X)
             End With
             ' 17 is the EnumID given to VAR_DL_TRIGGERTIME in CreateVars.
-            cmd.ProtocolConfig = _vars.ItemFromID(CShort(17)).ProtocolConfig
+            cmd.ProtocolConfig = _vars.ItemFromID(CShort(VARS_SM1W.VAR_DL_TRIGGERTIME)).ProtocolConfig
             cmd.DriverRequest(TeA)
 
         End Sub
@@ -550,44 +550,44 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 varcfg.DataloggerSupported = False
                 TheVarAddress.VarConfig = varcfg
                 TheVarAddress.ID = VARS_SM1W.VAR_SERIAL_NUMBER.ToString
-                TheVarAddress.EnumID = 1
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_SERIAL_NUMBER)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 TheVarAddress.ID = VARS_SM1W.VAR_FIRMWARE_VERSION.ToString
-                TheVarAddress.EnumID = 2
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_FIRMWARE_VERSION)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 TheVarAddress.ID = VARS_SM1W.VAR_MEAN_INTERVAL_SECS.ToString
-                TheVarAddress.EnumID = 41
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_MEAN_INTERVAL_SECS)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
-                TheVarAddress.EnumID = 16
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_TIME)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 CType(newVar, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
-                TheVarAddress.EnumID = 17
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_TRIGGERTIME)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_ROLLOVER.ToString
-                TheVarAddress.EnumID = 18
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_ROLLOVER)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 'Not_Performing IF Rollover False
                 Me.SetVarValueByNetRequest(newVar, False)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_ROLLOVERCOUNT.ToString
-                TheVarAddress.EnumID = 19
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_ROLLOVERCOUNT)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_EEPROM_LASTADDR.ToString
-                TheVarAddress.EnumID = 20
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_EEPROM_LASTADDR)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolShortOperation)
 
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_EEPROM.ToString
-                TheVarAddress.EnumID = 21
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_EEPROM)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolLongOperation)
                 ' From here on DataloggerSupported is True, so it applies only to the temperature
@@ -595,7 +595,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 varcfg.DataloggerSupported = True
                 TheVarAddress.VarConfig = varcfg
                 TheVarAddress.ID = VARS_SM1W.VAR_TEMPERATURE.ToString
-                TheVarAddress.EnumID = 3
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_TEMPERATURE)
                 newVar = _vars.Add(Me, TheVarAddress)
                 newVar.ProtocolConfig.GetValuesFrom(protocolLongOperation)
 
@@ -619,51 +619,51 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 varcfg.DataloggerSupported = False
                 TheVarAddress.VarConfig = varcfg
                 TheVarAddress.ID = VARS_SM1W.VAR_SERIAL_NUMBER.ToString
-                TheVarAddress.EnumID = 1
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_SERIAL_NUMBER)
                 Dim v As New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 TheVarAddress.ID = VARS_SM1W.VAR_FIRMWARE_VERSION.ToString
-                TheVarAddress.EnumID = 2
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_FIRMWARE_VERSION)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 TheVarAddress.ID = VARS_SM1W.VAR_MEAN_INTERVAL_SECS.ToString
-                TheVarAddress.EnumID = 41
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_MEAN_INTERVAL_SECS)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TIME.ToString
-                TheVarAddress.EnumID = 16
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_TIME)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 CType(v, iVarToDriver).SetVarValueOpeSupported(VAR_VALUE_SUPPORTED_OPE.VVSO_READ Or CALRAVEL.Nodes.Vars.VAR_VALUE_SUPPORTED_OPE.VVSO_WRITE)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_TRIGGERTIME.ToString
-                TheVarAddress.EnumID = 17
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_TRIGGERTIME)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_ROLLOVER.ToString
-                TheVarAddress.EnumID = 18
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_ROLLOVER)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 SetVarValueByNetRequest(v, False)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_ROLLOVERCOUNT.ToString
-                TheVarAddress.EnumID = 19
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_ROLLOVERCOUNT)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_EEPROM_LASTADDR.ToString
-                TheVarAddress.EnumID = 20
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_EEPROM_LASTADDR)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
 
                 TheVarAddress.ID = VARS_SM1W.VAR_DL_EEPROM.ToString
-                TheVarAddress.EnumID = 21
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_DL_EEPROM)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolLongOperation)
                 _vars.Add(v)
@@ -671,7 +671,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
                 TheVarAddress.VarConfig = varcfg
                 'End Datalogger
                 TheVarAddress.ID = VARS_SM1W.VAR_TEMPERATURE.ToString
-                TheVarAddress.EnumID = 3
+                TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_TEMPERATURE)
                 v = New SimVarAnalog(Me, TheVarAddress)
                 v.ProtocolConfig.GetValuesFrom(protocolShortOperation)
                 _vars.Add(v)
