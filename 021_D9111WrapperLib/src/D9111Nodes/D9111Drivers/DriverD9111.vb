@@ -285,7 +285,7 @@ Namespace D9111Nodes.D9111Drivers
             MyBase.InitBase(TheParent, TheNetConfig)
             _serial = New SerialPort
             _serial.PortName = TheNetConfig.Port.Address
-            _serial.BaudRate = CType(38400, Integer)
+            _serial.BaudRate = 38400
             _serial.Parity = Parity.None
             _serial.DataBits = 8
             _serial.StopBits = StopBits.One
@@ -315,16 +315,16 @@ Namespace D9111Nodes.D9111Drivers
                 End If
             End If
             ' Default timeouts
-            _serial.ReadTimeout = CInt(10000)
+            _serial.ReadTimeout = 10000
             ' Short and long operations differ only in retry count: 3 and 10.
             With _defaultShortOperation.Timeouts
-                .ReadTimeoutMsecs = CInt(10000)
+                .ReadTimeoutMsecs = 10000
                 .Retry = 3
                 .WriteCompleteMsecs = 0
                 .BetweenRequestsMsecs = 1000
             End With
             With _defaultLongOperation.Timeouts
-                .ReadTimeoutMsecs = CInt(10000)
+                .ReadTimeoutMsecs = 10000
                 .Retry = 10
                 .WriteCompleteMsecs = 0
                 .BetweenRequestsMsecs = 1000
