@@ -222,12 +222,12 @@ Public Class PowerMeter
             MyMod.TimeoutConn = mTimeout \ 2
             MyMod.TimeoutRisp = mTimeout \ 2
             Dim MDataAll(71) As UInt16
-            Dim ex As Integer
+            Dim errCode As Integer
             ' Reads 72 registers, two per value for 36 values, in one request. A nonzero return is
             ' the client's error code.
-            ex = MyMod.ReadInput(72, &H100A, MDataAll)
-            If ex <> 0 Then
-                mExCode = ex
+            errCode = MyMod.ReadInput(72, &H100A, MDataAll)
+            If errCode <> 0 Then
+                mExCode = errCode
                 mExMessage = MyMod.ExMessage
                 ' On failure the previous readings are left unchanged, so callers must check the
                 ' return value before using them.

@@ -30,7 +30,7 @@ Public Class DriverPowerMeter
 
         taskCmd = CType(args.Command, CALRAVEL.Nodes.Tasks.TaskCommand)
         With New PowerMeter
-            Dim FanModule(0) As Single
+            Dim processValues(0) As Single
             Dim FanTC(0) As UShort
 
             ' The port address must contain a colon; only the text before it is parsed as the IP
@@ -54,9 +54,9 @@ Public Class DriverPowerMeter
 
                         ' One read returns all 36 measurements, indexes 0 to 35, delivered
                         ' together as a single array.
-                        ReDim Preserve FanModule(35)
+                        ReDim Preserve processValues(35)
                         For iData = 0 To 35
-                            FanModule(iData) = .MainProcessValue(iData)
+                            processValues(iData) = .MainProcessValue(iData)
                         Next
                     Else
                         'errore
@@ -74,7 +74,7 @@ Public Class DriverPowerMeter
 
             Select Case requestedVar
                 Case VARS_POWERMETER.VAR_LINEVOLTAGE_IN1
-                    CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).RtnArgs.Add(FanModule)
+                    CType(taskCmd, Peldedor.Calcara.Threading.Tasks.TaskCommand).RtnArgs.Add(processValues)
             End Select
         End With
     End Sub
