@@ -194,7 +194,7 @@ Public Class ModbusTcp
             '2 byte id transizione - 2 byte id protocollo
             'lunghezza NByte
             strInv(5) = CType(size - 6, Byte)
-            strInv(6) = CType(UnitId, Byte)
+            strInv(6) = UnitId
             strInv(7) = CType(func, Byte)
             strInv(8) = CType((ref And &HFF00S) >> 8, Byte)
             strInv(9) = CType(ref And &HFFS, Byte)
