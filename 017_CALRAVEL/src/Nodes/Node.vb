@@ -60,7 +60,7 @@ Public MustInherit Class Node
     Private _driverBusy As Boolean
     Private WithEvents _mainContinuusThread As ContinuusThread
     Private _taskQueue As Tasks.TaskQueue
-    Private _currentTastExecution As Tasks.TaskExecution = Nothing
+    Private _currentTaskExecution As Tasks.TaskExecution = Nothing
 
     'PARAMETERS RECEIVED FROM CONSTRUCTOR
     Protected _netConfig As NetConfig
@@ -187,36 +187,36 @@ Public MustInherit Class Node
 
         Try
             If Not MainWork_CheckConnection() Then Exit Try
-            If _currentTastExecution Is Nothing Then
+            If _currentTaskExecution Is Nothing Then
                 If _taskQueue.Count > 0 Then
                     If (((_CnnStatus <> CNN_STAT.CNN_STAT_CONNECTED) And (_CnnStatus <> CNN_STAT.CNN_STAT_CONNECTED_WAIT_FOR_IDLE))) Then
                         System.Diagnostics.Debugger.Break()
                     End If
 
-                    _currentTastExecution = _taskQueue.Item(0)
-                    Dim t As Tasks.Task = _currentTastExecution.Task
+                    _currentTaskExecution = _taskQueue.Item(0)
+                    Dim t As Tasks.Task = _currentTaskExecution.Task
                     _driverBusy = True
-                    _currentTastExecution.Task.RunAsync()
+                    _currentTaskExecution.Task.RunAsync()
                     RequestComm(True)
                     Exit Try
                 End If
             Else
-                If _currentTastExecution.Task.Executed Then
-                    Dim TheTask As Tasks.Task = _currentTastExecution.Task
+                If _currentTaskExecution.Task.Executed Then
+                    Dim TheTask As Tasks.Task = _currentTaskExecution.Task
                     ' TaskExecuted and PullLinkedTasks run before the finished task is removed, so
                     ' linked tasks are matched while it is still queued.
-                    TaskExecuted(_currentTastExecution)
+                    TaskExecuted(_currentTaskExecution)
                     Me.PullLinkedTasks(TheTask)
                     ' TaskAdd can enqueue from other threads, so removal happens under the same
                     ' lock.
                     SyncLock _taskQueue
-                        If _taskQueue.Contains(_currentTastExecution) Then
-                            _taskQueue.Remove(_currentTastExecution)
+                        If _taskQueue.Contains(_currentTaskExecution) Then
+                            _taskQueue.Remove(_currentTaskExecution)
                         End If
                     End SyncLock
-                    If Not _currentTastExecution Is Nothing Then
-                        _currentTastExecution.Dispose()
-                        _currentTastExecution = Nothing
+                    If Not _currentTaskExecution Is Nothing Then
+                        _currentTaskExecution.Dispose()
+                        _currentTaskExecution = Nothing
                     End If
                     _driverBusy = False
                 End If
@@ -300,10 +300,10 @@ Public MustInherit Class Node
         Dim ex As New CALRAVELException(e)
         Tracer.Trace(t.CoreTask, TraceLevel.Info, _name & " AbortAllTasks with error: {0} ", ex.Message)
         Try
-            If Not _currentTastExecution Is Nothing Then
-                _currentTastExecution.Task.Cancel(ex)
-                _currentTastExecution.Dispose()
-                _currentTastExecution = Nothing
+            If Not _currentTaskExecution Is Nothing Then
+                _currentTaskExecution.Task.Cancel(ex)
+                _currentTaskExecution.Dispose()
+                _currentTaskExecution = Nothing
             End If
             _taskQueue.AbortTasks(e, DeviceAddress)
         Catch ex1 As Exception
