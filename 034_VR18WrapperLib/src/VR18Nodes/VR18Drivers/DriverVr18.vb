@@ -106,7 +106,7 @@ Namespace VR18Nodes.VR18Drivers
 
                     ' Load analog data and save in int array
                     If VR18Counter.ReadAllAnalog = True Then
-                        _errNumber = 0 : _errDescr = ""
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_SUCCESS : _errDescr = ""
                         ' ReDim 35 gives 36 elements, one per analog channel, indices 0 to 35.
                         ReDim Val_Float(35)
                         Dim app As Integer
@@ -128,7 +128,7 @@ Namespace VR18Nodes.VR18Drivers
 
                     ' Load analog data and save in int array
                     If VR18Counter.ReadAllTotAndCount = True Then
-                        _errNumber = 0 : _errDescr = ""
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_SUCCESS : _errDescr = ""
                         ' 24 values: 18 totalizers at 0-17, then 6 counters at 18-23, so counter n
                         ' sits at 18+n.
                         ReDim Val_Float(23)
@@ -152,7 +152,7 @@ Namespace VR18Nodes.VR18Drivers
 
                     ' Load analog data and save in int array
                     If VR18Counter.ReadAllDigital = True Then
-                        _errNumber = 0 : _errDescr = ""
+                        _errNumber = CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_SUCCESS : _errDescr = ""
                         ' 72 values: inputs at 0-35, then outputs at 36-71, so output n sits at
                         ' 36+n.
                         ReDim Val_16(71)
