@@ -11,7 +11,7 @@ Namespace Simulate
         ''' </summary>
         Private _lastDate As Date = Date.Now.AddMinutes(-30)
         Private _lastDown As Date = Date.Now
-        Private _tempInt As Integer = 0
+        Private _sampleCount As Integer = 0
 
         Public Overrides Function SimGenerate() As Boolean
             Try
@@ -21,9 +21,9 @@ Namespace Simulate
 
                 Dim val As Single
                 ' Sine wave with amplitude 15, rounded to 2 decimals. It repeats about every 126
-                ' samples (2π·20). With _tempInt = 10 and phase 0 the value is sin(0.5)·15 ≈ 7.19.
-                val = FormatNumber(Math.Sin((Me._tempInt / 20) + MyBase._phase) * 15, 2)
-                Me._tempInt += 1
+                ' samples (2π·20). With _sampleCount = 10 and phase 0 the value is sin(0.5)·15 ≈ 7.19.
+                val = FormatNumber(Math.Sin((Me._sampleCount / 20) + MyBase._phase) * 15, 2)
+                Me._sampleCount += 1
 
                 Randomize(Date.Now.Millisecond)
                 ' Int(...) gives 1..100, so No_RX is -1 or 0 after the clamp. That is a simulated

@@ -8,7 +8,7 @@ Namespace Simulate
         Private _lastDate As Date = Date.Now.AddMinutes(-30)
         Private _lastDown As Date = Date.Now
         Private _lastMemoryLocation As Long = 0
-        Private _tempInt As Integer = 0
+        Private _sampleCount As Integer = 0
 
         Public Overrides Function SimGenerate() As Boolean
             Try
@@ -18,8 +18,8 @@ Namespace Simulate
 
                 Dim val As Single
                 ' Same sine wave as the analog var. Only the datalogger path below passes it on.
-                val = FormatNumber(Math.Sin((Me._tempInt / 20) + MyBase._phase) * 15, 2)
-                Me._tempInt += 1
+                val = FormatNumber(Math.Sin((Me._sampleCount / 20) + MyBase._phase) * 15, 2)
+                Me._sampleCount += 1
 
                 Randomize(Date.Now.Millisecond)
                 ' No_RX is -1 about once per 100 samples and 0 otherwise.
