@@ -120,29 +120,25 @@ Public Class ModbusTcp
     Public Function ReadRegisters(ByVal nWord As Byte, ByVal ref As UShort, ByRef Mess() As UShort) As Integer
         ' Mess must have at least nWord elements. It receives the register values, each built
         ' high byte first.
-        Dim ret As Integer = Me.ModbusTcp_Function(FUNCTIONS.MF_READ_HOLDING_REGISTERS, ref, nWord, Mess)
-        Return ret
+        Return Me.ModbusTcp_Function(FUNCTIONS.MF_READ_HOLDING_REGISTERS, ref, nWord, Mess)
     End Function
 
 
     ' function for input status
     Public Function ReadInput(ByVal nWord As Byte, ByVal ref As UShort, ByRef Mess() As UShort) As Integer
-        Dim ret As Integer = Me.ModbusTcp_Function(FUNCTIONS.MF_READ_INPUT_REGISTERS, ref, nWord, Mess)
-        Return ret
+        Return Me.ModbusTcp_Function(FUNCTIONS.MF_READ_INPUT_REGISTERS, ref, nWord, Mess)
     End Function
 
     ' function for write registers
     Public Function WriteRegisters(ByVal nWord As Byte, ByVal ref As UShort, ByRef Mess() As UShort) As Integer
         ' Mess supplies nWord values, and each is sent high byte first.
-        Dim ret As Integer = Me.ModbusTcp_Function(FUNCTIONS.MF_WRITE_REGISTERS, ref, nWord, Mess)
-        Return ret
+        Return Me.ModbusTcp_Function(FUNCTIONS.MF_WRITE_REGISTERS, ref, nWord, Mess)
     End Function
 
     ' function for write single registers
     Public Function WriteSingleRegister(ByVal ref As UShort, ByRef Mess() As UShort) As Integer
         ' Mess(0) is the value written, and ref is the register address.
-        Dim ret As Integer = Me.ModbusTcp_Function(FUNCTIONS.MF_WRITE_SINGLE_REGISTER, ref, 1, Mess)
-        Return ret
+        Return Me.ModbusTcp_Function(FUNCTIONS.MF_WRITE_SINGLE_REGISTER, ref, 1, Mess)
     End Function
 
 #End Region ' Public Methods

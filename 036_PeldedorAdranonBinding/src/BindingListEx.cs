@@ -194,8 +194,7 @@ namespace Peldedor.Adranon.Binding
                 string itemKey = (string)property.GetValue(item);
                 if ((string)key == itemKey)
                 {
-                    int index = this.IndexOf(item);
-                    return index;
+                    return this.IndexOf(item);
                 }
             }
 

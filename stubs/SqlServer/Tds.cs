@@ -355,8 +355,7 @@ namespace SqlServerStandIn
                     {
                         int n = r.ReadByte(); if (n == 0) return null;
                         int sign = r.ReadByte(); var b = r.ReadBytes(n - 1); Array.Resize(ref b, 16);
-                        var v = new decimal(BitConverter.ToInt32(b, 0), BitConverter.ToInt32(b, 4), BitConverter.ToInt32(b, 8), sign == 0, c.Scale);
-                        return v;
+                        return new decimal(BitConverter.ToInt32(b, 0), BitConverter.ToInt32(b, 4), BitConverter.ToInt32(b, 8), sign == 0, c.Scale);
                     }
                 case 0x28: { int n = r.ReadByte(); return n == 0 ? null : (object)DateFrom(r.ReadBytes(3)); }
                 case 0x29: case 0x2A: case 0x2B:
