@@ -289,27 +289,19 @@ Public Class ModbusTcp
     End Function
 
     Public Function ReadRegisters(ByVal nWord As Byte, ByVal ref As UInt16, ByRef Mess() As UInt16) As Integer
-        Dim iRet As Integer
-        iRet = ModbusTcp_Function(FUNCTIONS.MF_READ_HOLDING_REGISTERS, ref, nWord, Mess)
-        Return iRet
+        Return ModbusTcp_Function(FUNCTIONS.MF_READ_HOLDING_REGISTERS, ref, nWord, Mess)
     End Function
 
     Public Function ReadInput(ByVal nWord As Byte, ByVal ref As UInt16, ByRef Mess() As UInt16) As Integer
-        Dim iRet As Integer
-        iRet = ModbusTcp_Function(FUNCTIONS.MF_READ_INPUT_REGISTERS, ref, nWord, Mess)
-        Return iRet
+        Return ModbusTcp_Function(FUNCTIONS.MF_READ_INPUT_REGISTERS, ref, nWord, Mess)
     End Function
 
     Public Function WriteRegisters(ByVal nWord As Byte, ByVal ref As UInt16, ByRef Mess() As UInt16) As Integer
-        Dim iRet As Integer
-        iRet = ModbusTcp_Function(FUNCTIONS.MF_WRITE_REGISTERS, ref, nWord, Mess)
-        Return iRet
+        Return ModbusTcp_Function(FUNCTIONS.MF_WRITE_REGISTERS, ref, nWord, Mess)
     End Function
 
     Public Function WriteSingleRegister(ByVal ref As UInt16, ByRef Mess() As UInt16) As Integer
-        Dim iRet As Integer
         ' Sends Mess(0) as the value with a word count of 1.
-        iRet = ModbusTcp_Function(FUNCTIONS.MF_WRITE_SINGLE_REGISTER, ref, 1, Mess)
-        Return iRet
+        Return ModbusTcp_Function(FUNCTIONS.MF_WRITE_SINGLE_REGISTER, ref, 1, Mess)
     End Function
 End Class
