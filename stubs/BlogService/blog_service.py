@@ -1,6 +1,6 @@
 #!/usr/bin/python3
 # A stand-in for the online blog service (SOAP, namespace http://www.blogservice.example/IBlogService)
-# that 002_UtenteMDI's ServizioBlog.Service proxy calls: InserisciRecord, InserisciAllarme and
+# that UtenteMDI's ServizioBlog.Service proxy calls: InserisciRecord, InserisciAllarme and
 # UpdateAllarme on http://127.0.0.1:PORT/Service.asmx. Each call is appended to RECORD as a JSON line
 # {"op", "pass", "idblog", "items": [{field: text}]} and answered "OK".
 # Usage: blog_service.py PORT RECORD   (PORT 0 takes a free port; the first line printed names it)

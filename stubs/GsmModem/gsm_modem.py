@@ -1,5 +1,5 @@
 #!/usr/bin/python3
-# A stand-in for a GSM modem on a serial port (004_InvioSms cSms): a pseudo-terminal reached under
+# A stand-in for a GSM modem on a serial port (InvioSms cSms): a pseudo-terminal reached under
 # the port name PORT (a link such as /dev/ttyUSB5, so it is listed among the serial ports), answering
 # the AT commands of SMS text mode and appending each message it is given to RECORD as a JSON line
 # {"number": ..., "text": ...}. Programs opening the port under Mono need LD_PRELOAD=libptyserial.so.

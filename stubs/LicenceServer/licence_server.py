@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-# A stand-in for the product activation SOAP service (014 it/ceamsupport/www/Reference.vb,
+# A stand-in for the product activation SOAP service (AttivazioneProdotti it/ceamsupport/www/Reference.vb,
 # namespace http://www.Ceamsupport.it): it answers AttivaProdotto and AttivaProdottoLicenza with an
 # empty result, i.e. it refuses every activation. It never issues a key.
 # Usage: licence_server.py PORT [LOGFILE]   (binds 127.0.0.1; one line per call is appended to LOGFILE)

@@ -1,5 +1,5 @@
 #!/usr/bin/python3
-# A stand-in for a Modbus TCP device (032 PowerMeter, 034 VR18): answers function codes 3 and 4,
+# A stand-in for a Modbus TCP device (PowerMeterWrapperLib, VR18WrapperLib): answers function codes 3 and 4,
 # each reply in one write, from the register map of MODEL with values that change over time.
 # Other function codes get exception 1. Prints "listening ADDRESS:PORT" once bound.
 # Usage: modbus_device.py powermeter|vr18 ADDRESS[:PORT]   (PORT 502 by default)

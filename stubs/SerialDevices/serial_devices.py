@@ -2,12 +2,12 @@
 # Stand-ins for the serial devices of the driver libraries, each on a pseudo-terminal reached under
 # the port name PORT (a link; a name like /dev/ttyUSB5 puts it among Mono's serial ports). Programs
 # opening the port under Mono need LD_PRELOAD=stubs/GsmModem/libptyserial.so.
-#   d9111 PORT RECORD INBOX [mute]  GSM modem of the D9111 alarm unit (021): SMS text mode, the
+#   d9111 PORT RECORD INBOX [mute]  GSM modem of the D9111 alarm unit (D9111WrapperLib): SMS text mode, the
 #       messages of INBOX (lines "phone|body") listed by AT+CMGL and removed by AT+CMGD, each SMS
 #       sent appended to RECORD as a JSON line {"number", "text"}; "mute" answers nothing.
-#   lorrotec PORT FRAMES [SECONDS]  LORROTEC1400 analyser (030): sends the file FRAMES in 22-byte
+#   lorrotec PORT FRAMES [SECONDS]  LORROTEC1400 analyser (PrivoTro): sends the file FRAMES in 22-byte
 #       chunks, over and over, one chunk every SECONDS (default 0.05); it reads nothing.
-#   sm1w PORT RECORD [mute]  Smart1 Wired bus (033): answers framed requests (STX 1D, L, address,
+#   sm1w PORT RECORD [mute]  Smart1 Wired bus (Smart1Wired): answers framed requests (STX 1D, L, address,
 #       N, command, code, data, inner XOR, outer XOR, ETX 03) with ACK 00 C8 and the value of the
 #       code (a VARS_SM1W number; PIC floats for temperatures); writes are appended to RECORD as
 #       JSON lines {"address", "code", "data"}.

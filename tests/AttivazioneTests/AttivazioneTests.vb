@@ -14,7 +14,7 @@ Public Class AttivazioneTests
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", reg)
         Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows NT\CurrentVersion").SetValue("ProductID", "55274-642-1234567-23456")
         ' Mono reads application settings only from the entry program's config (the test host here), so
-        ' the service URL of the program's own config (002's app.config) is handed to 014's My.Settings as the program's would be.
+        ' the service URL of the program's own config (UtenteMDI's app.config) is handed to AttivazioneProdotti's My.Settings as the program's would be.
         Const nome As String = "AttivazioneProdotti_it_ceamsupport_www_Service"
         Dim sez = CType(ConfigurationManager.GetSection("applicationSettings/AttivazioneProdotti.My.MySettings"), ClientSettingsSection)
         Dim impostazioni = CType(GetType(cAttivazione).Assembly.GetType("AttivazioneProdotti.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)

@@ -1,4 +1,4 @@
-' The SQL Server stand-in with the CEAMTF_CONFIG schema of 040_ConfigurazioneDB loaded.
+' The SQL Server stand-in with the CEAMTF_CONFIG schema of ConfigurazioneDB loaded.
 Public Class DbFixture
     Inherits StandIn
 

@@ -3,7 +3,7 @@ Imports System.IO
 Imports Microsoft.Win32
 Imports Xunit
 
-' The web installer's Commit (009), with Mono's registry and a local event log in a temporary folder.
+' The web installer's Commit (CustomActionWeb), with Mono's registry and a local event log in a temporary folder.
 ' Not run beside the window test: setting variables races with the display lookup.
 <Collection("Ambiente")>
 Public Class InstallerTests

@@ -4,7 +4,7 @@ Imports CALRAVEL.Nodes.Vars
 Imports Peldedor.Calcara.Threading.Tasks
 Imports Xunit
 
-' D9111 (021) through the GSM modem stand-in: alarms come as SMS, outputs go out as SMS.
+' D9111 (D9111WrapperLib) through the GSM modem stand-in: alarms come as SMS, outputs go out as SMS.
 Public Class D9111Tests
     Private Shared ReadOnly Library As Type = GetType(D9111WrapperLib.D9111Nodes.NodeD9111)
     Private Const Phone As String = "+393330001111"
@@ -55,7 +55,7 @@ Public Class D9111Tests
     End Sub
 End Class
 
-' Smart1 Wired (033) through the RS-485 bus stand-in.
+' Smart1 Wired (Smart1Wired) through the RS-485 bus stand-in.
 Public Class Smart1WiredTests
     Private Shared ReadOnly Library As Type = GetType(Smart1Wired.NodesSmart1Wired.NodeSM1W)
 
@@ -100,7 +100,7 @@ Public Class Smart1WiredTests
     End Sub
 End Class
 
-' LORROTEC1400 (030) through the analyser stand-in streaming frames.
+' LORROTEC1400 (PrivoTro) through the analyser stand-in streaming frames.
 Public Class Lorrotec1400Tests
     Private Shared ReadOnly Library As Type = GetType(PrivoTro.NodesLORROTEC.NodeLORROTEC)
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ConfigurazioneCanali
 
-' The SQL Server stand-in on a free 127.0.0.1 port, databases installed by 040's cInstallDB, with
+' The SQL Server stand-in on a free 127.0.0.1 port, databases installed by ConfigurazioneDB's cInstallDB, with
 ' input T1 (MTBM 30 days, maintenance and calibration enabled) in ConfCanali.
 Public Class Db
     Inherits StandIn

@@ -2,7 +2,7 @@ Imports System.IO
 Imports UtenteMDI.ServizioBlog
 Imports Xunit
 
-' 002's ServizioBlog proxy (its files, linked in) against the blog service stand-in (stubs/BlogService).
+' UtenteMDI's ServizioBlog proxy (its files, linked in) against the blog service stand-in (stubs/BlogService).
 Public Class BlogTests
     Implements IDisposable
 

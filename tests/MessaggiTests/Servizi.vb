@@ -38,7 +38,7 @@ Public Module Servizi
         Return p
     End Function
 
-    ' The SQL Server stand-in (stubs/SqlServer) on a free port, databases installed by 040's cInstallDB; gives
+    ' The SQL Server stand-in (stubs/SqlServer) on a free port, databases installed by ConfigurazioneDB's cInstallDB; gives
     ' the connection string of the configuration database.
     Public Function AvviaDb(ByRef connStr As String) As StandIn
         Dim db As New StandIn

@@ -4,7 +4,7 @@ Imports InvioSms
 Imports InvioStato
 Imports Xunit
 
-' Status sending (024) with its settings and the SMS configuration in the SQL Server stand-in, the SMS
+' Status sending (InvioStato) with its settings and the SMS configuration in the SQL Server stand-in, the SMS
 ' going to the GSM modem stand-in named by the ComSms setting.
 Public Class StatoTests
     Implements IDisposable

@@ -27,9 +27,9 @@ Public Class StandIn
         Return "Data Source=127.0.0.1," & Porta & ";Initial Catalog=" & Db & ";User ID=RalravikTele;Password=x"
     End Function
 
-    ''' <summary>Loads 040's configuration schema batch by batch, for projects that don't reach cInstallDB.</summary>
+    ''' <summary>Loads ConfigurazioneDB's configuration schema batch by batch, for projects that don't reach cInstallDB.</summary>
     Public Sub CaricaSchema()
-        Dim schema As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "040_ConfigurazioneDB", "src", "Schema", "CEAMTF_CONFIG.sql"))
+        Dim schema As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "ConfigurazioneDB", "Schema", "CEAMTF_CONFIG.sql"))
         For Each lotto As String In Text.RegularExpressions.Regex.Split(schema, "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
             If lotto.Trim <> "" Then Esegui(lotto)
         Next

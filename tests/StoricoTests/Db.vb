@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.IO
 Imports ConfigurazioneCanali
 
-' The SQL Server stand-in on a free 127.0.0.1 port, databases installed by 040's cInstallDB: input T1
+' The SQL Server stand-in on a free 127.0.0.1 port, databases installed by ConfigurazioneDB's cInstallDB: input T1
 ' in ConfCanali and one block of T1 in CEAMTF with the samples 10, 20, 30, 40, 50 one minute apart.
 Public Class Db
     Inherits StandIn
