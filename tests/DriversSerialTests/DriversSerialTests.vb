@@ -4,7 +4,7 @@ Imports CALRAVEL.Nodes.Vars
 Imports Peldedor.Calcara.Threading.Tasks
 Imports Xunit
 
-' D9111 (021) through the GSM modem stand-in: alarms come as SMS, outputs go out as SMS.
+' D9111 (D9111WrapperLib) through the GSM modem stand-in: alarms come as SMS, outputs go out as SMS.
 Public Class D9111Tests
     Private Shared ReadOnly Library As Type = GetType(D9111WrapperLib.D9111Nodes.NodeD9111)
     Private Const Phone As String = "+393330001111"
@@ -55,7 +55,7 @@ Public Class D9111Tests
     End Sub
 End Class
 
-' Smart1 Wired (033) through the RS-485 bus stand-in.
+' Smart1 Wired (Smart1Wired) through the RS-485 bus stand-in.
 Public Class Smart1WiredTests
     Private Shared ReadOnly Library As Type = GetType(Smart1Wired.NodesSmart1Wired.NodeSM1W)
 
@@ -100,7 +100,7 @@ Public Class Smart1WiredTests
     End Sub
 End Class
 
-' LORROTEC1400 (030) through the analyser stand-in streaming frames.
+' LORROTEC1400 (PrivoTro) through the analyser stand-in streaming frames.
 Public Class Lorrotec1400Tests
     Private Shared ReadOnly Library As Type = GetType(PrivoTro.NodesLORROTEC.NodeLORROTEC)
 
@@ -149,6 +149,35 @@ Public Class Lorrotec1400Tests
             Peldedor.Galvalia.NetTrace.Tracer.Enabled = False
             Trace.Listeners.Remove(listener)
         End Try
+    End Sub
+
+    ' The window's closing question ("The data export will be stopped") is answered OK: the export
+    ' file is then closed, with the frames it got.
+    <Fact>
+    Public Sub ClosingTheWindowStopsTheExport()
+        Dim export As String = Path.GetTempFileName()
+        Using d As New SerialDevice("lorrotec", Frames("15.03.2024"))
+            Dim o2 As Var = d.AddVar(Library, "Model1400", "1", "VAR_O2")
+            d.Nodes.Online = True
+            Assert.True(SerialDevice.WaitFor(Function() Equals(o2.Value, 3.2)))
+            Dim w As Form = CType(o2.Parent.DeviceWindow, Form)
+            w.Show()
+            w.GetType().GetField("_filename", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w, export)
+            CType(w.Controls.Find("chkExport", True)(0), CheckBox).Checked = True
+            ' The driver reads the port every 2 seconds; the window's events are handled meanwhile.
+            Dim until As Date = Now.AddSeconds(4.5)
+            Do While Now < until
+                Application.DoEvents()
+            Loop
+            Dim answer As New Timer With {.Interval = 200}
+            AddHandler answer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.OK)
+            answer.Start()
+            w.Close()
+            answer.Stop()
+            Dim written As String = File.ReadAllText(export)
+            Assert.StartsWith("Date Time", written)
+            Assert.Contains(vbTab & "3.2", written)
+        End Using
     End Sub
 
     Private Class Listener
