@@ -87,7 +87,7 @@ Public Class InterventiManutenzione
     Private mListaIngressi As New cListaIngressi
     Private mListaUscite As New cConfUscite
     Private MyRep As ReportDocument
-    Private MyInt As Integer = 0
+    Private mNumElemento As Integer = 0
     Private mTutti As String = "TUTTI"
     Private mInInv As String = "Data di Inizio non valida!"
     Private mFineInv As String = "Data di Fine non valida!"
@@ -720,7 +720,7 @@ Public Class InterventiManutenzione
             mListaUscite.ConnectionString = MyMaster.MyGlobal.gConnStrConf
             mListaUscite.CaricaDati()
         End If
-        MyInt = 1
+        mNumElemento = 1
         For Each MyManut In MyLista.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
                 If MyManut.TipoSonda = 0 Then
@@ -770,8 +770,8 @@ Public Class InterventiManutenzione
             .Utente = iInterv.Utente
             .Note = iInterv.Note
         End With
-        MyColl.Add(MyElemColl, "K" & (MyInt), Nothing, Nothing)
-        MyInt += 1
+        MyColl.Add(MyElemColl, "K" & (mNumElemento), Nothing, Nothing)
+        mNumElemento += 1
     End Sub
 
 #End Region

@@ -9,7 +9,7 @@ Partial Public Class LogEventi
 
     Private mCerca As Boolean = False
     Private MyRep As CrystalDecisions.CrystalReports.Engine.ReportDocument
-    Private MyInt As Integer = 0
+    Private mNumElemento As Integer = 0
     Private mInInv As String = "Data di Inizio non valida!"
     Private mFineInv As String = "Data di Fine non valida!"
     Private mErrExp As String = "Errore nell'esportazione. "
@@ -151,8 +151,8 @@ Partial Public Class LogEventi
 
     End Sub
     Private Sub ScriviElementoColl(ByVal MyAll As cLogStampa, ByVal MyColl As Collection)
-        MyColl.Add(MyAll, "K" & MyInt)
-        MyInt = MyInt + 1
+        MyColl.Add(MyAll, "K" & mNumElemento)
+        mNumElemento = mNumElemento + 1
     End Sub
     Private Sub PopolaReport(ByVal MyColl As Collection)
 
@@ -194,7 +194,7 @@ Partial Public Class LogEventi
 
         ' The keys restart at K1 for each export. Collection.Add throws on a duplicate key, so the
         ' counter must not be reused without this reset.
-        MyInt = 1
+        mNumElemento = 1
 
         Using MyCon As New System.Data.SqlClient.SqlConnection(MyMaster.MyGlobal.gConnStrConf)
 

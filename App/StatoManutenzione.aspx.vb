@@ -12,7 +12,7 @@ Partial Public Class StatoManutenzione
     Dim mListaUscite As New cConfUscite
 #Region "DICHIARAZIONI"
     Dim MyRep As CrystalDecisions.CrystalReports.Engine.ReportDocument
-    Dim MyInt As Integer = 0
+    Dim mNumElemento As Integer = 0
     Dim mTutti As String = "TUTTI"
 #Region "MESSAGGI"
     Dim mInInv As String = "Data di Inizio non valida!"
@@ -597,7 +597,7 @@ Partial Public Class StatoManutenzione
             mListaUscite.CaricaDati()
         End If
         ' Keys restart at K1 for each export; Collection.Add throws on a duplicate key.
-        MyInt = 1
+        mNumElemento = 1
         For Each mStato In mStatoColl.Tipi.Values
             ' With groups enabled, a row is exported only if the user belongs to the groups of its
             ' input or output.
@@ -648,8 +648,8 @@ Partial Public Class StatoManutenzione
             .Valore = ManutenzioneSonde.VariabiliGlobali.SiNo(iStato.Valore)
             .Utente = iStato.Utente
         End With
-        MyColl.Add(mStato, "K" & MyInt, Nothing, Nothing)
-        MyInt = MyInt + 1
+        MyColl.Add(mStato, "K" & mNumElemento, Nothing, Nothing)
+        mNumElemento = mNumElemento + 1
     End Sub
 #End Region
     Public Sub UpdateLanguage(ByVal Lang As ClassiBase.cLanguage) Implements ClassiBase.ILanguage.UpdateLanguage

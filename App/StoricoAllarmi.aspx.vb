@@ -9,7 +9,7 @@ Partial Public Class StoricoAllarmi
     Private mCerca As Boolean = False
     Private MyMaster As MasterPopup
     Private MyRep As CrystalDecisions.CrystalReports.Engine.ReportDocument
-    Private MyInt As Integer = 0
+    Private mNumElemento As Integer = 0
 
     ' Frasi lingua
     Private mTutti As String = "TUTTI"
@@ -196,7 +196,7 @@ Partial Public Class StoricoAllarmi
                 codice = MyAll.Codice
                 Dim inStr As String = codice.ToString
                 With MyDet
-                    .ID = CType(MyInt, String)
+                    .ID = CType(mNumElemento, String)
                     .TempoInizio = Format(MyAll.TempoInizio, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss")
                     .TempoFine = MyStrFn
                     .TempoAccettazione = MyStr
@@ -207,7 +207,7 @@ Partial Public Class StoricoAllarmi
                 End With
             Else
                 With MyDet
-                    .ID = CType(MyInt, String)
+                    .ID = CType(mNumElemento, String)
                     .TempoInizio = Format(MyAll.TempoInizio, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss")
                     .TempoFine = MyStrFn
                     .TempoAccettazione = MyStr
@@ -217,8 +217,8 @@ Partial Public Class StoricoAllarmi
                     .TipoAllarme = MyTipoAll
                 End With
             End If
-            MyInt += 1
-            ' The key is "K" plus the running number, so MyInt must be reset before each fill; a
+            mNumElemento += 1
+            ' The key is "K" plus the running number, so mNumElemento must be reset before each fill; a
             ' repeated key would make Add throw.
             MyColl.Add(MyDet, "K" & MyDet.ID)
         End With
@@ -276,8 +276,8 @@ Partial Public Class StoricoAllarmi
             MyIng.ConnectionString = MyMaster.MyGlobal.gConnStrConf
             MyIng.CaricaDati()
         End If
-        ' Report rows are numbered from 1; ScriviElementoColl uses MyInt before incrementing it.
-        MyInt = 1
+        ' Report rows are numbered from 1; ScriviElementoColl uses mNumElemento before incrementing it.
+        mNumElemento = 1
         For Each MyAll In MyDetColl.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
                 MyIngre = MyIng.Tipi(MyAll.Ingresso)
