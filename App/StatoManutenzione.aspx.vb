@@ -132,8 +132,8 @@ Partial Public Class StatoManutenzione
         mFine = mFine.Replace(".", ":")
 
         mWhere = " where SN_Tempo>='" + mInizio + "' and SN_Tempo<='" + mFine + "' "
-        Dim mT As cMainIngresso
-        Dim mU As cUscita
+        Dim mIng As cMainIngresso
+        Dim mUsc As cUscita
         If Not ddlTipoSonda.Text.Trim = mTutti Then
             ' Item 0 is the "all" entry, so the list index is one above the type code: index 1
             ' filters SN_TipoSonda=0.
@@ -146,28 +146,28 @@ Partial Public Class StatoManutenzione
                 If Not (MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo) Then
                     mListaIngressi.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                     mListaIngressi.CaricaDati()
-                    For Each mT In mListaIngressi.Tipi.Values
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mT.Gruppi) Then
+                    For Each mIng In mListaIngressi.Tipi.Values
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
                             If mPrimo Then
                                 mPrimo = False
                                 ' The first match opens the parenthesis and later matches are
                                 ' joined with "or"; the parenthesis is closed after both loops.
                                 ' Quotes are doubled so an ID cannot end the SQL literal.
-                                mIdFind = " and (SN_ID='" & Replace(mT.ID, "'", "''") & "'"
+                                mIdFind = " and (SN_ID='" & Replace(mIng.ID, "'", "''") & "'"
                             Else
-                                mIdFind = mIdFind & " or SN_ID='" & Replace(mT.ID, "'", "''") & "'"
+                                mIdFind = mIdFind & " or SN_ID='" & Replace(mIng.ID, "'", "''") & "'"
                             End If
                         End If
                     Next
                     mListaUscite.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                     mListaUscite.CaricaDati()
-                    For Each mU In mListaUscite.Tipi.Values
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mU.Gruppi) Then
+                    For Each mUsc In mListaUscite.Tipi.Values
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
                             If mPrimo Then
                                 mPrimo = False
-                                mIdFind = " and (SN_ID='" & Replace(mU.ID, "'", "''") & "'"
+                                mIdFind = " and (SN_ID='" & Replace(mUsc.ID, "'", "''") & "'"
                             Else
-                                mIdFind = mIdFind & " or SN_ID='" & Replace(mU.ID, "'", "''") & "'"
+                                mIdFind = mIdFind & " or SN_ID='" & Replace(mUsc.ID, "'", "''") & "'"
                             End If
                         End If
                     Next
@@ -235,18 +235,18 @@ Partial Public Class StatoManutenzione
         ColoraRighe()
     End Sub
     Private Sub ColoraRighe()
-        Dim Grid As GridViewRow
-        For Each Grid In GridView1.Rows
+        Dim Riga As GridViewRow
+        For Each Riga In GridView1.Rows
             ' Columns 1 and 3 still hold numeric codes at this point and are swapped for their
             ' text; a cell that already holds text would make CInt throw.
-            Grid.Cells(1).Text = ManutenzioneSonde.VariabiliGlobali.StringaTipoSonda(CInt(Grid.Cells(1).Text))
-            Grid.Cells(3).Text = ManutenzioneSonde.VariabiliGlobali.StringaTipoCampo(CInt(Grid.Cells(3).Text))
+            Riga.Cells(1).Text = ManutenzioneSonde.VariabiliGlobali.StringaTipoSonda(CInt(Riga.Cells(1).Text))
+            Riga.Cells(3).Text = ManutenzioneSonde.VariabiliGlobali.StringaTipoCampo(CInt(Riga.Cells(3).Text))
         Next
     End Sub
 
     Protected Sub ddlTipoSonda_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddlTipoSonda.SelectedIndexChanged
-        Dim mT As cMainIngresso
-        Dim mU As cUscita
+        Dim mIng As cMainIngresso
+        Dim mUsc As cUscita
 
         ddlID.Items.Clear()
         ddlID.Items.Add(mTutti)
@@ -257,25 +257,25 @@ Partial Public Class StatoManutenzione
             Case 1
                 mListaIngressi.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                 mListaIngressi.CaricaDati()
-                For Each mT In mListaIngressi.Tipi.Values
+                For Each mIng In mListaIngressi.Tipi.Values
                     If MyMaster.MyGlobal.gAbGruppi Then
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mT.Gruppi) Then
-                            ddlID.Items.Add(mT.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
+                            ddlID.Items.Add(mIng.ID)
                         End If
                     Else
-                        ddlID.Items.Add(mT.ID)
+                        ddlID.Items.Add(mIng.ID)
                     End If
                 Next
             Case 2
                 mListaUscite.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                 mListaUscite.CaricaDati()
-                For Each mU In mListaUscite.Tipi.Values
+                For Each mUsc In mListaUscite.Tipi.Values
                     If MyMaster.MyGlobal.gAbGruppi Then
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mU.Gruppi) Then
-                            ddlID.Items.Add(mU.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
+                            ddlID.Items.Add(mUsc.ID)
                         End If
                     Else
-                        ddlID.Items.Add(mU.ID)
+                        ddlID.Items.Add(mUsc.ID)
                     End If
                 Next
         End Select
@@ -311,8 +311,8 @@ Partial Public Class StatoManutenzione
         SelID()
     End Sub
     Private Sub SelTipo()
-        Dim mT As cMainIngresso
-        Dim mU As cUscita
+        Dim mIng As cMainIngresso
+        Dim mUsc As cUscita
         ddlModID.Items.Clear()
         ' This list has no "all" entry, so the index is the sensor type itself: 0 inputs, 1
         ' outputs. It is sent unchanged as the first command parameter.
@@ -322,13 +322,13 @@ Partial Public Class StatoManutenzione
                     mListaIngressi.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                     mListaIngressi.CaricaDati()
                 End If
-                For Each mT In mListaIngressi.Tipi.Values
+                For Each mIng In mListaIngressi.Tipi.Values
                     If MyMaster.MyGlobal.gAbGruppi Then
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mT.Gruppi) Then
-                            ddlModID.Items.Add(mT.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
+                            ddlModID.Items.Add(mIng.ID)
                         End If
                     Else
-                        ddlModID.Items.Add(mT.ID)
+                        ddlModID.Items.Add(mIng.ID)
                     End If
                 Next
             Case 1
@@ -336,13 +336,13 @@ Partial Public Class StatoManutenzione
                     mListaUscite.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                     mListaUscite.CaricaDati()
                 End If
-                For Each mU In mListaUscite.Tipi.Values
+                For Each mUsc In mListaUscite.Tipi.Values
                     If MyMaster.MyGlobal.gAbGruppi Then
-                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mU.Gruppi) Then
-                            ddlModID.Items.Add(mU.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
+                            ddlModID.Items.Add(mUsc.ID)
                         End If
                     Else
-                        ddlModID.Items.Add(mU.ID)
+                        ddlModID.Items.Add(mUsc.ID)
                     End If
                 Next
         End Select
@@ -366,16 +366,16 @@ Partial Public Class StatoManutenzione
                     ' If the selected ID is no longer in the configuration the check boxes are
                     ' disabled and the stored states are left as they were.
                     If mListaIngressi.Tipi.Contains(ddlModID.SelectedItem.ToString) Then
-                        Dim mT As cMainIngresso
-                        mT = mListaIngressi.Tipi(ddlModID.SelectedItem.ToString)
+                        Dim mIng As cMainIngresso
+                        mIng = mListaIngressi.Tipi(ddlModID.SelectedItem.ToString)
                         AbilitaCheckBox(True)
-                        cbAbilitato.Checked = mT.Abilitato
+                        cbAbilitato.Checked = mIng.Abilitato
                         ' The loaded states are kept in ViewState so the OK handler can send only
                         ' the fields the user changed.
-                        iManut = mT.InManutenzione
-                        iCalibr = mT.InCalibrazione
-                        cbManut.Checked = mT.InManutenzione
-                        cbCal.Checked = mT.InCalibrazione
+                        iManut = mIng.InManutenzione
+                        iCalibr = mIng.InCalibrazione
+                        cbManut.Checked = mIng.InManutenzione
+                        cbCal.Checked = mIng.InCalibrazione
                     Else
                         AbilitaCheckBox(False)
                     End If
@@ -385,14 +385,14 @@ Partial Public Class StatoManutenzione
                         mListaUscite.CaricaDati()
                     End If
                     If mListaUscite.Tipi.Contains(ddlModID.SelectedItem.ToString) Then
-                        Dim mU As cUscita
-                        mU = mListaUscite.Tipi(ddlModID.SelectedItem.ToString)
+                        Dim mUsc As cUscita
+                        mUsc = mListaUscite.Tipi(ddlModID.SelectedItem.ToString)
                         AbilitaCheckBox(True)
-                        cbAbilitato.Checked = mU.Abilitato
-                        iManut = mU.InManutenzione
-                        iCalibr = mU.InCalibrazione
-                        cbManut.Checked = mU.InManutenzione
-                        cbCal.Checked = mU.InCalibrazione
+                        cbAbilitato.Checked = mUsc.Abilitato
+                        iManut = mUsc.InManutenzione
+                        iCalibr = mUsc.InCalibrazione
+                        cbManut.Checked = mUsc.InManutenzione
+                        cbCal.Checked = mUsc.InCalibrazione
                     Else
                         AbilitaCheckBox(False)
                     End If
@@ -544,8 +544,8 @@ Partial Public Class StatoManutenzione
     Private Sub PopolaReport(ByVal MyColl As Collection)
         Dim mStato As ManutenzioneSonde.cStato
         Dim mStatoColl As ManutenzioneSonde.cListaStato
-        Dim mT As ConfigurazioneCanali.cMainIngresso
-        Dim mU As ConfigurazioneCanali.cUscita
+        Dim mIng As ConfigurazioneCanali.cMainIngresso
+        Dim mUsc As ConfigurazioneCanali.cUscita
         Dim mStr As String
         Dim mOrder As String = ""
         Dim mDataIn As Date
@@ -603,13 +603,13 @@ Partial Public Class StatoManutenzione
             ' input or output.
             If MyMaster.MyGlobal.gAbGruppi Then
                 If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT Then
-                    mT = mListaIngressi.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mT.Gruppi) Then
+                    mIng = mListaIngressi.Tipi(mStato.ID)
+                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
                         ScriviElementoColl(mStato, MyColl)
                     End If
                 Else
-                    mU = mListaUscite.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mU.Gruppi) Then
+                    mUsc = mListaUscite.Tipi(mStato.ID)
+                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
                         ScriviElementoColl(mStato, MyColl)
                     End If
                 End If
