@@ -91,8 +91,8 @@ Partial Public Class ChangePassword
                 LogH.ConnectionString = MyMaster.MyGlobal.gConnStrConf
                 LogH.ScriviMessaggio("Web login: " & MyUtente.Nome)
 
-                Dim RemPass As String = "a"
-                Dim hint As String = "b"
+                Dim sQuestion As String = "a"
+                Dim sAnswer As String = "b"
 
                 If Not UserExists(MyUtente.Nome) Then
 
@@ -100,7 +100,7 @@ Partial Public Class ChangePassword
                     Dim status As MembershipCreateStatus
 
                     Try
-                        mUser = Membership.CreateUser(MyUtente.Nome, MyUtente.Password, "", RemPass, hint, True, status)
+                        mUser = Membership.CreateUser(MyUtente.Nome, MyUtente.Password, "", sQuestion, sAnswer, True, status)
                     Catch ex As Exception
 
                     End Try

@@ -62,16 +62,16 @@ Partial Public Class Login
                         myLog.ScriviMessaggio("Web login: " & Utente.Nome)
                         e.Authenticated = True
                         Session.Add("CurrentUser", Utente.Nome)
-                        Dim Role As String
-                        Dim Password As String
+                        Dim sQuestion As String
+                        Dim sAnswer As String
 
-                        Role = "a"
-                        Password = "b"
+                        sQuestion = "a"
+                        sAnswer = "b"
                         If Not UserExists(Utente.Nome) Then
                             Try
                                 Dim status As System.Web.Security.MembershipCreateStatus
                                 Dim newUser As System.Web.Security.MembershipUser = _
-                                System.Web.Security.Membership.CreateUser(Utente.Nome, Utente.Password, "", Role, Password, True, status)
+                                System.Web.Security.Membership.CreateUser(Utente.Nome, Utente.Password, "", sQuestion, sAnswer, True, status)
                             Catch ex As Exception
                             End Try
                         End If
