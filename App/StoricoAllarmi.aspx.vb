@@ -231,7 +231,7 @@ Partial Public Class StoricoAllarmi
         Dim MyDetColl As ModuloAllarmi.cListaStorico
         Dim MyAll As ModuloAllarmi.cAllarme
         Dim MyAdd As String
-        Dim MyIng As New ConfigurazioneCanali.cListaIngressi, MyIngre As ConfigurazioneCanali.cMainIngresso
+        Dim MyListaIng As New ConfigurazioneCanali.cListaIngressi, MyIngre As ConfigurazioneCanali.cMainIngresso
         MyAdd = ""
 
         If IsDate(Trim(tbDa.Text)) Then
@@ -273,14 +273,14 @@ Partial Public Class StoricoAllarmi
         MyDetColl.Sort = MyAdd
         MyDetColl.CaricaDati()
         If MyMaster.MyGlobal.gAbGruppi Then
-            MyIng.ConnectionString = MyMaster.MyGlobal.gConnStrConf
-            MyIng.CaricaDati()
+            MyListaIng.ConnectionString = MyMaster.MyGlobal.gConnStrConf
+            MyListaIng.CaricaDati()
         End If
         ' Report rows are numbered from 1; ScriviElementoColl uses mNumElemento before incrementing it.
         mNumElemento = 1
         For Each MyAll In MyDetColl.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
-                MyIngre = MyIng.Tipi(MyAll.Ingresso)
+                MyIngre = MyListaIng.Tipi(MyAll.Ingresso)
                 If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
                     ScriviElementoColl(MyAll, MyColl)
                 End If
