@@ -333,14 +333,14 @@ Partial Class MasterMain
         mIngressi.ConnectionString = MyGlobal.gConnStrConf
         mIngressi.CaricaDati()
         mIngressi.CaricaActValues()
-        Dim visible As Boolean = False
+        Dim inAllarme As Boolean = False
         For Each ing As cMainIngresso In Me.mIngressi.Tipi.Values
             If ing.Abilitato AndAlso ing.ComResult <> ClassiBase.enumComResult.OK Then
-                visible = True
+                inAllarme = True
                 Exit For
             End If
         Next
-        If visible Then
+        If inAllarme Then
             pAllGen.BackColor = Drawing.Color.FromName("#ff5655")
             Me.lAllGen.Text = mGenAll & "ON"
         Else
