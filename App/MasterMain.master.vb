@@ -85,8 +85,7 @@ Partial Class MasterMain
                         End If
                         ' CShort throws if GruppoForzato is not a whole number between -32768 and
                         ' 32767.
-                        Dim nomeGruppo As String = MyGlobal.ListaGruppi.GruppoFromID(CShort(MyGlobal.gUtente.GruppoForzato))
-                        Me.lGruppo.Text = nomeGruppo
+                        Me.lGruppo.Text = MyGlobal.ListaGruppi.GruppoFromID(CShort(MyGlobal.gUtente.GruppoForzato))
                     Else
                         Me.lGruppo.Text = mTutti
                     End If
@@ -413,8 +412,7 @@ Partial Class MasterMain
             If MyGlobal.gAbGruppi Then
                 ' With group management on, a page is listed only when Appartiene returns more
                 ' than 0 for the signed-in user.
-                Dim appTo As Integer = Pag.Appartiene(mIngressi, MyGlobal.gUtente)
-                If appTo > 0 Then
+                If Pag.Appartiene(mIngressi, MyGlobal.gUtente) > 0 Then
                     add = True
                 End If
             Else
@@ -441,8 +439,7 @@ Partial Class MasterMain
             If MyGlobal.gAbGruppi Then
                 ' Same rule as for trend pages: a view is shown only when Appartiene returns more
                 ' than 0.
-                Dim appTo As Integer = Syn.Appartiene(mIngressi, MyGlobal.gUtente)
-                If appTo > 0 Then
+                If Syn.Appartiene(mIngressi, MyGlobal.gUtente) > 0 Then
                     add = True
                 End If
             Else

@@ -194,14 +194,13 @@ Partial Public Class StoricoAllarmi
             ' Only command alarms carry a code; other types print an empty code.
             If MyAll.TipoAllarme = ConfigurazioneCanali.cIngresso.TIPO_ALLARME.Errore_Com Then
                 codice = MyAll.Codice
-                Dim inStr As String = codice.ToString
                 With MyDet
                     .ID = CType(mNumElemento, String)
                     .TempoInizio = Format(MyAll.TempoInizio, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss")
                     .TempoFine = MyStrFn
                     .TempoAccettazione = MyStr
                     .Ingresso = MyAll.Ingresso
-                    .Codice = inStr
+                    .Codice = codice.ToString
                     .Utente = MyAll.Utente
                     .TipoAllarme = MyTipoAll
                 End With
