@@ -12,7 +12,7 @@ Public Class MainView
     Private WithEvents MyMaster As MasterMain
     Dim uc As UserControl
     Dim ri As RiepilogoIngressi
-    Dim aa As AllarmiAttivi
+    Dim mAllAtt As AllarmiAttivi
     Dim tp As RTGraphCtl
     Dim Sy As Syn
     Dim mRiepTitle As String = "Riepilogo Ingressi"
@@ -162,10 +162,10 @@ Public Class MainView
                 e.WebPart.Dispose()
                 ri = Nothing
             Case mAllAttTitle
-                aa = CType(e.WebPart.Controls(0), AllarmiAttivi)
+                mAllAtt = CType(e.WebPart.Controls(0), AllarmiAttivi)
                 wpm.DeleteWebPart(e.WebPart)
                 e.WebPart.Dispose()
-                aa = Nothing
+                mAllAtt = Nothing
             Case Else
                 If e.WebPart.Title.StartsWith(mPagina) Then
                     tp = CType(e.WebPart.Controls(0), RTGraphCtl)
