@@ -351,7 +351,7 @@ Partial Class StatCtl
             rowData.Varianza = TextToDouble(lVarVal.Text)
 
             mExpDataInt.Add(rowData)
-            Dim U As String = ""
+            Dim umStr As String = ""
             Dim um As String = ""
             ' The unit is the second word of the minimum label; it stays empty when that label is
             ' blank.
@@ -360,10 +360,10 @@ Partial Class StatCtl
             Catch ex As Exception
             End Try
 
-            If um <> "" Then U = " (" & um & ")"
+            If um <> "" Then umStr = " (" & um & ")"
             ' With the default template this reads like "Ingresso 5 (bar), dal 01/02/24 08:00:00
             ' al 02/02/24 08:00:00".
-            titolo = String.Format(mSottotitolo, Ingresso & U, Inizio.ToString(mDateFormat & " HH:mm:ss"), Fine.ToString(mDateFormat & " HH:mm:ss"))
+            titolo = String.Format(mSottotitolo, Ingresso & umStr, Inizio.ToString(mDateFormat & " HH:mm:ss"), Fine.ToString(mDateFormat & " HH:mm:ss"))
         Else
             rowDataStr.NumeroCampioni = lCampVal.Text
             rowDataStr.Minimo = lMinVal.Text
