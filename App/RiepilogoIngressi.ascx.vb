@@ -120,7 +120,7 @@ Partial Public Class RiepilogoIngressi
                         If Visual.Abilitato Then
                             ' ComResult 0 is green and any other result is red. Only a negative
                             ' result replaces the value with "Err".
-                            If Visual.ComResult = 0 Then
+                            If Visual.ComResult = ClassiBase.enumComResult.OK Then
                                 .BackColor = System.Drawing.Color.FromName("#7ccd70")
                             Else
                                 .BackColor = System.Drawing.Color.FromName("#ff5655")

@@ -62,7 +62,7 @@ Partial Public Class Syn
                                 End If
                             End If
                             c = New Label With {.Text = HttpUtility.HtmlEncode(I.Descrizione & ": " & Valore), .ToolTip = I.ID}
-                            c.BackColor = If(I.Abilitato AndAlso I.ComResult = 0, System.Drawing.Color.FromName("#7ccd70"), System.Drawing.Color.FromName("#ff5655"))
+                            c.BackColor = If(I.Abilitato AndAlso I.ComResult = ClassiBase.enumComResult.OK, System.Drawing.Color.FromName("#7ccd70"), System.Drawing.Color.FromName("#ff5655"))
                         End If
                     End If
                 Case Modulo_Sinottici.cElementoSinottico.TIPO_ELEMENTO.SINOTTICO
