@@ -216,8 +216,6 @@ namespace Peldedor.Calcara.Threading.Tasks {
 				return;
 			}
 
-			_working = true;
-
 			// A wait of 0 polls the stop signal without blocking.
 			while (!_stopProcess.WaitOne(0, false)) {
 

@@ -168,6 +168,7 @@ Public Class Lorrotec1400Tests
             Dim until As Date = Now.AddSeconds(4.5)
             Do While Now < until
                 Application.DoEvents()
+                Threading.Thread.Sleep(20)
             Loop
             Dim answer As New Timer With {.Interval = 200}
             AddHandler answer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.OK)
