@@ -213,7 +213,7 @@ Partial Class RTGraphCtl
 
     ''' <summary>
     ''' Order matters: sizes are fixed first, then copied into mGraphClass, then the scale and graph
-    ''' URLs are built from them. Any exception is swallowed here.
+    ''' URLs are built from them. Any exception is kept in ExMessage and the result is False.
     ''' </summary>
     Function Visualizza() As Boolean
         Try
@@ -227,6 +227,8 @@ Partial Class RTGraphCtl
             Visualizza = VisualizzaGrafico(False)
 
         Catch ex As Exception
+            mExMessage = ex.Message
+            Visualizza = False
         End Try
     End Function
 
@@ -247,6 +249,7 @@ Partial Class RTGraphCtl
             grafico.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
             Session("RTGraph" & mPagina) = ms.ToArray()
         End Using
+        grafico.Dispose()
         Session("RTGraphState" & mPagina) = mGraphClass
 
         ' The handler receives the page and all four sizes so it can render the same layout that
@@ -578,6 +581,7 @@ Partial Class RTGraphCtl
             End If
 
         Catch ex As Exception
+            mExMessage = ex.Message
 
         End Try
 
