@@ -141,7 +141,7 @@ Partial Public Class RiepilogoIngressi
                             If Visual.Valido Then
                                 If Visual.ComResult < 0 Then
                                     .Valore = "Err"
-                                ElseIf .Valore = CStr(-10000) Then
+                                ElseIf Visual.AnalogValue.ToString() = CStr(-10000) Then
                                     .Valore = ""
                                 Else
                                     ' When the channel defines labels, the analog value is shown
