@@ -47,7 +47,8 @@ Partial Public Class MainForm
             Select Case Az.Tipo
                 Case "INGRESSO"
                     ' An unknown input or output ID sends nothing and schedules no retry. Any
-                    ' exception is swallowed, and the mutex is still released.
+                    ' exception is logged and retried like a failed send, and the mutex is still
+                    ' released.
                     If ListaIngressi.Tipi.Contains(Az.IDIng) Then
                         Dim MyIng As cMainIngresso = ListaIngressi.Tipi(Az.IDIng)
                         ' On success a stored action is deleted. On failure a new action is
@@ -86,7 +87,12 @@ Partial Public Class MainForm
                     Exit Select
             End Select
         Catch ex As Exception
-
+            LogMsg(mInvioSmsFal & ex.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
