@@ -16,7 +16,7 @@ Partial Public Class MainForm
 
 #Region "Private"
 #Region "Web"
-    Private Sub GestioneComandiDaWeb(ByVal iDate As Date)
+    Private Sub GestioneComandiDaWeb(ByRef iDate As Date)
         ' Runs only when more than one second has passed since iDate.
         If Now > iDate.AddSeconds(1) Then
             Try
@@ -112,10 +112,12 @@ Partial Public Class MainForm
                 Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT
                     If Not ListaIngressi.Tipi.Contains(SondaID) Then
                         mGestioneComandi.AggiornaComando(iComm.ID, -1)
+                        Exit Sub
                     End If
                 Case ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_OUTPUT
                     If Not ListaUscite.Tipi.Contains(SondaID) Then
                         mGestioneComandi.AggiornaComando(iComm.ID, -1)
+                        Exit Sub
                     End If
             End Select
             Dim stOff As cStato = Nothing
