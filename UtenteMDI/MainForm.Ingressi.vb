@@ -30,12 +30,12 @@ Partial Public Class MainForm
             ElseIf mUtente.Gruppi.Contains("2") Then
                 '12 vale per entrambi
                 For Each g In mListaGruppi.Tipi.Values
-                    If g.Attivo Then x += 1
+                    If g.Attivo AndAlso g.ID <> 1 Then x += 1
                 Next
                 ' For users in group "2" but not "1", the group with ID 1 is skipped below, so
-                ' one slot fewer is allocated: 4 active groups give bounds 0 to 3.
-                ReDim MyTSGruppi(x - 1)
-                ReDim MyNomeGruppo(x - 1)
+                ' it is not counted: slot 0 for "all" plus one slot per other active group.
+                ReDim MyTSGruppi(x)
+                ReDim MyNomeGruppo(x)
             Else
                 ' One slot for each group key of the user, plus slot 0 for "all".
                 ReDim MyTSGruppi(mUtente.Gruppi.Count)
