@@ -12,7 +12,11 @@ Partial Public Class MainForm
         IniziaTimer()
 
         MyVis.Utente = mUtente
-        MyVis.AbilitaVisPers = mAbVisPers
+        If mAbUtenti Then
+            MyVis.AbilitaVisPers = mAbVisPers
+        Else
+            MyVis.AbilitaVisPers = False
+        End If
 
         If ToolBarToolStripMenuItem.Checked Then
             cEl = New cElVis
@@ -239,6 +243,10 @@ Partial Public Class MainForm
                 Refresh()
             End With
         Next
+
+        If MyForm IsNot Nothing Then
+            MyForm.Activate()
+        End If
 
         lStato.Text = mVisCaricata
 
