@@ -163,14 +163,17 @@ Partial Public Class MainForm
                 mMailMutex.WaitOne()
 
                 Dim Cari As Boolean = False
+                Dim ErrMsg As String = ""
 
                 Try
                     Cari = MyMail.CaricaDati()
+                    ErrMsg = MyMail.ExMessage
                 Catch ex As Exception
-
+                    ErrMsg = ex.Message
                 Finally
                     mMailMutex.ReleaseMutex()
                 End Try
+                If Not Cari Then MsgBox(mErrCarMail + ErrMsg, MsgBoxStyle.Exclamation, mMsgBoxCap)
             End If
         End If
     End Sub
@@ -266,14 +269,17 @@ Partial Public Class MainForm
                 mSmsMutex.WaitOne()
 
                 Dim Cari As Boolean = False
+                Dim ErrMsg As String = ""
 
                 Try
                     Cari = MySms.CaricaDati()
+                    ErrMsg = MySms.ExMessage
                 Catch ex As Exception
-
+                    ErrMsg = ex.Message
                 Finally
                     mSmsMutex.ReleaseMutex()
                 End Try
+                If Not Cari Then MsgBox(mErrCarSms + ErrMsg, MsgBoxStyle.Exclamation, mMsgBoxCap)
             End If
         End If
     End Sub
