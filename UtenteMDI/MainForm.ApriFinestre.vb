@@ -470,6 +470,12 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             MyEx = ex
+            Me.LogMsg(mInvioMailFal & ex.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
             mMailMutex.ReleaseMutex()
         End Try
@@ -500,6 +506,12 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             MyEx = ex
+            Me.LogMsg(mInvioMailFal & ex.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
             mMailMutex.ReleaseMutex()
         End Try
@@ -526,6 +538,7 @@ Partial Public Class MainForm
 
         Catch e As Exception
             ex = e
+            LogMsg(mInvioMailFal & e.Message)
         Finally
 
             mMailMutex.ReleaseMutex()
@@ -557,6 +570,12 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             MyEx = ex
+            Me.LogMsg(mInvioSmsFal & ex.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
@@ -586,6 +605,12 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             MyEx = ex
+            Me.LogMsg(mInvioSmsFal & ex.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
@@ -611,6 +636,7 @@ Partial Public Class MainForm
             End If
         Catch e As Exception
             ex = e
+            LogMsg(mInvioSmsFal & e.Message)
         Finally
 
             mSmsMutex.ReleaseMutex()
@@ -663,6 +689,12 @@ Partial Public Class MainForm
             End Select
         Catch e As Exception
             ex = e
+            Me.LogMsg(mInvioMailFal & e.Message)
+            If ID = 0 Then
+                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+            Else
+                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+            End If
         Finally
 
             mMailMutex.ReleaseMutex()
