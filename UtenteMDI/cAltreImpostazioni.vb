@@ -86,8 +86,8 @@ Public Class cAltreImpostazioni
     End Property
 
     ''' <summary>
-    ''' Only SalvaDati sets this, and only on failure. It is never cleared, so it may still describe
-    ''' an earlier save.
+    ''' CaricaDati and SalvaDati set this, and only on failure. It is never cleared, so it may still
+    ''' describe an earlier load or save.
     ''' </summary>
     Public ReadOnly Property ExMessage() As String
         Get
@@ -116,10 +116,12 @@ Public Class cAltreImpostazioni
             myValore = ""
             If cGen.LeggiProprieta("TopMostAlarms", myValore) = 0 Then mTopMostAlarms = CBool(myValore)
         Catch ex As Exception
+            tRis = False : mExMessage = ex.Message
         End Try
+        If cGen.ExMessage <> "" Then tRis = False : mExMessage = cGen.ExMessage
 
-        ' This is always True, even when reads fail, so the result does not show whether loading
-        ' worked.
+        ' This is False when a read fails or a conversion throws, so the result shows whether
+        ' loading worked.
         Return tRis
     End Function
 
