@@ -47,7 +47,10 @@ Public Class fAltro
             mAltreImpostazioni.AutoRestartType = VariabiliGlobali.TIPO_RESTART.TR_VOLTE
         End If
         ' This saves even when nothing changed.
-        mAltreImpostazioni.SalvaDati()
+        If mAltreImpostazioni.SalvaDati() = False Then
+            MsgBox(mAltreImpostazioni.ExMessage, MsgBoxStyle.Exclamation, "Ralravik Telecontrollo")
+            Exit Sub
+        End If
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
