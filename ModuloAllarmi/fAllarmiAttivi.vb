@@ -131,6 +131,7 @@ Public Class fAllarmiAttivi
                 End If
             Next
         Catch ex As Exception
+            MsgBox(mErrTac + ex.Message, MsgBoxStyle.Exclamation, mMsgBoxCap)
         Finally
             MyMutex.ReleaseMutex()
         End Try
