@@ -103,7 +103,7 @@ Public Class fAzioni
       ' A failed deletion does not stop the loop over the remaining selected rows.
       For Each dr As DataGridViewRow In dgwAzioni.SelectedRows
         id = dr.Cells(0).Value
-        If Not mGestioneAllarmi.CancellaAzione(id) Then ris = False
+        ris = mGestioneAllarmi.CancellaAzione(id)
         If Not ris Then MsgBox(mErrEl & mGestioneAllarmi.ExMessage, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, mMsgBoxCap)
       Next
     Catch ex As Exception
