@@ -328,6 +328,8 @@ Public Class fStoricoAllarmi
         End If
         ' The collection is emptied once the report has been exported.
         mTipiStampa.Clear()
+        tempRep.Close()
+        tempRep.Dispose()
     End Sub
 
     Private Sub bStampa_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStampa.Click
@@ -357,6 +359,8 @@ Public Class fStoricoAllarmi
         Finally
             ' The collection is emptied even when printing fails or the dialog is cancelled.
             mTipiStampa.Clear()
+            AllStampa.Close()
+            AllStampa.Dispose()
         End Try
     End Sub
 
