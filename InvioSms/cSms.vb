@@ -404,7 +404,9 @@ Public Class cSms
 
                 For Each mysms As cSingleSms In Tipi.Values
                     If mysms.Attivo Then
-                        myRet = MyInvio(mysms, text)
+                        If Not MyInvio(mysms, text) Then
+                            myRet = False
+                        End If
                     End If
                 Next
             Else
@@ -412,7 +414,9 @@ Public Class cSms
                 For Each mysms As cSingleSms In Tipi.Values
                     If mysms.Attivo Then
                         If mysms.Appartiene(iGruppi) Then
-                            myRet = MyInvio(mysms, text)
+                            If Not MyInvio(mysms, text) Then
+                                myRet = False
+                            End If
                         End If
                     End If
                 Next
