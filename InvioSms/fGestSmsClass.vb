@@ -200,13 +200,13 @@ Public Class fGestSmsClass
         If MyTableColl.AbilitaOrario <> cbAbilitaOrario.Checked Then
             mMod = True
         End If
-        If MyTableColl.StSogg <> tbStSogg.Text Then
+        If MyTableColl.StSogg <> tbStSogg.Text.Trim Then
             mMod = True
         End If
-        If MyTableColl.StForRT <> tbStForRT.Text Then
+        If MyTableColl.StForRT <> tbStForRT.Text.Trim Then
             mMod = True
         End If
-        If MyTableColl.StForDL <> tbStForDL.Text Then
+        If MyTableColl.StForDL <> tbStForDL.Text.Trim Then
             mMod = True
         End If
         MyTableColl.Porta = cbPorta.Text
@@ -278,7 +278,6 @@ Public Class fGestSmsClass
         End If
         RefreshGrid()
         StatusLabel.Text = mPronto
-        mMod = True
     End Sub
     Protected Overrides Sub CustomCopiaOk(ByVal fNI As InvioSms.fSmsDlg)
         ' A copy follows the same duplicate and reuse rules as a new entry.
