@@ -144,7 +144,7 @@ Partial Class ucOrario
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgwOrario.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgwOrario.RowHeadersWidth = 55
-        DataGridViewCellStyle3.NullValue = "Ciao"
+        DataGridViewCellStyle3.NullValue = False
         Me.dgwOrario.RowsDefaultCellStyle = DataGridViewCellStyle3
         Me.dgwOrario.RowTemplate.Height = 24
         Me.dgwOrario.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
