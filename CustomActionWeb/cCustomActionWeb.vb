@@ -73,7 +73,7 @@ Imports System.Diagnostics
     Private Sub AutorizzaCartella()
         'Questo chiave di registro dovrebbe esistere, perchè dipende dalle procedure del RegisterDll 
         Dim pathDLL As Object
-        pathDLL = My.Computer.Registry.LocalMachine.OpenSubKey("Software").OpenSubKey("Ralravik").OpenSubKey("Telecontrollo").GetValue("PathWeb") 'C:\Inetpub
+        pathDLL = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Ralravik\Telecontrollo", "PathWeb", Nothing) 'C:\Inetpub
 
         If pathDLL Is Nothing Then
             MsgBox("Register key not found!")
@@ -85,13 +85,14 @@ Imports System.Diagnostics
             Dim everyone As String = New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing).Translate(GetType(NTAccount)).Value
             AddDirectorySecurity(pathDLL.ToString + "Images\", everyone, FileSystemRights.FullControl, AccessControlType.Allow)
         Catch ex As Exception
+            MsgBox("Unable to set permissions for the Images folder. " + ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
     Private Sub ImpostaDotNet()
         'Questo chiave di registro dovrebbe esistere, perchè dipende dalle procedure del RegisterDll 
         Dim pathDLL As Object
-        pathDLL = My.Computer.Registry.LocalMachine.OpenSubKey("Software").OpenSubKey("Ralravik").OpenSubKey("Telecontrollo").GetValue("PathWeb") 'C:\Inetpub
+        pathDLL = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Ralravik\Telecontrollo", "PathWeb", Nothing) 'C:\Inetpub
 
         If pathDLL Is Nothing Then
             MsgBox("Register key not found!")

@@ -17,7 +17,12 @@ Public Class InstallerTests
         Assert.False(EventLog.SourceExists("Ralravik Telecontrollo Web Server"))
         Dim stato As New Hashtable
         inst.Install(stato)
+        ' Granting rights on the Images folder needs Windows: the message that says so is answered.
+        Dim risposta As New Timer With {.Interval = 100}
+        AddHandler risposta.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.OK)
+        risposta.Start()
         inst.Commit(stato)
+        risposta.Stop()
         Assert.True(EventLog.SourceExists("Ralravik Telecontrollo Web Server"))
     End Sub
 End Class
