@@ -148,6 +148,7 @@ Public Class cListaStato
 
         Dim Res As Boolean = True
 
+        mNumRiga = 1
         SelectQuery = Query
         Res = MyBase.CaricaDati
 
