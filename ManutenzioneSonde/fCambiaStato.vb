@@ -92,6 +92,8 @@ Public Class fCambiaStato
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim Cambiamenti As Boolean
+        Dim PrecManut As cStato = mStatoManut
+        Dim PrecCal As cStato = mStatoCal
         If ValidaCampi() Then
             If iManut <> cbManut.Checked Then
                 Cambiamenti = True
@@ -114,6 +116,9 @@ Public Class fCambiaStato
                 If MsgBox(mModSt, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, mMsgBoxTitle) = MsgBoxResult.Yes Then
                     Me.DialogResult = DialogResult.OK
                     Me.Close()
+                Else
+                    mStatoManut = PrecManut
+                    mStatoCal = PrecCal
                 End If
             Else
                 ' With nothing changed the dialog closes with OK without asking.
