@@ -331,6 +331,8 @@ Public Class fManutenzione
 
         ' mTipiStampa is created by PopolaCollection and emptied once the export has run.
         mTipiStampa.Clear()
+        MyRepDoc.Close()
+        MyRepDoc.Dispose()
     End Sub
 
     ''' <summary>
@@ -419,6 +421,8 @@ Public Class fManutenzione
         Finally
             ' Clears the report data whether printing succeeded, failed or was cancelled.
             mTipiStampa.Clear()
+            IcrSt.Close()
+            IcrSt.Dispose()
         End Try
 
     End Sub
@@ -453,7 +457,10 @@ Public Class fManutenzione
 
         'NOTA: L'ORDINE DEVE ESSERE ESATTAMENTE QUESTO
         mListaUscite.ConnectionString = mConnectionString
-        mListaUscite.CaricaDati()
+        If Not mListaUscite.CaricaDati Then
+            MsgBox(mErrCar & mListaUscite.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
+            Exit Sub
+        End If
 
         mListaManutenzione.ListaIngressi = mListaIngressi
         mListaManutenzione.ListaUscite = mListaUscite
