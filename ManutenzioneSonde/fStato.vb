@@ -36,6 +36,7 @@ Public Class fStato
     Private mMsgBoxCap As String = "Attenzione"
     Private mErrCar As String = "Errore nel caricamento delle modifiche allo stato degli Ingressi/Uscite: "
     Private mErrCarIngr As String = "Errore nel caricamento della lista degli ingressi. "
+    Private mErrCarUsc As String = "Errore nel caricamento della lista delle uscite. "
     Private mDal As String = "Dal "
     Private mAl As String = " al "
     Private mFileStr As String = "StatoInOut"
@@ -208,7 +209,10 @@ Public Class fStato
             Exit Sub
         End If
         mListaUscite.ConnectionString = mConnectionString
-        mListaUscite.CaricaDati()
+        If Not mListaUscite.CaricaDati() Then
+            MsgBox(mErrCarUsc & mListaUscite.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
+            Exit Sub
+        End If
         mListaStato.ListaIngressi = mListaIngressi
         mListaStato.ListaUscite = mListaUscite
         mListaStato.Utente = mUtente
@@ -320,6 +324,8 @@ Public Class fStato
         ' mTipiStampa is rebuilt by every PopolaCollection call and is cleared here only to
         ' release the rows.
         mTipiStampa.Clear()
+        cr.Close()
+        cr.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the report data from the grid rather than from mListaStato, so exports and prints
@@ -355,7 +361,7 @@ Public Class fStato
         For z = 0 To 5
             ' Report formula fields Campo1 to Campo6 receive the grid headers wrapped in single
             ' quotes as string literals, so the report titles follow the translated headers.
-            IcrSt.DataDefinition.FormulaFields("Campo" & z + 1).Text = "'" & dgwStato.Columns(z).HeaderText & "'"
+            IcrSt.DataDefinition.FormulaFields("Campo" & z + 1).Text = "'" & dgwStato.Columns(z).HeaderText.Replace("'", "''") & "'"
         Next
 
         Campo = mTutti
@@ -390,6 +396,8 @@ Public Class fStato
         Catch ex As System.Exception
             MsgBox(mErrSt & ex.Message, MsgBoxStyle.Exclamation, mMsgBoxCap)
         Finally
+            cr.Close()
+            cr.Dispose()
             mTipiStampa.Clear()
         End Try
     End Sub
@@ -407,6 +415,7 @@ Public Class fStato
             mFineStr = Lang.CercaVoce("FineStr", mFineStr)
             mErrCar = Lang.CercaVoce("ErrCar", mErrCar)
             mErrCarIngr = Lang.CercaVoce("ErrCarIngr", mErrCarIngr)
+            mErrCarUsc = Lang.CercaVoce("ErrCarUsc", mErrCarUsc)
             mFileStr = Lang.CercaVoce("FileStr", mFileStr)
             mErrExp = Lang.CercaVoce("ErrExp", mErrExp)
             mErrSt = Lang.CercaVoce("ErrSt", mErrSt)
