@@ -84,6 +84,7 @@ ExitRoutine:
       If KeyCode = System.Windows.Forms.Keys.F1 Then
          OpenHelp()
          KeyCode = 0
+         eventArgs.Handled = True
       End If
       Exit Sub
 Error_Renamed:
