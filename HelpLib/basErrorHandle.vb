@@ -16,7 +16,7 @@ Public Sub ErrorHandle(ByRef Err_Renamed As ErrObject, Optional ByRef Line As In
    strMsg = CStr(Err.Number) & ": " & Err.Description
 
    If Len(Procedure) > 0 Or Len(Module_Renamed) > 0 Or Line > 0 Then
-      strMsg = strMsg & vbCrLf & "in " & Procedure & Module_Renamed
+      strMsg = strMsg & vbCrLf & "in " & Procedure & If(Len(Procedure) > 0 And Len(Module_Renamed) > 0, ", ", "") & Module_Renamed
       If Line > 0 Then strMsg = strMsg & " line " & Line
    End If
    If Len(ExtraInfo) > 0 Then strMsg = strMsg & vbCrLf & ExtraInfo
