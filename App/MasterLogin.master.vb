@@ -53,12 +53,13 @@ Public Class MasterLogin
         Else
             Dim sAnswer As String
             Dim sQuestion As String = "a"
-            sAnswer = "b"
+            sAnswer = Membership.GeneratePassword(24, 0)
             If Not UserExists("Administrator") Then
                 Try
                     Dim newuser As System.Web.Security.MembershipUser
                     Dim aStat As MembershipCreateStatus
-                    newuser = Membership.CreateUser("Administrator", "a", "", sQuestion, sAnswer, True, aStat)
+                    Dim sPassword As String = Membership.GeneratePassword(Math.Max(Membership.MinRequiredPasswordLength, 24), Membership.MinRequiredNonAlphanumericCharacters)
+                    newuser = Membership.CreateUser("Administrator", sPassword, "", sQuestion, sAnswer, True, aStat)
                 Catch ex As Exception
 
                 End Try
