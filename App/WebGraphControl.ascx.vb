@@ -83,7 +83,6 @@ Public Class WebGraphControl
 
 
 #End Region
-    Private MyRand As Random = New Random
     Private mGraphClass As New WindowsControlLibrary1.cGraphClass
     Private MyState As CtlState = mGraphClass.Stato
     Private mGraphWidth As Integer = 900
@@ -381,7 +380,7 @@ Public Class WebGraphControl
             tempOk = Me.DisegnaGrafico(g, Print)
 
             'Salva il grafico come immagine temporanea in una dir publica
-            Dim ri As Integer = MyRand.Next
+            Dim ri As String = Guid.NewGuid.ToString("N")
             ' Each render writes a new PNG under a random name in ~/Images, which must exist and
             ' be writable.
             Dim FileName As String = Server.MapPath("~/Images/MyGraph" & CStr(ri) & ".png")
@@ -430,7 +429,7 @@ Public Class WebGraphControl
             Me.mGraphClass.DisegnaScala(g)
 
             'Salva il grafico come immagine temporanea in una dir publica
-            Dim ri As Integer = MyRand.Next
+            Dim ri As String = Guid.NewGuid.ToString("N")
             Dim FileName As String = Server.MapPath("~/Images/MyScala" & CStr(ri) & ".png")
             tempBm.Save(FileName, ImageFormat.Png)
             Me.pbScala.ImageUrl = "~/Images/MyScala" & CStr(ri) & ".png"
@@ -454,7 +453,7 @@ Public Class WebGraphControl
 
     Private Sub DisegnaGriglia(ByVal g As Graphics)
         'Aggiorn l'estetica del grafico
-        If mGraphClass.BackColor = System.Drawing.Color.FromArgb(Color.Black.ToArgb) Then
+        If mGraphClass.BackColor.ToArgb = Color.Black.ToArgb Then
             panGraph.BorderStyle = BorderStyle.NotSet
             panGraph.BorderWidth = 0
             panGraph.BorderColor = Color.White
@@ -861,13 +860,14 @@ Public Class WebGraphControl
             MyRep.DataDefinition.FormulaFields("Tempo3").Text = mTempo3
             MyRep.DataDefinition.FormulaFields("Valore3").Text = mValore3
 
-            PopolaCollection(MyRep, NomeUtente, tempIsInt)
+            If Not PopolaCollection(MyRep, NomeUtente, tempIsInt) Then Exit Sub
 
             tempEsporta.TipoEsporta = tiposalva
             tempEsporta.MyReportDocument = MyRep
             tempEsporta.FileName = "Trend"
         Catch ex As Exception
             mExMessage = ex.Message
+            Exit Sub
         End Try
 
         If Not tempEsporta.EsportaWeb(Response) Then
