@@ -35,7 +35,7 @@ Public Class SmartLabel
   Public Property TextFont As Font
     Get
       Dim s As Object = ViewState("TextFont")
-      ' When no font has been set, the default is Verdana at 0.8 points. Any value stored here
+      ' When no font has been set, the default is Verdana at size 0.8, rendered as 0.8em. Any value stored here
       ' must be a Font, or the cast fails.
       Return If(s Is Nothing, New Font("Verdana", 0.8F), DirectCast(s, Font))
     End Get
@@ -151,6 +151,7 @@ Public Class SmartLabel
     End Get
     Set(value As Boolean)
       Me.ViewState("ShowContextMenu") = value
+      Me.ChildControlsCreated = False
     End Set
   End Property
 
@@ -270,14 +271,21 @@ Public Class SmartLabel
     c.Height = Unit.Percentage(100)
 
     Dim l As System.Web.UI.WebControls.Label = CType(c.Controls(0), System.Web.UI.WebControls.Label)
-    l.Font.Bold = Me.TextFont.Bold
-    l.Font.Italic = Me.TextFont.Italic
-    l.Font.Name = Me.TextFont.Name
-    ' The Font size becomes a point value, so the default 0.8 gives 0.8pt. The menu items below
-    ' use 0.8em instead.
-    l.Font.Size = New FontUnit(CDbl(Me.TextFont.Size))
-    l.Font.Strikeout = Me.TextFont.Strikeout
-    l.Font.Underline = Me.TextFont.Underline
+    Dim f As Font = Me.TextFont
+    Dim defaultFont As Boolean = ViewState("TextFont") Is Nothing
+    l.Font.Bold = f.Bold
+    l.Font.Italic = f.Italic
+    l.Font.Name = f.Name
+    ' A font that was set gives a point value. The default 0.8 gives 0.8em, as the menu items
+    ' below use.
+    If defaultFont Then
+      l.Font.Size = New FontUnit(CDbl(f.Size), UnitType.Em)
+    Else
+      l.Font.Size = New FontUnit(CDbl(f.Size))
+    End If
+    l.Font.Strikeout = f.Strikeout
+    l.Font.Underline = f.Underline
+    If defaultFont Then f.Dispose()
     l.ForeColor = Me.ForeColor
     ' The text is set at render time, so changes made after the children are built still show.
     l.Text = Me.Text
@@ -286,8 +294,8 @@ Public Class SmartLabel
     c.VerticalAlign = VerticalAlign.Middle
 
     If Me.ShowContextMenu Then
-      ' Controls(1) exists only if ShowContextMenu was True when the children were built, so the
-      ' flag must not change between CreateChildControls and rendering.
+      ' Controls(1) exists only if ShowContextMenu was True when the children were built; a
+      ' change to the flag makes the children be built again.
       Dim drp As Panel = CType(Me.Controls(1), Panel)
       ' The style is cleared before it is rebuilt, so every render starts from the same set of
       ' rules. The menu stays hidden and absolutely placed until the client script shows it.
