@@ -152,6 +152,7 @@ Public Class cMyGridView
 
     Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
         MyBase.OnPreRender(e)
+        Page.ClientScript.RegisterClientScriptResource(GetType(cMyGridView), HOTGRIDVIEW_JS)
     End Sub
 
 
@@ -196,7 +197,7 @@ Public Class cMyGridView
 
             'create the InputCheckBoxField and set its basic fields
             Dim field As New InputCheckBoxField()
-            field.HeaderText = ""
+            field.HeaderText = String.Format(CheckBoxColumHeaderTemplate, chkBoxBtnID, templateText)
             field.ReadOnly = True
 
             'assign the event handler for CheckBoxButton
