@@ -181,13 +181,13 @@ Partial Public Class fMailConfClass
         If MyTableColl.AbilitaOrario <> cbAbilitaOrario.Checked Then mMod = True
 
         If MyTableColl.AbilitaCredenziali <> cbAbilitaCredenziali.Checked Then mMod = True
-        If MyTableColl.UserName <> tbNomeUtente.Text Then mMod = True
-        If MyTableColl.Password <> tbPassword.Text Then mMod = True
-        If MyTableColl.Domain <> tbDominio.Text Then mMod = True
+        If MyTableColl.UserName <> tbNomeUtente.Text.Trim Then mMod = True
+        If MyTableColl.Password <> tbPassword.Text.Trim Then mMod = True
+        If MyTableColl.Domain <> tbDominio.Text.Trim Then mMod = True
 
-        If MyTableColl.StSogg <> tbStSogg.Text Then mMod = True
-        If MyTableColl.StForRT <> tbStForRT.Text Then mMod = True
-        If MyTableColl.StForDL <> tbStForDL.Text Then mMod = True
+        If MyTableColl.StSogg <> tbStSogg.Text.Trim Then mMod = True
+        If MyTableColl.StForRT <> tbStForRT.Text.Trim Then mMod = True
+        If MyTableColl.StForDL <> tbStForDL.Text.Trim Then mMod = True
 
         MyTableColl.ServerSMTP = tbSMTP.Text.Trim
         MyTableColl.SenderAccount = tbIndMitt.Text.Trim
