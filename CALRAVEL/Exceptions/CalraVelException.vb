@@ -187,9 +187,9 @@ Public Class CALRAVELException
     ''' <param name="message">Message</param>
     ''' <param name="innerException">Exception to copy</param>
     Public Sub New(ByVal message As String, ByVal innerException As Exception)
-        ' The base receives no inner exception. The inner one contributes only its Message text,
+        ' The base receives the inner exception. Its Message text may also be used for _message,
         ' below.
-        MyBase.New(message, Nothing)
+        MyBase.New(message, innerException)
         ' Precedence is a non-empty message, then the inner exception's message, then
         ' Default_Message.
         If Not message Is Nothing AndAlso message.Length > 0 Then
