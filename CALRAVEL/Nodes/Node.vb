@@ -611,6 +611,13 @@ Public MustInherit Class Node
         Tracer.Trace(t.CoreConnectionStatus, TraceLevel.Error, _name & " SOCKET ERROR!")
         'NEVER CAN BE SAFE IN KNOWING WHAT IS RUNNING AT A DEVICE WHEN THIS HAPPENS
         DisconnectDriverIfNecessary()
+        If Not _currentTaskExecution Is Nothing Then
+            If Not _currentTaskExecution.Task.Executed Then _currentTaskExecution.Task.Cancel(New CALRAVELException(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED))
+            TaskRemove(_currentTaskExecution)
+            _currentTaskExecution.Dispose()
+            _currentTaskExecution = Nothing
+            _driverBusy = False
+        End If
         _socketError = False
         _tmrWaitConnection.SetEx(_netConfig.Idle.IdleAfterErrorSecs * 1000, True)
         _CnnStatus = CNN_STAT.CNN_STAT_WAIT_AFTER_SOCKET_ERROR
