@@ -21,10 +21,10 @@ Namespace Nodes
         Private _priority As Threading.ThreadPriority = Threading.ThreadPriority.Normal
         Private _vars As New Vars.Vars
         ''' <summary>
-        ''' Guards _online and reads of the collection. Add and Dispose change the collection
-        ''' without taking it.
+        ''' Guards _online and the collection. Dispose changes the collection without taking it.
         ''' </summary>
         Dim _oLock As New OneManyResourceLock
+        Private _addLock As New Object
         ''' <summary>
         ''' Nodes report through these delegates. The matching events stop being raised once Dispose
         ''' has started.
@@ -120,7 +120,7 @@ Namespace Nodes
         Public WriteOnly Property Priority() As Threading.ThreadPriority
             Set(ByVal value As Threading.ThreadPriority)
                 Me._priority = value
-                For Each node As Node In Me._collNodes
+                For Each node As Node In Me.SnapshotNodes()
                     node.Priority = value
                 Next
             End Set
@@ -141,7 +141,7 @@ Namespace Nodes
                     Me._online = value
                 End Using
                 'Propagate on line request to all nodes
-                For Each node As Node In Me._collNodes
+                For Each node As Node In Me.SnapshotNodes()
                     node.Online = value
                     Threading.Thread.Sleep(10)
                 Next
@@ -163,6 +163,7 @@ Namespace Nodes
                 ' config.
                 Globals.Lang.NetConfigNormalize(TheNetConfig)
                 Dim key As String = Globals.Lang.NodeGetAddress(TheNetConfig)
+                SyncLock Me._addLock
                 If Not Me._collNodes.Contains(key) Then
                     '*****************************************
                     'Create the proper driver instance.
@@ -190,7 +191,9 @@ Namespace Nodes
                     ' find it and will load another instance.
                     drvInstance.Init(Me, TheNetConfig)
                     drvInstance.Priority = Me._priority
-                    Me._collNodes.Add(drvInstance, drvInstance.Address)
+                    Using Me._oLock.WaitToWrite
+                        Me._collNodes.Add(drvInstance, drvInstance.Address)
+                    End Using
                     ' Goes online only after it is in the collection and has its priority.
                     drvInstance.Online = Me._online
 
@@ -199,6 +202,7 @@ Namespace Nodes
                 Else
                     Return DirectCast(Me._collNodes.Item(key), Node)
                 End If
+                End SyncLock
             Catch ex As Exception
                 ' Every failure is traced and then rethrown unchanged.
                 Tracer.Trace(t.CoreNodeRuntimeCreation, TraceLevel.Error, ex.Message)
@@ -253,10 +257,18 @@ Namespace Nodes
         End Property
 
         Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-            ' The lock covers only obtaining the enumerator. The caller iterates without it.
+            ' The lock covers only copying the nodes. The caller iterates the copy without it.
+            Return Me.SnapshotNodes().GetEnumerator()
+        End Function
+
+        Private Function SnapshotNodes() As List(Of Node)
+            Dim lst As New List(Of Node)
             Using Me._oLock.WaitToRead
-                Return Me._collNodes.GetEnumerator()
+                For Each n As Node In Me._collNodes
+                    lst.Add(n)
+                Next
             End Using
+            Return lst
         End Function
 
         Public ReadOnly Property Vars() As Vars.Vars
