@@ -52,7 +52,7 @@ Namespace Nodes.Vars.Datalogger
 		''' CALRAVEL_VAR_DATALOGGERNOTSUPPORTED code.
 		''' </summary>
 		Public Function Dequeue() As DLBlock
-			Using _oLock.WaitToRead
+			Using _oLock.WaitToWrite
 				If (_queue.Count > 0) Then
 					Return _queue.Dequeue
 				Else
