@@ -386,7 +386,7 @@ Namespace Nodes.Vars
                 ' the timeout notice. Otherwise it returns True once per stale spell, when the
                 ' value is old and the tolerance past _nextTimeStamp has elapsed. The warning is
                 ' traced only if no error is set.
-                Using _oLock.WaitToRead
+                Using _oLock.WaitToWrite
                     val = _tmrPollValueAcquired.Timeout
                     If val Then
                         _tmrPollValueAcquired.Enabled = False
