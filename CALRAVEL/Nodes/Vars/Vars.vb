@@ -15,10 +15,12 @@ Namespace Nodes.Vars
         Dim _oLock As New OneManyResourceLock
 
         ''' <summary>
-        ''' Runs without taking the lock. The Collection throws if no var has this address.
+        ''' Runs under the write lock. The Collection throws if no var has this address.
         ''' </summary>
         Public Sub Remove(ByVal TheVarAddress As VarAddress)
-            Call m_CollVars.Remove(TheVarAddress.FullAddress)
+            Using _oLock.WaitToWrite
+                Call m_CollVars.Remove(TheVarAddress.FullAddress)
+            End Using
         End Sub
 
         ''' <summary>
