@@ -40,7 +40,6 @@ Namespace Simulate
                     ' The fault or its clearing is applied only at download boundaries. _lastDown
                     ' moves by whole intervals instead of to now.
                     If Date.Now >= Me._lastDown.AddSeconds(Me.Datalogger.DownloadInterval) Then
-                        System.Diagnostics.Debugger.Break()
                         If No_RX < 0 Then 'INVECE DI SETTARE EXCEPTION.... C'e il rischio che si ceri una race condition....
                             Me.Exception = New CALRAVEL.Exceptions.CALRAVELException(CALRAVEL.Exceptions.CALRAVEL_ERR.ERR_DRIVER_CONNECTION)
                         Else
