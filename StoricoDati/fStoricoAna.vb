@@ -415,6 +415,7 @@ Public Class fStoricoAna
             MyGraph.VisualizzaIntervallo(mForm.dtpInizio.Value, mForm.dtpFine.Value)
             Me.Cursor = Cursors.Default
         End If
+        mForm.Dispose()
 
     End Sub
 
@@ -500,6 +501,7 @@ Public Class fStoricoAna
         Else
             MsgBox(mErrArch & mInstall.ExMessage, MsgBoxStyle.Critical, mMsgBoxCap)
         End If
+        mForm.Dispose()
 
     End Sub
 
