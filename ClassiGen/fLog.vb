@@ -181,6 +181,8 @@ Public Class fLog
         Else
             MsgBox(mErrExp & Ex.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
         End If
+        crAll.Close()
+        crAll.Dispose()
     End Sub
     ''' <summary>
     ''' Rebuilds the report data from the grid rows, not the database, so it exports exactly what is
@@ -230,6 +232,9 @@ Public Class fLog
             End If
         Catch ex As Exception
             MsgBox(mErrSt & ex.Message, MsgBoxStyle.Exclamation, mMsgBoxCap)
+        Finally
+            crAll.Close()
+            crAll.Dispose()
         End Try
     End Sub
 
