@@ -27,7 +27,7 @@ Public Class fGruppoDlg
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ' Names made only of spaces count as empty.
         If Trim(Me.tbMail.Text) = "" Then
-            MsgBox(mIndVuoto, MsgBoxStyle.Information, Me.Text)
+            MsgBox(mIndVuoto, MsgBoxStyle.Information, mMsgBoxCap)
             Exit Sub
         End If
         ' The caller's cGruppo is changed only on OK. Cancel leaves it as it was.
