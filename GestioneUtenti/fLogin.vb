@@ -65,22 +65,28 @@ Public Class fLogin
                         MsgBox(mPassDiv, MsgBoxStyle.OkOnly, Me.Text)
                     ElseIf Trim(tNuovaP.Text) = "" Then
                         MsgBox(mPassNull, MsgBoxStyle.OkOnly, Me.Text)
-                    ElseIf mListaUt.CritPass AndAlso Not cListaUtenti.SoddisfaCriterio(tNuovaP.Text, MyUt.Nome) Then
+                    ElseIf mListaUt.CritPass AndAlso Not cListaUtenti.SoddisfaCriterio(Trim(tNuovaP.Text), MyUt.Nome) Then
                         MsgBox(mNuovaPassNonCrit, MsgBoxStyle.Information, Me.Text)
-                    ElseIf tNuovaP.Text.Length < mListaUt.MinLenPass Then
+                    ElseIf Trim(tNuovaP.Text).Length < mListaUt.MinLenPass Then
                         MsgBox(String.Format(mNuovaPassNonLen, mListaUt.MinLenPass), MsgBoxStyle.Information, Me.Text)
                     Else
-                        mUtente = MyUt
-                        MsgBox(mPassCamb, MsgBoxStyle.OkOnly, Me.Text)
+                        Dim VecchiaPass As String = MyUt.Password
+                        Dim VecchioModificato As Boolean = MyUt.Modificato
+                        Dim VecchiaScadenza As Date = MyUt.TempoScadenza
                         MyUt.Password = Trim(tNuovaP.Text)
                         If MyUt.IntervalloScadenza > 0 Then
                             MyUt.TempoScadenza = Now.AddDays(MyUt.IntervalloScadenza)
                         End If
                         MyUt.Modificato = True
                         If Not mListaUt.ModificaPassword(MyUt) Then
+                            MyUt.Password = VecchiaPass
+                            MyUt.Modificato = VecchioModificato
+                            MyUt.TempoScadenza = VecchiaScadenza
                             MsgBox(mErrCambia & mListaUt.ExMessage, MsgBoxStyle.OkOnly, mMsgBoxCap)
                             Exit Sub
                         End If
+                        mUtente = MyUt
+                        MsgBox(mPassCamb, MsgBoxStyle.OkOnly, Me.Text)
                         If mUlUt = mUtente.Nome Then
                             mUltimoUtente = True
                         Else
