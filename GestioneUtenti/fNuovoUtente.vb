@@ -199,6 +199,7 @@ Public Class fNuovoUtente
                 End If
             End If
         End If
+        Dim impostaScadenza As Boolean = mNuovo OrElse MyUt.IntervalloScadenza <= 0
         With MyUt
             .Nome = tNome.Text.Trim
             .Abilitato = cbAbilita.Checked
@@ -213,9 +214,10 @@ Public Class fNuovoUtente
             .Password = tPassword.Text.Trim
             ' This is the reverse of the Load mapping: combo index 0 stores Livello 1.
             .Livello = cbLivello.SelectedIndex + 1
-            If .IntervalloScadenza > 0 Then
-                ' An expiry date is set only when an interval is set; otherwise the previous
-                ' TempoScadenza is kept. For example, 30 days gives now plus 30 days.
+            If .IntervalloScadenza > 0 AndAlso impostaScadenza Then
+                ' An expiry date is set only for a new user or when expiry is newly enabled;
+                ' otherwise the previous TempoScadenza is kept. For example, 30 days gives now
+                ' plus 30 days.
                 .TempoScadenza = Now().AddDays(.IntervalloScadenza)
             End If
         End With
