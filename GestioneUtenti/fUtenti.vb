@@ -660,6 +660,7 @@ Public Class fUtenti
                         End If
                     Case MsgBoxResult.Cancel
                         e.Cancel = True
+                        Exit Sub
                 End Select
             End If
         End If
