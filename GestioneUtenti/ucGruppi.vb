@@ -76,6 +76,7 @@ Public Class ucGruppi
         ' "3". Each ID must fit in a Short for CShort.
         For Each k In mGruppi.Keys
             lbGruppi.Items.Add(mListaGruppi.GruppoFromID(CShort(k)))
+            If s <> "" AndAlso lbGruppi.Items(lbGruppi.Items.Count - 1).ToString = s Then IndSel = lbGruppi.Items.Count - 1
         Next
         'Seleziono l'elemento precedentemente selezionato
         If IndSel >= 0 Then
@@ -175,7 +176,9 @@ Public Class ucGruppi
                             cbGruppi.Items.Add(g.Nome)
                         End If
                     Else
-                        If mUtente.Gruppi.Contains("1") Then
+                        If mUtente.Livello = cUtente.LIVELLO_UTENTE.LU_AMMINISTRATORE Then
+                            cbGruppi.Items.Add(g.Nome)
+                        ElseIf mUtente.Gruppi.Contains("1") Then
                             cbGruppi.Items.Add(g.Nome)
                         ElseIf mUtente.Gruppi.Contains("2") Then
                             If g.Nome <> "VisAdmin" Then cbGruppi.Items.Add(g.Nome)
