@@ -6,7 +6,7 @@ Public Class cSMSD9111
     Private mBody As String = ""
     Private mMemSlot As Integer '1-10 1-50
     Private mStringMessage As String = "" 'not used in code below
-    Private mMyEx As New Exception
+    Private mMyEx As Exception = Nothing
     ReadOnly Property MyEx As Exception
         Get
             Return mMyEx
