@@ -171,17 +171,17 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
                 Case MsgBoxResult.Yes
                     If MyTableColl.SalvaDati = True Then
                         CustomElementiSalvati()
+                        mModificato = True
                     Else
                         ' A failed save keeps the form open so the edits are not lost.
                         e.Cancel = True
                         MsgBox(mErrSalva & " " & MyTableColl.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
                     End If
-                    mModificato = True
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
             End Select
         End If
-        If Me.mModificato Then
+        If Me.mModificato AndAlso Not e.Cancel Then
             If MsgBox(mApplicare, MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton1, mMsgBoxTitle) = MsgBoxResult.Yes Then Me.mApplica = True
         End If
     End Sub
