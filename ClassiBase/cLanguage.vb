@@ -36,11 +36,12 @@ Imports System.IO
     Public Function ReadLangFromXml(ByVal NomeFile As String) As Boolean
         ReadLangFromXml = True
         Try
-            Dim oXMLTextReader As New XmlTextReader(NomeFile)
-            ' Stops the reader from resolving external DTDs and entities.
-            oXMLTextReader.XmlResolver = Nothing
             Dim oXmlDoc As New XmlDocument
-            oXmlDoc.Load(oXMLTextReader)
+            Using oXMLTextReader As New XmlTextReader(NomeFile)
+                ' Stops the reader from resolving external DTDs and entities.
+                oXMLTextReader.XmlResolver = Nothing
+                oXmlDoc.Load(oXMLTextReader)
+            End Using
 
             Dim language As XmlNode = oXmlDoc.GetElementsByTagName("language").Item(0)
             mName = language.Attributes.ItemOf("name").Value
@@ -124,10 +125,11 @@ Imports System.IO
                 Dim fi As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fname)
                 If fi.Extension.ToLower = ".xml" Then
                     Dim oXMLNode As XmlNode
-                    Dim oXMLTextReader As New XmlTextReader(fname)
-                    oXMLTextReader.XmlResolver = Nothing
                     Dim oXmlDoc As New XmlDocument
-                    oXmlDoc.Load(oXMLTextReader)
+                    Using oXMLTextReader As New XmlTextReader(fname)
+                        oXMLTextReader.XmlResolver = Nothing
+                        oXmlDoc.Load(oXMLTextReader)
+                    End Using
                     oXMLNode = oXmlDoc.GetElementsByTagName("language").Item(0)
                     sDCL.Add(oXMLNode.Attributes.ItemOf("name").Value, fi.Name)
                 End If
