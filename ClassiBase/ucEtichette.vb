@@ -138,6 +138,7 @@ Public Class ucEtichette
         End If
       End If
     End If
+    Dlg.Dispose()
   End Sub
 
   Private Sub bNuovo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bNuovo.Click
@@ -165,7 +166,7 @@ Public Class ucEtichette
       End If
       RefreshGrid()
     End If
-
+    Dlg.Dispose()
   End Sub
 
   ''' <summary>
