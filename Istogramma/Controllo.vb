@@ -79,7 +79,9 @@ Partial Public Class IstCtl
 
         ' A fresh bitmap matching the picture box is built on every call, including every resize.
         bmp = New Bitmap(pbIsto.Width, pbIsto.Height)
+        Dim oldImage As Image = pbIsto.Image
         pbIsto.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Using g As Graphics = Graphics.FromImage(pbIsto.Image)
             DisegnaGraph(g, Me.BackColor, pbIsto.Width, pbIsto.Height)
 
@@ -116,7 +118,10 @@ Partial Public Class IstCtl
 
             stringFormat.Alignment = StringAlignment.Center
             stringFormat.LineAlignment = StringAlignment.Center
-            g.DrawString(mTitle1, New Font("Tahoma", 12, FontStyle.Bold), New SolidBrush(Color.Blue), rect, stringFormat)
+            Using titleFont As New Font("Tahoma", 12, FontStyle.Bold), titleBrush As New SolidBrush(Color.Blue)
+                g.DrawString(mTitle1, titleFont, titleBrush, rect, stringFormat)
+            End Using
+            stringFormat.Dispose()
         End If
 
         If mTitle2 <> "" Then
@@ -125,7 +130,10 @@ Partial Public Class IstCtl
 
             stringFormat.Alignment = StringAlignment.Center
             stringFormat.LineAlignment = StringAlignment.Center
-            g.DrawString(mTitle2, New Font("Tahoma", 10), New SolidBrush(Color.Blue), rect, stringFormat)
+            Using titleFont As New Font("Tahoma", 10), titleBrush As New SolidBrush(Color.Blue)
+                g.DrawString(mTitle2, titleFont, titleBrush, rect, stringFormat)
+            End Using
+            stringFormat.Dispose()
 
         End If
     End Sub
@@ -211,6 +219,7 @@ Partial Public Class IstCtl
             .DrawImage(controlBMP, New Point(50, 75))
             e.HasMorePages = False
         End With
+        controlBMP.Dispose()
 
     End Sub
 End Class
