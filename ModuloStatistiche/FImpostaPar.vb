@@ -58,7 +58,7 @@ Public Class fImpostaPar
             Try
                 ' Example: min -50, max 50, 10 intervals gives a width of 10. The interval count
                 ' is at least 1, so this never divides by zero.
-                Dim nuovoValore As Single = (Me.nudMaxDistr.Value - Me.nudMinDistr.Value) / Me.nudIntDistr.Value
+                Dim nuovoValore As Decimal = (Me.nudMaxDistr.Value - Me.nudMinDistr.Value) / Me.nudIntDistr.Value
                 ' A negative width (max below min) is outside the control's range, so the setter
                 ' throws and the message is shown. This set also raises nudAmpInt.ValueChanged,
                 ' which recomputes the maximum.
@@ -73,7 +73,7 @@ Public Class fImpostaPar
         If mLoad = True Then
             Try
                 ' Example: min -50 plus 10 intervals of width 10 gives a max of 50.
-                Dim nuovoValore As Single = Me.nudMinDistr.Value + (Me.nudIntDistr.Value * Me.nudAmpInt.Value)
+                Dim nuovoValore As Decimal = Math.Round(Me.nudMinDistr.Value + (Me.nudIntDistr.Value * Me.nudAmpInt.Value), Me.nudMaxDistr.DecimalPlaces)
                 Me.nudMaxDistr.Value = nuovoValore
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, mMsgBoxCap)
