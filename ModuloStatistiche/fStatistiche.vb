@@ -583,6 +583,7 @@ Public Class fStatistiche
     End Function
     Private Sub tsbEsporta_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbEsporta.Click
         RaiseEvent UserActive()
+        If cbIngressi.Items.Count <= 0 Then Exit Sub
         Dim tiposalva As cEsporta.TIPO_ESPORTA
         Select Case cbExp.SelectedIndex
             Case 0
