@@ -65,11 +65,13 @@ Partial Public Class ChangePassword
 
             If MyMaster.MyGlobal.ListaUtenti.CritPass AndAlso Not cListaUtenti.SoddisfaCriterio(ChangePassword1.NewPassword.Trim, MyUtente.Nome) Then
                 If Not Session("ChangeMessage") Is Nothing Then Session("ChangeMessage") = mNuovaPassNonCrit
+                e.Cancel = True
                 Exit Sub
             End If
 
             If ChangePassword1.NewPassword.Trim.Length < MyMaster.MyGlobal.ListaUtenti.MinLenPass Then
                 If Not Session("ChangeMessage") Is Nothing Then Session("ChangeMessage") = String.Format(mNuovaPassNonLen, MyMaster.MyGlobal.ListaUtenti.MinLenPass)
+                e.Cancel = True
                 Exit Sub
             End If
 
