@@ -510,6 +510,9 @@ Public Class InterventiManutenzione
         Dim ValCal As Integer = 0
         Dim Note As String = ""
         PresaAttiva = False
+        If MyMaster.MyGlobal.gAbUtenti AndAlso Not (MyMaster.MyGlobal.gUtente.Livello > cUtente.LIVELLO_UTENTE.LU_OPERATORE) Then
+            Exit Sub
+        End If
         Try
             If IsDate(tbDaInt.Text) Then
                 DalDT = CDate(tbDaInt.Text)
@@ -638,6 +641,7 @@ Public Class InterventiManutenzione
     Public Sub Esporta()
         Dim MyColl As New Collection
         Dim MyExp As New cEsporta
+        Dim Ok As Boolean = False
 
         Try
             MyRep = New crManut
@@ -659,10 +663,11 @@ Public Class InterventiManutenzione
 
             MyExp.MyReportDocument = MyRep
             MyExp.FileName = mFileStr
+            Ok = IsDate(Trim(tbDa.Text)) AndAlso IsDate(Trim(tbA.Text))
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
         End Try
-        If Not MyExp.EsportaWeb(Response) Then MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & MyExp.ExMessage)
+        If Ok AndAlso Not MyExp.EsportaWeb(Response) Then MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & MyExp.ExMessage)
         MyColl.Clear()
     End Sub
 
@@ -724,14 +729,18 @@ Public Class InterventiManutenzione
         For Each MyManut In MyLista.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
                 If MyManut.TipoSonda = 0 Then
-                    MyIng = mListaIngressi.Tipi(MyManut.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIng.Gruppi) Then
-                        ScriviElementoColl(MyManut, MyColl)
+                    If mListaIngressi.Tipi.ContainsKey(MyManut.ID) Then
+                        MyIng = mListaIngressi.Tipi(MyManut.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIng.Gruppi) Then
+                            ScriviElementoColl(MyManut, MyColl)
+                        End If
                     End If
                 Else
-                    MyUsc = mListaUscite.Tipi(MyManut.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(MyUsc.Gruppi) Then
-                        ScriviElementoColl(MyManut, MyColl)
+                    If mListaUscite.Tipi.ContainsKey(MyManut.ID) Then
+                        MyUsc = mListaUscite.Tipi(MyManut.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(MyUsc.Gruppi) Then
+                            ScriviElementoColl(MyManut, MyColl)
+                        End If
                     End If
                 End If
             Else
