@@ -143,6 +143,7 @@ Partial Public Class LogEventi
             mEsporta.FileName = "Log"
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
+            Exit Sub
         End Try
 
         If Not mEsporta.EsportaWeb(Response) Then
@@ -208,9 +209,8 @@ Partial Public Class LogEventi
             Try
                 MyCon.Open()
             Catch ex As Exception
-                ' If the connection fails, the report gets no rows, and its header texts and title
-                ' are not set.
-                Exit Sub
+                ' If the connection fails, the error is passed on to the caller.
+                Throw
             End Try
 
             Try
@@ -235,9 +235,8 @@ Partial Public Class LogEventi
                 Next
 
             Catch ex As Exception
-                ' Rows added before an error stay in the collection, and the header texts and
-                ' title are skipped.
-                Exit Sub
+                ' An error is passed on to the caller, so no partial report is exported.
+                Throw
             End Try
         End Using
 
