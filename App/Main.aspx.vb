@@ -169,7 +169,7 @@ Partial Class Main
             Dim myPath As String = Server.MapPath("~/Images") & IO.Path.DirectorySeparatorChar
             If Not My.Computer.FileSystem.DirectoryExists(myPath) Then
                 My.Computer.FileSystem.CreateDirectory(myPath)
-                AddDirectorySecurity(myPath, "Everyone", Security.AccessControl.FileSystemRights.FullControl, Security.AccessControl.AccessControlType.Allow)
+                AddDirectorySecurity(myPath, System.Security.Principal.WindowsIdentity.GetCurrent().Name, Security.AccessControl.FileSystemRights.Modify, Security.AccessControl.AccessControlType.Allow)
             End If
             ' Runs only on the first request and removes .png files created more than one minute
             ' ago; other files stay.
