@@ -42,7 +42,9 @@ Partial Public Class Note
 
             ' With Alarm=12 the title becomes the translated title followed by " 12".
             Title = Title & " " & MyAl
-            Label1.Text = Label1.Text & " " & MyAl
+            If Not IsPostBack Then
+                Label1.Text = Label1.Text & " " & MyAl
+            End If
 
             ' The alarm number is kept in session because the MyAl field does not survive the
             ' postback of the OK button. The key holds nothing alarm-specific, so a second Note
