@@ -79,7 +79,7 @@ Implements ClassiBase.ILanguage
                 ' Only the first matching note is shown. With no match, Label1 keeps its markup
                 ' text.
                 For Each MyRow As DataRow In DsInt.Tables("MyColl").Rows
-                    Label1.Text = MyRow("IM_Note").ToString
+                    Label1.Text = Server.HtmlEncode(MyRow("IM_Note").ToString)
                     Exit For
                 Next
 
