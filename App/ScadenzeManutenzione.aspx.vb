@@ -75,7 +75,7 @@ Partial Public Class ScadenzeManutenzione
                 If MyMaster.MyGlobal.gUtente.AppartieneForza(Ing.Gruppi) Then
                     If PrimoT Then
                         PrimoT = False
-                        CondizioneCanale = " where (SM_ID='" & Ing.ID & "'"
+                        CondizioneCanale = " and (SM_ID='" & Ing.ID & "'"
                     Else
                         CondizioneCanale = CondizioneCanale & " or SM_ID='" & Ing.ID & "'"
                     End If
@@ -101,7 +101,7 @@ Partial Public Class ScadenzeManutenzione
         End If
 
 
-        SqlDataSource1.SelectCommand = "SELECT [SM_Tempo],[SM_TipoSonda],[SM_ID],[SM_TipoScadenza] FROM ScadenzeManutenzione order by SM_Tempo"
+        SqlDataSource1.SelectCommand = "SELECT [SM_Tempo],[SM_TipoSonda],[SM_ID],[SM_TipoScadenza] FROM ScadenzeManutenzione where 1=1" & CondizioneCanale & " order by SM_Tempo"
     End Sub
 
     Protected Sub SqlDataSource1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles SqlDataSource1.Load
