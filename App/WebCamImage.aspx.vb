@@ -29,7 +29,7 @@ Partial Public Class WebCamImage
 
         MyRand = New Random()
 
-        MyImg.ImageUrl = "~/Handlers/WebCamHandler.ashx?Input=" & MyParam(0) & "&WebCam=" & MyParam(1) & "&Rand=" & MyRand.Next()
+        MyImg.ImageUrl = "~/Handlers/WebCamHandler.ashx?Input=" & Server.UrlEncode(MyParam(0).ToString) & "&WebCam=" & Server.UrlEncode(MyParam(1).ToString) & "&Rand=" & MyRand.Next()
 
     End Sub
 
