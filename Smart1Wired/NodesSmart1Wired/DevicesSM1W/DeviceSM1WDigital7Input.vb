@@ -124,6 +124,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
 
               ' inputsVal(n) is bit n of the byte, so input 1 is mask 1 and input 7 is mask 64.
               ' Example: byte 5 sets inputs 1 and 3 True and the rest False.
+              SetVarValueByNetRequest(VARS_SM1W.VAR_INPUTBYTE, inputByteVal)
               SetVarValueByNetRequest(VARS_SM1W.VAR_INPUTBIT_1, inputsVal(0))
               SetVarValueByNetRequest(VARS_SM1W.VAR_INPUTBIT_2, inputsVal(1))
               SetVarValueByNetRequest(VARS_SM1W.VAR_INPUTBIT_3, inputsVal(2))
