@@ -391,7 +391,7 @@ Public Class DeviceSM1WRele
 
             TheVarAddress.ID = CType(VARS_SM1W.VAR_RELE_2_MONOSTABLE, System.Enum).ToString
             TheVarAddress.EnumID = CShort(VARS_SM1W.VAR_RELE_2_MONOSTABLE)
-            tVarSim = New SimVarAnalog(Me, TheVarAddress)
+            tVarSim = New SimVarDigital(Me, TheVarAddress)
             tVarSim.ProtocolConfig.GetValuesFrom(tProtocolConfigShort)
             _vars.Add(tVarSim)
 
