@@ -258,7 +258,7 @@ Public Class DeviceSM1WURTDL
                     ' Saving the blocks, starting new ones at the next sample time, and persisting
                     ' the read address let a cancelled or later download resume from here without
                     ' repeating samples.
-                    If BytesToRead > 0 Then
+                    If BytesToRead >= 0 Then
                         .SaveBlocks()
                         .BuildBlocks(rtc, Ch1Ch2Ch3Ch4TriggerValue)
                         SetVarValueByNetRequest(.Var(VARS_SM1W.VAR_URT_TEMPERATURE), .Var(VARS_SM1W.VAR_URT_TEMPERATURE).Value)
