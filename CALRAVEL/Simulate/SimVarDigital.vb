@@ -43,8 +43,6 @@ Namespace Simulate
                         Me._lastDown = Me._lastDown.AddSeconds(Me.Datalogger.DownloadInterval)
                     End If
 
-                Else
-                    System.Diagnostics.Debugger.Break()
                 End If
 
                 ' Advance by one interval, or resync to now when more than two intervals behind.
