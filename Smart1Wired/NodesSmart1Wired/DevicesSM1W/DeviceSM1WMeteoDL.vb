@@ -431,7 +431,7 @@ Namespace NodesSmart1Wired.DevicesSM1W
                     ' bytes returned.
                     prevEEPROMReaded += deltaEEPROM
 
-                    If bytesCount > 0 Then
+                    If bytesCount >= 0 Then
 
                         DLData.SaveToFile(VARS_SM1W.VAR_METEO_OW_WIND_DIRECTION, Now.Ticks & " VAR_METEO_OW_WIND_DIRECTION")
                         DLData.SaveToFile(VARS_SM1W.VAR_METEO_TEMPERATURE, Now.Ticks & " VAR_METEO_TEMPERATURE")
