@@ -363,10 +363,9 @@ Namespace NodesSmart1Wired.DevicesSM1W
                     ' returned.
                     dl_eeprom_readed += sampleToRequest
 
-                    ' If the reply holds a single sample or nothing, n is not above 0. The block
-                    ' is then not handed over and the stored position is not updated in this pass.
-                    ' A decoded single sample stays in the block and goes out with a later chunk.
-                    If n > 0 Then
+                    ' If the reply holds no whole sample, n is below 0. The block is then not
+                    ' handed over and the stored position is not updated in this pass.
+                    If n >= 0 Then
                         varToDriver.EnqueueDataLoggerBlock(DLBlock)
                         varToDriver.DLlastEEPROMReadedEx = dl_eeprom_readed
                         DLBlock = New DLBlock(eepromDateTime, TimeLeftAtSampleTime)
