@@ -86,6 +86,18 @@ Public Class Smart1WiredTests
     End Sub
 
     <Fact>
+    Public Sub InputByteReadGivesTheByteItself()
+        Using d As New SerialDevice("sm1w", "RECORD")
+            Dim b As Var = d.AddVar(Library, "DM_DIGITAL_7_IN", "9", "VAR_INPUTBYTE")
+            d.Nodes.Online = True
+            Dim ar As TaskAsyncResult = b.Read(Nothing)
+            Assert.True(ar.AsyncWaitHandle.WaitOne(15000))
+            Assert.True(ar.Success, If(ar.Error Is Nothing, "", ar.Error.ToString()))
+            Assert.Equal(37, CInt(b.Value))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SilentBusTimesOut()
         Using d As New SerialDevice("sm1w", "RECORD", "mute")
             Dim fw As Var = d.AddVar(Library, "DM_ANALOG_PROBE", "5", "VAR_FIRMWARE_VERSION")
