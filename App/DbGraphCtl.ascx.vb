@@ -267,7 +267,7 @@ Partial Class RTGraphCtl
 
     Private Sub DisegnaGriglia(ByVal g As Graphics)
         ' A black background gets no border. Any other colour gets a 1 px black frame.
-        If mGraphClass.BackColor = System.Drawing.Color.FromArgb(Color.Black.ToArgb) Then
+        If mGraphClass.BackColor.ToArgb = Color.Black.ToArgb Then
             panGraph.BorderStyle = BorderStyle.NotSet
             panGraph.BorderWidth = New Unit(0)
             panGraph.BorderColor = Color.White
