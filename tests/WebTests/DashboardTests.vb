@@ -62,3 +62,30 @@ Public Class DashboardTests
         Assert.Contains("alert('Data di Inizio non valida!')", html)
     End Sub
 End Class
+
+<Collection("Site")>
+Public Class RiepilogoIngressiTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub RiepilogoIngressi_ValoreAssenteMostraLaCasellaVuota()
+        Dim c As New ConfigurazioneCanali.cConfCanali With {.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")}
+        Assert.True(c.CaricaDati(), c.ExMessage)
+        c.Inserisci(New ConfigurazioneCanali.cMainIngresso With {.ID = "R9", .Abilitato = True})
+        Assert.True(c.SalvaDati(), c.ExMessage)
+        ' -10000 is the "no value" marker: the tile shows it as an empty value.
+        mSite.Esegui("INSERT INTO ValoriAttuali (VA_ID, VA_Valore, VA_ComResult, VA_Tempo) VALUES ('R9', -10000, 0, GETDATE())")
+        Dim b As New Browser(mSite.Url)
+        b.Login("mario", "pw1")
+        b.Get("MainView.aspx")
+        b.Post("MainView.aspx", New Dictionary(Of String, String) From {{"__EVENTTARGET", "ctl00$Menu1"}, {"__EVENTARGUMENT", "1_2"}})
+        Dim html As String = b.Get("MainView.aspx")
+        Dim m As Match = Regex.Match(html, ">R9</span>[\s\S]*?_lVal""[^>]*>([^<]*)</span>")
+        Assert.True(m.Success)
+        Assert.Equal("", m.Groups(1).Value)
+    End Sub
+End Class
