@@ -75,6 +75,9 @@ Partial Public Class ChangePassword
                 Exit Sub
             End If
 
+            Dim VecchiaPass As String = MyUtente.Password
+            Dim VecchioModificato As Boolean = MyUtente.Modificato
+            Dim VecchiaScadenza As Date = MyUtente.TempoScadenza
             MyUtente.Password = ChangePassword1.NewPassword.Trim
             If MyUtente.IntervalloScadenza > 0 Then MyUtente.TempoScadenza = Now.AddDays(MyUtente.IntervalloScadenza)
             MyUtente.Modificato = True
@@ -82,6 +85,9 @@ Partial Public Class ChangePassword
             If Not MyMaster.MyGlobal.mLang Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
 
             If Not MyMaster.MyGlobal.ListaUtenti.ModificaPassword(MyUtente) Then
+                MyUtente.Password = VecchiaPass
+                MyUtente.Modificato = VecchioModificato
+                MyUtente.TempoScadenza = VecchiaScadenza
                 MyMaster.MyGlobal.VisMess(mErrCambiaPass & MyMaster.MyGlobal.ListaUtenti.ExMessage, Me.GetType, Page)
             Else
 
