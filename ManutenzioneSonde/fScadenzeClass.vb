@@ -170,13 +170,11 @@ Public Class fScadenzeClass
                             Case Windows.Forms.DialogResult.OK
                                 If MyTableColl.SalvaDati Then
                                     CustomElementiSalvati()
+                                    mModificato = True
                                 Else
                                     e.Cancel = True
                                     MsgBox(mErrSalva & " " & Me.MyTableColl.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
                                 End If
-                                ' Set even when the save failed, so the apply prompt below still
-                                ' appears.
-                                mModificato = True
                             Case Windows.Forms.DialogResult.No
                                 e.Cancel = True
                                 CaricaDati()
@@ -191,18 +189,19 @@ Public Class fScadenzeClass
                     Else
                         If MyTableColl.SalvaDati Then
                             CustomElementiSalvati()
+                            mModificato = True
                         Else
                             e.Cancel = True
                             MsgBox(mErrSalva & " " & Me.MyTableColl.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
                         End If
-                        mModificato = True
                     End If
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
             End Select
         End If
-        ' Offered whenever a save was attempted in this session, not only on this close.
-        If (mModificato) Then
+        ' Offered when the form closes and a save succeeded in this session, not only on this
+        ' close.
+        If (mModificato) AndAlso Not e.Cancel Then
             Select Case (MsgBox(mApplicare, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton1, mMsgBoxTitle))
                 Case MsgBoxResult.Yes
                     mApplica = True
