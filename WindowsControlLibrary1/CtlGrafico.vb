@@ -400,7 +400,9 @@ Public Class CtlGrafico
         mGraphClass.PanGraphWidth = panGraph.Width
 
         bm = New Bitmap(pbScala.Width, pbScala.Height)
+        Dim oldImage As Image = pbScala.Image
         pbScala.Image = bm
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         gr = Graphics.FromImage(pbScala.Image)
         gr.Clear(System.Drawing.Color.FromName("Control"))
 
@@ -861,7 +863,9 @@ Public Class CtlGrafico
         Dim bm As Bitmap
 
         bm = New Bitmap(panGraph.Width, panGraph.Height)
+        Dim oldImage As Image = panGraph.Image
         panGraph.Image = bm
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         gr = Graphics.FromImage(panGraph.Image)
         mGraphClass.DisegnaGriglia(gr)
 
@@ -1026,8 +1030,11 @@ Public Class CtlGrafico
 
         DisegnaGriglia()
         DisegnaGrafico(False)
-        e.Graphics.DrawString(mTitoloStampa, New Font("Arial", 20, FontStyle.Bold), Brushes.Blue, 75, 75)
+        Using titleFont As New Font("Arial", 20, FontStyle.Bold)
+            e.Graphics.DrawString(mTitoloStampa, titleFont, Brushes.Blue, 75, 75)
+        End Using
         e.Graphics.DrawImage(bm, New Point(75, 130))
+        bm.Dispose()
         e.HasMorePages = False
     End Sub
 
@@ -1503,6 +1510,7 @@ Public Class CtlGrafico
         ' The previous image is redrawn one pixel to the left, which scrolls the chart. Each tick
         ' adds one new column at x = Width - 1.
         gr.DrawImage(img, New Point(-1, 0))
+        img.Dispose()
         iAltezza = panGraph.Size.Height
         iLarghezza = panGraph.Size.Width
         dy = iAltezza / 10
@@ -1539,8 +1547,10 @@ Public Class CtlGrafico
                 mDrawLabel = Not mDrawLabel
             End If
             If mDrawLabel Then
-                gr.DrawString(Format(Now, mDateFormat), New Font("Arial", 10), mWhite, iLarghezza - 53, CInt(dy * 9) - 15)
-                gr.DrawString(Format(Now, "HH:mm:ss"), New Font("Arial", 10), mWhite, iLarghezza - 53, CInt(dy * 9) + 1)
+                Using labelFont As New Font("Arial", 10)
+                    gr.DrawString(Format(Now, mDateFormat), labelFont, mWhite, iLarghezza - 53, CInt(dy * 9) - 15)
+                    gr.DrawString(Format(Now, "HH:mm:ss"), labelFont, mWhite, iLarghezza - 53, CInt(dy * 9) + 1)
+                End Using
             End If
         End If
 
