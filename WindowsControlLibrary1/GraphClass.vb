@@ -623,8 +623,10 @@ Public Class cGraphClass
                 a = mStato.mDataFine.AddSeconds(Math.Round(Dx * (l - 9)) * mPassoSec)
                 ' The date sits above the time, starting 53 pixels left of the line, just above
                 ' the bottom grid line.
-                g.DrawString(a.ToString(mDateFormat), New Font("Arial", 10), Brp, k - 53, Math.Round(Dy * 9) - 15)
-                g.DrawString(a.ToString("HH:mm:ss"), New Font("Arial", 10), Brp, k - 53, Math.Round(Dy * 9) + 1)
+                Using labelFont As New Font("Arial", 10)
+                    g.DrawString(a.ToString(mDateFormat), labelFont, Brp, k - 53, Math.Round(Dy * 9) - 15)
+                    g.DrawString(a.ToString("HH:mm:ss"), labelFont, Brp, k - 53, Math.Round(Dy * 9) + 1)
+                End Using
             End If
             k = (l + 1) * Dx
 
