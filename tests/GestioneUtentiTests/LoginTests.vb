@@ -89,6 +89,16 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub NewPasswordIsCheckedAsItIsStored()
+        ' "zxcvbn12 " meets the criterion only through its trailing space, which is not stored.
+        Dim f As fLogin = ApriLogin("Anna")
+        Assert.Equal(1, Ok(f, "abc"))
+        Assert.Equal(1, Ok(f, "abc", "zxcvbn12 "))
+        Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        Assert.Equal("abc", Ricarica().Tipi("Anna").Password)
+    End Sub
+
+    <Fact>
     Public Sub RightsComeFromTheGroupsStoredForTheUser()
         Dim mario As cUtente = Ricarica().Tipi("Mario")
         Assert.Equal(New Object() {"3"}, mario.Gruppi.Keys.Cast(Of Object).ToArray())

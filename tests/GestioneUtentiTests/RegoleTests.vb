@@ -62,4 +62,15 @@ Public Class RegoleTests
         Assert.Equal(cUtente.LIVELLO_UTENTE.LU_OPERATORE, f.Utente.Livello)
         Assert.InRange(f.Utente.TempoScadenza, Now.AddDays(29.9), Now.AddDays(30))
     End Sub
+
+    <Fact>
+    Public Sub EditingAUserKeepsItsPasswordExpiry()
+        Dim scadenza As Date = Now.AddDays(-1)
+        Dim u As New cUtente With {.Nome = "Luca", .Password = "Vecchia#17", .IntervalloScadenza = 30, .TempoScadenza = scadenza}
+        Dim f As New fNuovoUtente With {.ListaGruppi = New cListaGruppi, .Utente = u}
+        f.Show()
+        Assert.Equal(0, Messaggi(Sub() Ctl(Of Button)(f, "OK_Button").PerformClick()))
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        Assert.Equal(scadenza, f.Utente.TempoScadenza)
+    End Sub
 End Class
