@@ -312,7 +312,7 @@ Public Class InterventiManutenzione
         Dim ButtonKey As ImageButton
         For Each riga As GridViewRow In GridView1.Rows
             ButtonKey = CType(riga.Cells(8).Controls(0), Web.UI.WebControls.ImageButton)
-            ButtonKey.OnClientClick = "window.open('NoteInterventoView.aspx?BeginDate=" & CDate(riga.Cells(0).Text).ToString("ddMMyyHHmmss") & "&EndDate=" & CDate(riga.Cells(1).Text).ToString("ddMMyyHHmmss") & "&ProbeType=" & riga.Cells(2).Text & "&ID=" & riga.Cells(3).Text & "&IntType=" & riga.Cells(4).Text & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
+            ButtonKey.OnClientClick = "window.open('NoteInterventoView.aspx?BeginDate=" & CDate(riga.Cells(0).Text).ToString("ddMMyyHHmmss") & "&EndDate=" & CDate(riga.Cells(1).Text).ToString("ddMMyyHHmmss") & "&ProbeType=" & riga.Cells(2).Text & "&ID=" & Server.UrlEncode(Server.HtmlDecode(riga.Cells(3).Text)) & "&IntType=" & riga.Cells(4).Text & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
             i += 1
         Next
     End Sub
