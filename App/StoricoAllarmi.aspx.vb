@@ -378,7 +378,7 @@ Partial Public Class StoricoAllarmi
             ' The popup identifies the alarm by its start time to the second, with a two-digit
             ' year, plus alarm type and input; the cell text must parse back as a date in the
             ' current culture.
-            btn.OnClientClick = "window.open('NoteAllarmiView.aspx?Date=" & CType(gvr.Cells(0).Text, Date).ToString("ddMMyyHHmmss") & "&Alarm=" & gvr.Cells(2).Text & "&Input=" & gvr.Cells(1).Text & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
+            btn.OnClientClick = "window.open('NoteAllarmiView.aspx?Date=" & CType(gvr.Cells(0).Text, Date).ToString("ddMMyyHHmmss") & "&Alarm=" & gvr.Cells(2).Text & "&Input=" & Server.UrlEncode(Server.HtmlDecode(gvr.Cells(1).Text)) & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
             i += 1
         Next
     End Sub
