@@ -275,7 +275,7 @@ Partial Class StatCtl
                 ' Date.FromBinary. The Single values are concatenated with current-culture
                 ' formatting (0.5 can become "0,5"), so the handler must parse them in the same
                 ' culture.
-                Image1.ImageUrl = "~/Handlers/Isto.ashx?Input=" & Ingresso & "&Inizio=" & Inizio.ToBinary.ToString & "&Fine=" & Fine.ToBinary.ToString & "&Min=" & MinDistr & "&Max=" & MaxDistr & "&Int=" & IntDistr & "&Amp=" & AmpInt & "&Archivio=" & Archivio & "&Tot=" & tot & "&Height=" & Image1.Height.Value & "&Width=" & Image1.Width.Value
+                Image1.ImageUrl = "~/Handlers/Isto.ashx?Input=" & Server.UrlEncode(Ingresso) & "&Inizio=" & Inizio.ToBinary.ToString & "&Fine=" & Fine.ToBinary.ToString & "&Min=" & MinDistr & "&Max=" & MaxDistr & "&Int=" & IntDistr & "&Amp=" & AmpInt & "&Archivio=" & Archivio & "&Tot=" & tot & "&Height=" & Image1.Height.Value & "&Width=" & Image1.Width.Value
             Catch ex As Exception
                 Calcola = False
                 ExMessage = ex.Message
