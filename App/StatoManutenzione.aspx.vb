@@ -533,9 +533,8 @@ Partial Public Class StatoManutenzione
             mExp.FileName = mFileStr
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
+            Exit Sub
         End Try
-        ' Runs even after an error was caught above, with whatever settings had been made before
-        ' it.
         If Not mExp.EsportaWeb(Response) Then
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & mExp.ExMessage)
         End If
@@ -603,14 +602,18 @@ Partial Public Class StatoManutenzione
             ' input or output.
             If MyMaster.MyGlobal.gAbGruppi Then
                 If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT Then
-                    mIng = mListaIngressi.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
-                        ScriviElementoColl(mStato, MyColl)
+                    If mListaIngressi.Tipi.ContainsKey(mStato.ID) Then
+                        mIng = mListaIngressi.Tipi(mStato.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
+                            ScriviElementoColl(mStato, MyColl)
+                        End If
                     End If
                 Else
-                    mUsc = mListaUscite.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
-                        ScriviElementoColl(mStato, MyColl)
+                    If mListaUscite.Tipi.ContainsKey(mStato.ID) Then
+                        mUsc = mListaUscite.Tipi(mStato.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
+                            ScriviElementoColl(mStato, MyColl)
+                        End If
                     End If
                 End If
             Else
