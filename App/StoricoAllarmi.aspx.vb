@@ -151,6 +151,7 @@ Partial Public Class StoricoAllarmi
             ' summary.
             MyRep = New ModuloAllarmi.crAllarmi()
             PopolaReport(myColl)
+            If Not (IsDate(Trim(tbDa.Text)) AndAlso IsDate(Trim(tbA.Text))) Then Exit Sub
             MyRep.SetDataSource(myColl)
             Select Case ddlEsporta.Text
                 Case "Excel"
@@ -166,6 +167,7 @@ Partial Public Class StoricoAllarmi
             myEsporta.FileName = mRepFileName
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
+            Exit Sub
         End Try
         If Not myEsporta.EsportaWeb(Response) Then
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & myEsporta.ExMessage)
@@ -279,9 +281,11 @@ Partial Public Class StoricoAllarmi
         mNumElemento = 1
         For Each MyAll In MyDetColl.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
-                MyIngre = MyListaIng.Tipi(MyAll.Ingresso)
-                If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
-                    ScriviElementoColl(MyAll, MyColl)
+                If MyListaIng.Tipi.ContainsKey(MyAll.Ingresso) Then
+                    MyIngre = MyListaIng.Tipi(MyAll.Ingresso)
+                    If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
+                        ScriviElementoColl(MyAll, MyColl)
+                    End If
                 End If
             Else
                 ScriviElementoColl(MyAll, MyColl)
