@@ -89,3 +89,36 @@ Public Class RiepilogoIngressiTests
         Assert.Equal("", m.Groups(1).Value)
     End Sub
 End Class
+
+<Collection("Site")>
+Public Class CambioPasswordTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub CambioPassword_TroppoCortaMostraSoloLaRegola()
+        Dim g As New ClassiGen.cGen
+        g.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")
+        Dim prima As String = ""
+        g.LeggiProprieta("MinLenPass", prima)
+        g.ScriviProprieta("MinLenPass", "8")
+        Try
+            Dim pw As String = New ClassiBase.cCrypto("<CHIAVE_CRITTOGRAFIA>").EncryptData("old2")
+            mSite.Esegui("INSERT INTO Utenti (US_ID, US_Nome, US_Livello, US_Password, US_ModificaPrima, US_IntervalloScadenza, US_Abilitato, US_Modificato, US_Attivo) VALUES (21, 'luca', 1, '" & pw & "', 1, 0, 1, 0, 1)")
+            Dim b As New Browser(mSite.Url)
+            b.Login("luca", "old2")
+            b.Get("ChangePassword.aspx")
+            Const P As String = "ctl00$ContentPlaceHolder2$ChangePassword1$ChangePasswordContainerID$"
+            Dim html As String = b.Post("ChangePassword.aspx", New Dictionary(Of String, String) From {
+                {P & "CurrentPassword", "old2"}, {P & "NewPassword", "corta1"}, {P & "ConfirmNewPassword", "corta1"}, {P & "ChangePasswordPushButton", "Change Password"}})
+            ' Only the rule is shown, not the control's own failure for a change it should not try.
+            Assert.Contains("La nuova password deve essere di almeno 8 caratteri", html)
+            Assert.DoesNotContain("Password incorrect", html)
+        Finally
+            g.ScriviProprieta("MinLenPass", If(prima = "", "1", prima))
+        End Try
+    End Sub
+End Class
