@@ -122,3 +122,26 @@ Public Class CambioPasswordTests
         End Try
     End Sub
 End Class
+
+<Collection("Site")>
+Public Class EsportaStoricoTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub StoricoAllarmi_EsportaConDataVuotaMostraIlMessaggio()
+        Dim b As New Browser(mSite.Url)
+        b.Login("mario", "pw1")
+        b.Get("StoricoAllarmi.aspx")
+        Dim html As String = b.Post("StoricoAllarmi.aspx", New Dictionary(Of String, String) From {
+            {"ctl00$ContentPlaceHolder2$tbDa", ""}, {"ctl00$ContentPlaceHolder2$tbA", "01/01/26 00:00:00"},
+            {"ctl00$ContentPlaceHolder2$ddlEsporta", "Excel"},
+            {"ctl00$ContentPlaceHolder2$bEsporta.x", "1"}, {"ctl00$ContentPlaceHolder2$bEsporta.y", "1"}})
+        ' The page comes back with the message, not an empty report as a download.
+        Assert.StartsWith("text/html", b.ContentType)
+        Assert.Contains("alert('Data di Inizio non valida!')", html)
+    End Sub
+End Class
