@@ -749,7 +749,7 @@ Public Class InterventiManutenzione
         Next
         Dim i As Integer
         For i = 0 To 8
-            MyRep.DataDefinition.FormulaFields("Campo" & (i + 1)).Text = "'" & GridView1.Columns(i).HeaderText & ":'"
+            MyRep.DataDefinition.FormulaFields("Campo" & (i + 1)).Text = "'" & GridView1.Columns(i).HeaderText.Replace("'", "''") & ":'"
         Next
         Dim Tipo As String
         Tipo = mTutti
