@@ -242,8 +242,8 @@ Partial Public Class LogEventi
 
         ' The headers are wrapped in quotes as Crystal string literals, so the report column
         ' titles follow the translated grid headers.
-        MyRep.DataDefinition.FormulaFields("Tempo").Text = "'" & Me.GridView1.Columns(0).HeaderText & "'"
-        MyRep.DataDefinition.FormulaFields("Evento").Text = "'" & Me.GridView1.Columns(1).HeaderText & "'"
+        MyRep.DataDefinition.FormulaFields("Tempo").Text = "'" & Me.GridView1.Columns(0).HeaderText.Replace("'", "''") & "'"
+        MyRep.DataDefinition.FormulaFields("Evento").Text = "'" & Me.GridView1.Columns(1).HeaderText.Replace("'", "''") & "'"
         MyRep.SummaryInfo.ReportComments = mDal & mDataIni.ToString(MyMaster.MyGlobal.mDateFormat & " HH:mm:ss") & mAl & mDataFine.ToString(MyMaster.MyGlobal.mDateFormat & " HH:mm:ss")
         MyRep.SummaryInfo.ReportTitle = mRepTitle
 
