@@ -624,7 +624,7 @@ Partial Public Class StatoManutenzione
         For mI As Integer = 0 To 5
             ' Formula fields Campo1 to Campo6 take the headers of grid columns 0 to 5, quoted as
             ' report string literals.
-            MyRep.DataDefinition.FormulaFields("Campo" & mI + 1).Text = "'" & GridView1.Columns(mI).HeaderText & "'"
+            MyRep.DataDefinition.FormulaFields("Campo" & mI + 1).Text = "'" & GridView1.Columns(mI).HeaderText.Replace("'", "''") & "'"
         Next
         mStr = mTutti
         If mStatoColl.TipoSonda > -1 Then
