@@ -293,10 +293,10 @@ Partial Public Class StoricoAllarmi
         Next
         ' Campo1 is the ID column; Campo2 to Campo8 take the headers of grid columns 0 to 6,
         ' quoted as report string literals.
-        MyRep.DataDefinition.FormulaFields("Campo1").Text = "'" & mRepIdCol & "'"
+        MyRep.DataDefinition.FormulaFields("Campo1").Text = "'" & mRepIdCol.Replace("'", "''") & "'"
         Dim i As Integer
         For i = 0 To 6
-            MyRep.DataDefinition.FormulaFields("Campo" & (i + 2)).Text = "'" & GridView1.Columns(i).HeaderText & "'"
+            MyRep.DataDefinition.FormulaFields("Campo" & (i + 2)).Text = "'" & GridView1.Columns(i).HeaderText.Replace("'", "''") & "'"
         Next i
         MyRep.SummaryInfo.ReportComments = _
             mDal & Format(MyDetColl.Inizio, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss") _
