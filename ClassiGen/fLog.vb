@@ -207,8 +207,8 @@ Public Class fLog
             Next Riga
         End If
         '/* Nuovo: uso mValore mTempo, più internazionalizzazione per le date */
-        crAll.DataDefinition.FormulaFields("Tempo").Text = "'" & mTempo & "'"
-        crAll.DataDefinition.FormulaFields("Evento").Text = "'" & mValore & "'"
+        crAll.DataDefinition.FormulaFields("Tempo").Text = "'" & mTempo.Replace("'", "''") & "'"
+        crAll.DataDefinition.FormulaFields("Evento").Text = "'" & mValore.Replace("'", "''") & "'"
         ' Example: "Dal " + start + " al " + end, each written as date plus HH:mm:ss.
         crAll.SummaryInfo.ReportComments = mDal & mInizio.ToString(mDateFormat & " HH:mm:ss") & mAl & mFine.ToString(mDateFormat & " HH:mm:ss")
         crAll.SummaryInfo.ReportTitle = mRepTitle
