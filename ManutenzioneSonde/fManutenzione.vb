@@ -368,7 +368,7 @@ Public Class fManutenzione
         'Popolo formule
         For I = 0 To 8
             'Colonne.
-            IcrSt.DataDefinition.FormulaFields("Campo" & (I + 1)).Text = "'" & dgwInterventi.Columns(I).HeaderText & ":'"
+            IcrSt.DataDefinition.FormulaFields("Campo" & (I + 1)).Text = "'" & dgwInterventi.Columns(I).HeaderText.Replace("'", "''") & ":'"
         Next
 
         Dim s As String = mTutti
