@@ -397,7 +397,7 @@ Public Class fStoricoAllarmi
             ' Only the first eight columns get a header formula (Campo1 to Campo8), so Note is
             ' left out. Each header is wrapped in single quotes to make it a string literal in the
             ' formula.
-            crAll.DataDefinition.FormulaFields.Item("Campo" & numColonne + 1).Text = "'" & dgwStorico.Columns(numColonne).HeaderText & "'"
+            crAll.DataDefinition.FormulaFields.Item("Campo" & numColonne + 1).Text = "'" & dgwStorico.Columns(numColonne).HeaderText.Replace("'", "''") & "'"
         Next
 
         ' commenti su report
