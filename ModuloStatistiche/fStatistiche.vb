@@ -514,6 +514,8 @@ Public Class fStatistiche
         ' not affect the next export.
         mExpData.Clear()
         mExpDataInt.Clear()
+        crAll.Close()
+        crAll.Dispose()
 
         Return Result
     End Function
