@@ -1092,6 +1092,8 @@ Public Class CtlGrafico
             mExpData.Clear()
             mExpDataInt.Clear()
         End With
+        crAll.Close()
+        crAll.Dispose()
         SalvaDati = Res
     End Function
 
