@@ -150,8 +150,8 @@ Public Class cInvioMail
     End Property
 
     ''' <summary>
-    ''' Returns True only if the last attempted send succeeded or nothing failed. mExMessage keeps
-    ''' the text of the last error. Recipients inactive in Attivo are always skipped.
+    ''' Returns False if any single send failed. mExMessage keeps the text of the last error.
+    ''' Recipients inactive in Attivo are always skipped.
     ''' </summary>
     Public Function InviaMailAllarme(ByVal iAbilitaGruppi As Boolean, ByVal iGruppi As SortedList, ByVal text As String) As Boolean
         Dim myItem As cSingleMail
@@ -187,14 +187,14 @@ Public Class cInvioMail
             If InviaPerLegacy Then
                 For Each myItem In Me.mTipi.Values
                     If myItem.Attivo Then
-                        res = MyInvio(emailClient, myItem, text)
+                        If Not MyInvio(emailClient, myItem, text) Then res = False
                     End If
                 Next
             Else
 
                 For Each myItem In Me.mTipi.Values
                     If (myItem.Attivo AndAlso (myItem.Appartiene(iGruppi))) Then
-                        res = MyInvio(emailClient, myItem, text)
+                        If Not MyInvio(emailClient, myItem, text) Then res = False
                     End If
                 Next
             End If
