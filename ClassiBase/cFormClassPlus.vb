@@ -329,10 +329,11 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
         ' A negative result means the key already exists and nothing was added.
         If MyTableColl.Inserisci(obj) < 0 Then
             MsgBox(mIdPresente, MsgBoxStyle.Exclamation, mMsgBoxCap)
+        Else
+            mMod = True
         End If
         RefreshGrid()
         StatusLabel.Text = mPronto
-        mMod = True
     End Sub
 
     Protected Overridable Sub CustomCopiaOk(ByVal fNI As T3)
@@ -340,10 +341,11 @@ Public Class cFormClassPlus(Of T1 As {New, IMyCollObj(Of T4)}, _
         obj = fNI.CustomObj
         If MyTableColl.Inserisci(obj) < 0 Then
             MsgBox(mIdPresente, MsgBoxStyle.Exclamation, mMsgBoxCap)
+        Else
+            mMod = True
         End If
         RefreshGrid()
         StatusLabel.Text = mPronto
-        mMod = True
     End Sub
 
     Protected Overridable Sub CustomEliminato(ByVal myObj As T1)
