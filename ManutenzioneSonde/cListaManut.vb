@@ -100,8 +100,7 @@ Public Class cListaManut
     Public Overrides Function CaricaDati() As Boolean
         Dim ret As Boolean = True
 
-        ' Reset so Num restarts at 1 on every filtered load, and RiempiCampi adds one per row. The
-        ' overload below does not reset it, so its rows continue the previous count.
+        ' Reset so Num restarts at 1 on every load, and RiempiCampi adds one per row.
         mNumRiga = 1
 
         Dim strSel, sonStr, ingrStr As String
@@ -143,6 +142,7 @@ Public Class cListaManut
     Public Overloads Function CaricaDati(ByVal Query As String) As Boolean
         Dim ret As Boolean = True
 
+        mNumRiga = 1
         SelectQuery = Query
         ret = MyBase.CaricaDati
 
