@@ -87,6 +87,7 @@ Public Class cListaStorico
 
     Public Overloads Function CaricaDati(ByVal Query As String) As Boolean
         Dim ris As Boolean = True
+        mProssimoID = 1
         SelectQuery = Query
         ris = MyBase.CaricaDati
         Return ris
