@@ -393,6 +393,7 @@ Public Class fStatistiche
         Else
             MsgBox(mErrArch & mInstall.ExMessage, MsgBoxStyle.Critical, mMsgBoxCap)
         End If
+        mFrm.Dispose()
     End Sub
 #End Region
 
@@ -423,6 +424,7 @@ Public Class fStatistiche
             mInizio = mFrm.dtpInizio.Value
             mFine = mFrm.dtpFine.Value
         End If
+        mFrm.Dispose()
     End Sub
 #End Region
 
