@@ -36,6 +36,15 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub AlarmMailFailsIfAnEarlierRecipientFailsAndStillReachesTheOthers()
+        Dim m As New cInvioMail With {.ServerSMTP = "127.0.0.1", .ServerPort = mPort, .SenderAccount = "impianto@example.com", .Soggetto = "Allarme Impianto Nord"}
+        m.Inserisci(New cSingleMail With {.ID = 1, .Indirizzo = "mario.rossi"})
+        m.Inserisci(New cSingleMail With {.ID = 2, .Indirizzo = "turno@example.com"})
+        Assert.False(m.InviaMailAllarme(False, New SortedList, "Ingresso T1, Allarme HI"))
+        Assert.Contains("To: turno@example.com", Ricevute().Single())
+    End Sub
+
+    <Fact>
     Public Sub SavedSettingsReloadServerAndRecipientsWithThePasswordEncrypted()
         Dim conn As String = Nothing
         Dim db As StandIn = AvviaDb(conn)
