@@ -61,6 +61,25 @@ Public Class ManutenzioneTests
     End Sub
 
     <Fact>
+    Public Sub CambiaStato_ModificaNegataEPoiTolta_NonVieneRestituita()
+        Using f As New fCambiaStato With {.ConnectionString = mDb.ConnStr, .Utente = New cUtente With {.ID = 1, .Livello = cUtente.LIVELLO_UTENTE.LU_SUPERVISORE}}
+            f.Show()
+            Dim manut As CheckBox = Ctl(Of CheckBox)(f, "cbManut")
+            manut.Checked = Not manut.Checked
+            ' "Modificare lo stato?" answered No: the dialog stays open.
+            Dim no As New Timer With {.Interval = 100}
+            AddHandler no.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList().ForEach(Sub(x) x.DialogResult = DialogResult.No)
+            no.Start()
+            Ctl(Of Button)(f, "OK_Button").PerformClick()
+            no.Stop()
+            manut.Checked = Not manut.Checked
+            Ctl(Of Button)(f, "OK_Button").PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Null(f.StatoManut)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StatoSonde_EsportaRtfScriveIlFile()
         Dim ls As New cListaStato With {.ConnectionString = mDb.ConnStr}
         Dim st As New cStato With {.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT, .ID = "T1", .Campo = cStato.TIPO_CAMPO.TC_CALIBRAZIONE, .Valore = True}
