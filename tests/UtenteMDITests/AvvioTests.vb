@@ -199,6 +199,40 @@ Public Class AvvioTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub MenuGruppi_UtenteDiEveryoneConVisAdminInattivo_ElencaGliAltriGruppi()
+        Dim g As New GestioneUtenti.cListaGruppi With {.ConnectionString = mDb.Conf, .AbilitaGruppi = True}
+        g.Inserisci(New GestioneUtenti.cGruppo With {.ID = 1, .Nome = "VisAdmin", .Attivo = False})
+        g.Inserisci(New GestioneUtenti.cGruppo With {.ID = 2, .Nome = "Everyone"})
+        g.Inserisci(New GestioneUtenti.cGruppo With {.ID = 3, .Nome = "Turno"})
+        Assert.True(g.SalvaDati(), g.ExMessage)
+        Dim f As MainForm = Finestra()
+        f.Show()
+        Dim u As New GestioneUtenti.cUtente With {.ID = 5, .Nome = "Mario"}
+        u.Gruppi.Add("2", "Everyone")
+        GetType(MainForm).GetField("mUtente", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, u)
+        GetType(MainForm).GetMethod("CaricaMenuGruppi", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Dim menu As ToolStripMenuItem = CType(Membro(f, "GruppiToolStripMenuItem"), ToolStripMenuItem)
+        ' The first entry is "all"; the inactive VisAdmin is left out.
+        Assert.Equal({"Everyone", "Turno"}, menu.DropDownItems.Cast(Of ToolStripItem).Skip(1).Select(Function(x) x.Text))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Visualizzazione_SenzaGestioneUtentiConVisPersonali_RicaricataComeSalvata()
+        Dim gen As New ClassiGen.cGen With {.ConnectionString = mDb.Conf}
+        Assert.True(gen.ScriviProprieta("AbilitaVisPers", "Si"), gen.ExMessage)
+        Dim f As MainForm = Finestra()
+        f.Show()
+        Dim barra As ToolStripMenuItem = CType(Membro(f, "ToolBarToolStripMenuItem"), ToolStripMenuItem)
+        Assert.False(barra.Checked)
+        barra.Checked = True
+        CType(Membro(f, "SalvaVisualizzazioneToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        CType(Membro(f, "CaricaToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        Assert.True(barra.Checked)
+        f.Close()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If mPrima(0) IsNot Nothing Then mChiave.SetValue("Language", mPrima(0))
         If mPrima(1) IsNot Nothing Then mChiave.SetValue("Data Source", mPrima(1))
