@@ -65,14 +65,19 @@ Partial Public Class ChangePassword
 
             If MyMaster.MyGlobal.ListaUtenti.CritPass AndAlso Not cListaUtenti.SoddisfaCriterio(ChangePassword1.NewPassword.Trim, MyUtente.Nome) Then
                 If Not Session("ChangeMessage") Is Nothing Then Session("ChangeMessage") = mNuovaPassNonCrit
+                e.Cancel = True
                 Exit Sub
             End If
 
             If ChangePassword1.NewPassword.Trim.Length < MyMaster.MyGlobal.ListaUtenti.MinLenPass Then
                 If Not Session("ChangeMessage") Is Nothing Then Session("ChangeMessage") = String.Format(mNuovaPassNonLen, MyMaster.MyGlobal.ListaUtenti.MinLenPass)
+                e.Cancel = True
                 Exit Sub
             End If
 
+            Dim VecchiaPass As String = MyUtente.Password
+            Dim VecchioModificato As Boolean = MyUtente.Modificato
+            Dim VecchiaScadenza As Date = MyUtente.TempoScadenza
             MyUtente.Password = ChangePassword1.NewPassword.Trim
             If MyUtente.IntervalloScadenza > 0 Then MyUtente.TempoScadenza = Now.AddDays(MyUtente.IntervalloScadenza)
             MyUtente.Modificato = True
@@ -80,6 +85,9 @@ Partial Public Class ChangePassword
             If Not MyMaster.MyGlobal.mLang Is Nothing Then UpdateLanguage(MyMaster.MyGlobal.mLang)
 
             If Not MyMaster.MyGlobal.ListaUtenti.ModificaPassword(MyUtente) Then
+                MyUtente.Password = VecchiaPass
+                MyUtente.Modificato = VecchioModificato
+                MyUtente.TempoScadenza = VecchiaScadenza
                 MyMaster.MyGlobal.VisMess(mErrCambiaPass & MyMaster.MyGlobal.ListaUtenti.ExMessage, Me.GetType, Page)
             Else
 

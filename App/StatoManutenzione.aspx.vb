@@ -533,9 +533,8 @@ Partial Public Class StatoManutenzione
             mExp.FileName = mFileStr
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
+            Exit Sub
         End Try
-        ' Runs even after an error was caught above, with whatever settings had been made before
-        ' it.
         If Not mExp.EsportaWeb(Response) Then
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & mExp.ExMessage)
         End If
@@ -603,14 +602,18 @@ Partial Public Class StatoManutenzione
             ' input or output.
             If MyMaster.MyGlobal.gAbGruppi Then
                 If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT Then
-                    mIng = mListaIngressi.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
-                        ScriviElementoColl(mStato, MyColl)
+                    If mListaIngressi.Tipi.ContainsKey(mStato.ID) Then
+                        mIng = mListaIngressi.Tipi(mStato.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
+                            ScriviElementoColl(mStato, MyColl)
+                        End If
                     End If
                 Else
-                    mUsc = mListaUscite.Tipi(mStato.ID)
-                    If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
-                        ScriviElementoColl(mStato, MyColl)
+                    If mListaUscite.Tipi.ContainsKey(mStato.ID) Then
+                        mUsc = mListaUscite.Tipi(mStato.ID)
+                        If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
+                            ScriviElementoColl(mStato, MyColl)
+                        End If
                     End If
                 End If
             Else
@@ -621,7 +624,7 @@ Partial Public Class StatoManutenzione
         For mI As Integer = 0 To 5
             ' Formula fields Campo1 to Campo6 take the headers of grid columns 0 to 5, quoted as
             ' report string literals.
-            MyRep.DataDefinition.FormulaFields("Campo" & mI + 1).Text = "'" & GridView1.Columns(mI).HeaderText & "'"
+            MyRep.DataDefinition.FormulaFields("Campo" & mI + 1).Text = "'" & GridView1.Columns(mI).HeaderText.Replace("'", "''") & "'"
         Next
         mStr = mTutti
         If mStatoColl.TipoSonda > -1 Then

@@ -151,6 +151,7 @@ Partial Public Class StoricoAllarmi
             ' summary.
             MyRep = New ModuloAllarmi.crAllarmi()
             PopolaReport(myColl)
+            If Not (IsDate(Trim(tbDa.Text)) AndAlso IsDate(Trim(tbA.Text))) Then Exit Sub
             MyRep.SetDataSource(myColl)
             Select Case ddlEsporta.Text
                 Case "Excel"
@@ -166,6 +167,7 @@ Partial Public Class StoricoAllarmi
             myEsporta.FileName = mRepFileName
         Catch ex As Exception
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & ex.Message)
+            Exit Sub
         End Try
         If Not myEsporta.EsportaWeb(Response) Then
             MyMaster.MyGlobal.VisMessMan(UpdatePanel1, mErrExp & myEsporta.ExMessage)
@@ -279,9 +281,11 @@ Partial Public Class StoricoAllarmi
         mNumElemento = 1
         For Each MyAll In MyDetColl.Tipi.Values
             If MyMaster.MyGlobal.gAbGruppi Then
-                MyIngre = MyListaIng.Tipi(MyAll.Ingresso)
-                If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
-                    ScriviElementoColl(MyAll, MyColl)
+                If MyListaIng.Tipi.ContainsKey(MyAll.Ingresso) Then
+                    MyIngre = MyListaIng.Tipi(MyAll.Ingresso)
+                    If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
+                        ScriviElementoColl(MyAll, MyColl)
+                    End If
                 End If
             Else
                 ScriviElementoColl(MyAll, MyColl)
@@ -289,10 +293,10 @@ Partial Public Class StoricoAllarmi
         Next
         ' Campo1 is the ID column; Campo2 to Campo8 take the headers of grid columns 0 to 6,
         ' quoted as report string literals.
-        MyRep.DataDefinition.FormulaFields("Campo1").Text = "'" & mRepIdCol & "'"
+        MyRep.DataDefinition.FormulaFields("Campo1").Text = "'" & mRepIdCol.Replace("'", "''") & "'"
         Dim i As Integer
         For i = 0 To 6
-            MyRep.DataDefinition.FormulaFields("Campo" & (i + 2)).Text = "'" & GridView1.Columns(i).HeaderText & "'"
+            MyRep.DataDefinition.FormulaFields("Campo" & (i + 2)).Text = "'" & GridView1.Columns(i).HeaderText.Replace("'", "''") & "'"
         Next i
         MyRep.SummaryInfo.ReportComments = _
             mDal & Format(MyDetColl.Inizio, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss") _
@@ -378,7 +382,7 @@ Partial Public Class StoricoAllarmi
             ' The popup identifies the alarm by its start time to the second, with a two-digit
             ' year, plus alarm type and input; the cell text must parse back as a date in the
             ' current culture.
-            btn.OnClientClick = "window.open('NoteAllarmiView.aspx?Date=" & CType(gvr.Cells(0).Text, Date).ToString("ddMMyyHHmmss") & "&Alarm=" & gvr.Cells(2).Text & "&Input=" & gvr.Cells(1).Text & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
+            btn.OnClientClick = "window.open('NoteAllarmiView.aspx?Date=" & CType(gvr.Cells(0).Text, Date).ToString("ddMMyyHHmmss") & "&Alarm=" & gvr.Cells(2).Text & "&Input=" & Server.UrlEncode(Server.HtmlDecode(gvr.Cells(1).Text)) & "','','width=550, height=200, resizable=yes, scrollbars=yes');"
             i += 1
         Next
     End Sub

@@ -181,6 +181,8 @@ Public Class fLog
         Else
             MsgBox(mErrExp & Ex.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
         End If
+        crAll.Close()
+        crAll.Dispose()
     End Sub
     ''' <summary>
     ''' Rebuilds the report data from the grid rows, not the database, so it exports exactly what is
@@ -205,8 +207,8 @@ Public Class fLog
             Next Riga
         End If
         '/* Nuovo: uso mValore mTempo, più internazionalizzazione per le date */
-        crAll.DataDefinition.FormulaFields("Tempo").Text = "'" & mTempo & "'"
-        crAll.DataDefinition.FormulaFields("Evento").Text = "'" & mValore & "'"
+        crAll.DataDefinition.FormulaFields("Tempo").Text = "'" & mTempo.Replace("'", "''") & "'"
+        crAll.DataDefinition.FormulaFields("Evento").Text = "'" & mValore.Replace("'", "''") & "'"
         ' Example: "Dal " + start + " al " + end, each written as date plus HH:mm:ss.
         crAll.SummaryInfo.ReportComments = mDal & mInizio.ToString(mDateFormat & " HH:mm:ss") & mAl & mFine.ToString(mDateFormat & " HH:mm:ss")
         crAll.SummaryInfo.ReportTitle = mRepTitle
@@ -230,6 +232,9 @@ Public Class fLog
             End If
         Catch ex As Exception
             MsgBox(mErrSt & ex.Message, MsgBoxStyle.Exclamation, mMsgBoxCap)
+        Finally
+            crAll.Close()
+            crAll.Dispose()
         End Try
     End Sub
 

@@ -331,6 +331,8 @@ Public Class fManutenzione
 
         ' mTipiStampa is created by PopolaCollection and emptied once the export has run.
         mTipiStampa.Clear()
+        MyRepDoc.Close()
+        MyRepDoc.Dispose()
     End Sub
 
     ''' <summary>
@@ -366,7 +368,7 @@ Public Class fManutenzione
         'Popolo formule
         For I = 0 To 8
             'Colonne.
-            IcrSt.DataDefinition.FormulaFields("Campo" & (I + 1)).Text = "'" & dgwInterventi.Columns(I).HeaderText & ":'"
+            IcrSt.DataDefinition.FormulaFields("Campo" & (I + 1)).Text = "'" & dgwInterventi.Columns(I).HeaderText.Replace("'", "''") & ":'"
         Next
 
         Dim s As String = mTutti
@@ -419,6 +421,8 @@ Public Class fManutenzione
         Finally
             ' Clears the report data whether printing succeeded, failed or was cancelled.
             mTipiStampa.Clear()
+            IcrSt.Close()
+            IcrSt.Dispose()
         End Try
 
     End Sub
@@ -453,7 +457,10 @@ Public Class fManutenzione
 
         'NOTA: L'ORDINE DEVE ESSERE ESATTAMENTE QUESTO
         mListaUscite.ConnectionString = mConnectionString
-        mListaUscite.CaricaDati()
+        If Not mListaUscite.CaricaDati Then
+            MsgBox(mErrCar & mListaUscite.ExMessage, MsgBoxStyle.Exclamation, mMsgBoxCap)
+            Exit Sub
+        End If
 
         mListaManutenzione.ListaIngressi = mListaIngressi
         mListaManutenzione.ListaUscite = mListaUscite

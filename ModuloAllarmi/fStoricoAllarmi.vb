@@ -328,6 +328,8 @@ Public Class fStoricoAllarmi
         End If
         ' The collection is emptied once the report has been exported.
         mTipiStampa.Clear()
+        tempRep.Close()
+        tempRep.Dispose()
     End Sub
 
     Private Sub bStampa_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStampa.Click
@@ -357,6 +359,8 @@ Public Class fStoricoAllarmi
         Finally
             ' The collection is emptied even when printing fails or the dialog is cancelled.
             mTipiStampa.Clear()
+            AllStampa.Close()
+            AllStampa.Dispose()
         End Try
     End Sub
 
@@ -393,7 +397,7 @@ Public Class fStoricoAllarmi
             ' Only the first eight columns get a header formula (Campo1 to Campo8), so Note is
             ' left out. Each header is wrapped in single quotes to make it a string literal in the
             ' formula.
-            crAll.DataDefinition.FormulaFields.Item("Campo" & numColonne + 1).Text = "'" & dgwStorico.Columns(numColonne).HeaderText & "'"
+            crAll.DataDefinition.FormulaFields.Item("Campo" & numColonne + 1).Text = "'" & dgwStorico.Columns(numColonne).HeaderText.Replace("'", "''") & "'"
         Next
 
         ' commenti su report

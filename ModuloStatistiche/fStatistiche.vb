@@ -393,6 +393,7 @@ Public Class fStatistiche
         Else
             MsgBox(mErrArch & mInstall.ExMessage, MsgBoxStyle.Critical, mMsgBoxCap)
         End If
+        mFrm.Dispose()
     End Sub
 #End Region
 
@@ -423,6 +424,7 @@ Public Class fStatistiche
             mInizio = mFrm.dtpInizio.Value
             mFine = mFrm.dtpFine.Value
         End If
+        mFrm.Dispose()
     End Sub
 #End Region
 
@@ -514,6 +516,8 @@ Public Class fStatistiche
         ' not affect the next export.
         mExpData.Clear()
         mExpDataInt.Clear()
+        crAll.Close()
+        crAll.Dispose()
 
         Return Result
     End Function
@@ -583,6 +587,7 @@ Public Class fStatistiche
     End Function
     Private Sub tsbEsporta_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbEsporta.Click
         RaiseEvent UserActive()
+        If cbIngressi.Items.Count <= 0 Then Exit Sub
         Dim tiposalva As cEsporta.TIPO_ESPORTA
         Select Case cbExp.SelectedIndex
             Case 0

@@ -62,3 +62,86 @@ Public Class DashboardTests
         Assert.Contains("alert('Data di Inizio non valida!')", html)
     End Sub
 End Class
+
+<Collection("Site")>
+Public Class RiepilogoIngressiTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub RiepilogoIngressi_ValoreAssenteMostraLaCasellaVuota()
+        Dim c As New ConfigurazioneCanali.cConfCanali With {.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")}
+        Assert.True(c.CaricaDati(), c.ExMessage)
+        c.Inserisci(New ConfigurazioneCanali.cMainIngresso With {.ID = "R9", .Abilitato = True})
+        Assert.True(c.SalvaDati(), c.ExMessage)
+        ' -10000 is the "no value" marker: the tile shows it as an empty value.
+        mSite.Esegui("INSERT INTO ValoriAttuali (VA_ID, VA_Valore, VA_ComResult, VA_Tempo) VALUES ('R9', -10000, 0, GETDATE())")
+        Dim b As New Browser(mSite.Url)
+        b.Login("mario", "pw1")
+        b.Get("MainView.aspx")
+        b.Post("MainView.aspx", New Dictionary(Of String, String) From {{"__EVENTTARGET", "ctl00$Menu1"}, {"__EVENTARGUMENT", "1_2"}})
+        Dim html As String = b.Get("MainView.aspx")
+        Dim m As Match = Regex.Match(html, ">R9</span>[\s\S]*?_lVal""[^>]*>([^<]*)</span>")
+        Assert.True(m.Success)
+        Assert.Equal("", m.Groups(1).Value)
+    End Sub
+End Class
+
+<Collection("Site")>
+Public Class CambioPasswordTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub CambioPassword_TroppoCortaMostraSoloLaRegola()
+        Dim g As New ClassiGen.cGen
+        g.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")
+        Dim prima As String = ""
+        g.LeggiProprieta("MinLenPass", prima)
+        g.ScriviProprieta("MinLenPass", "8")
+        Try
+            Dim pw As String = New ClassiBase.cCrypto("<CHIAVE_CRITTOGRAFIA>").EncryptData("old2")
+            mSite.Esegui("INSERT INTO Utenti (US_ID, US_Nome, US_Livello, US_Password, US_ModificaPrima, US_IntervalloScadenza, US_Abilitato, US_Modificato, US_Attivo) VALUES (21, 'luca', 1, '" & pw & "', 1, 0, 1, 0, 1)")
+            Dim b As New Browser(mSite.Url)
+            b.Login("luca", "old2")
+            b.Get("ChangePassword.aspx")
+            Const P As String = "ctl00$ContentPlaceHolder2$ChangePassword1$ChangePasswordContainerID$"
+            Dim html As String = b.Post("ChangePassword.aspx", New Dictionary(Of String, String) From {
+                {P & "CurrentPassword", "old2"}, {P & "NewPassword", "corta1"}, {P & "ConfirmNewPassword", "corta1"}, {P & "ChangePasswordPushButton", "Change Password"}})
+            ' Only the rule is shown, not the control's own failure for a change it should not try.
+            Assert.Contains("La nuova password deve essere di almeno 8 caratteri", html)
+            Assert.DoesNotContain("Password incorrect", html)
+        Finally
+            g.ScriviProprieta("MinLenPass", If(prima = "", "1", prima))
+        End Try
+    End Sub
+End Class
+
+<Collection("Site")>
+Public Class EsportaStoricoTests
+    Private ReadOnly mSite As Site
+
+    Public Sub New(ByVal s As Site)
+        mSite = s
+    End Sub
+
+    <Fact>
+    Public Sub StoricoAllarmi_EsportaConDataVuotaMostraIlMessaggio()
+        Dim b As New Browser(mSite.Url)
+        b.Login("mario", "pw1")
+        b.Get("StoricoAllarmi.aspx")
+        Dim html As String = b.Post("StoricoAllarmi.aspx", New Dictionary(Of String, String) From {
+            {"ctl00$ContentPlaceHolder2$tbDa", ""}, {"ctl00$ContentPlaceHolder2$tbA", "01/01/26 00:00:00"},
+            {"ctl00$ContentPlaceHolder2$ddlEsporta", "Excel"},
+            {"ctl00$ContentPlaceHolder2$bEsporta.x", "1"}, {"ctl00$ContentPlaceHolder2$bEsporta.y", "1"}})
+        ' The page comes back with the message, not an empty report as a download.
+        Assert.StartsWith("text/html", b.ContentType)
+        Assert.Contains("alert('Data di Inizio non valida!')", html)
+    End Sub
+End Class
