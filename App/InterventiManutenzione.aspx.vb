@@ -612,7 +612,7 @@ Public Class InterventiManutenzione
                     Case Is < 0
                         MyMaster.MyGlobal.VisMessMan(Me, mErrComm)
                         Exit Sub
-                    Case 1 'CommandErrore
+                    Case 1 'Comando NON eseguito
                         MyMaster.MyGlobal.VisMessMan(Me, mCommNonEs)
                         Exit Sub
                     Case Else 'Comando OK

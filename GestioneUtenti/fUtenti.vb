@@ -797,7 +797,7 @@ Public Class fUtenti
             If mLang IsNot Nothing Then MyDlg.UpdateLanguage(mLang)
             If MyDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 If MyGruppo.Nome = MyDlg.Gruppo.Nome Then
-                    'Cambiato solo Descrizione
+                    'Nome invariato
                     RefreshListBox()
                 Else
                     ' The check covers deleted groups too, since they stay in ListaGruppi under
