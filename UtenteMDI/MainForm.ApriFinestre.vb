@@ -459,23 +459,12 @@ Partial Public Class MainForm
                 End If
             Else
                 Me.LogMsg(mInvioMailFal & MyMail.ExMessage)
-                If ID = 0 Then
-                    ' Retry queue: ID 0 means the action is not queued yet, so a failure inserts
-                    ' it; ID > 0 is an existing queue entry, which is removed on success and
-                    ' pushed forward on failure. A send failing at 14:05 is due again at 14:15.
-                    ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                Else
-                    ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                End If
+                RiprogrammaAzione(ID, Az)
             End If
         Catch ex As Exception
             MyEx = ex
             Me.LogMsg(mInvioMailFal & ex.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
             mMailMutex.ReleaseMutex()
         End Try
@@ -497,21 +486,13 @@ Partial Public Class MainForm
                     End If
                 Else
                     Me.LogMsg(mInvioMailFal & MyMail.ExMessage)
-                    If ID = 0 Then
-                        ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                    Else
-                        ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                    End If
+                    RiprogrammaAzione(ID, Az)
                 End If
             End If
         Catch ex As Exception
             MyEx = ex
             Me.LogMsg(mInvioMailFal & ex.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
             mMailMutex.ReleaseMutex()
         End Try
@@ -562,20 +543,12 @@ Partial Public Class MainForm
                 End If
             Else
                 Me.LogMsg(mInvioSmsFal & MySms.ExMessage)
-                If ID = 0 Then
-                    ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                Else
-                    ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                End If
+                RiprogrammaAzione(ID, Az)
             End If
         Catch ex As Exception
             MyEx = ex
             Me.LogMsg(mInvioSmsFal & ex.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
@@ -596,21 +569,13 @@ Partial Public Class MainForm
                     End If
                 Else
                     Me.LogMsg(mInvioSmsFal & MySms.ExMessage)
-                    If ID = 0 Then
-                        ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                    Else
-                        ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                    End If
+                    RiprogrammaAzione(ID, Az)
                 End If
             End If
         Catch ex As Exception
             MyEx = ex
             Me.LogMsg(mInvioSmsFal & ex.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
@@ -663,11 +628,7 @@ Partial Public Class MainForm
                             End If
                         Else
                             Me.LogMsg(mInvioMailFal & MyMail.ExMessage)
-                            If ID = 0 Then
-                                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                            Else
-                                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                            End If
+                            RiprogrammaAzione(ID, Az)
                         End If
                     End If
                 Case "USCITA"
@@ -679,22 +640,14 @@ Partial Public Class MainForm
                             End If
                         Else
                             Me.LogMsg(mInvioMailFal & MyMail.ExMessage)
-                            If ID = 0 Then
-                                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                            Else
-                                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                            End If
+                            RiprogrammaAzione(ID, Az)
                         End If
                     End If
             End Select
         Catch e As Exception
             ex = e
             Me.LogMsg(mInvioMailFal & e.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
 
             mMailMutex.ReleaseMutex()

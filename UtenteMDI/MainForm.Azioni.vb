@@ -60,11 +60,7 @@ Partial Public Class MainForm
                             End If
                         Else
                             LogMsg(mInvioSmsFal & MySms.ExMessage)
-                            If ID = 0 Then
-                                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                            Else
-                                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                            End If
+                            RiprogrammaAzione(ID, Az)
                         End If
                     End If
                     Exit Select
@@ -77,25 +73,30 @@ Partial Public Class MainForm
                             End If
                         Else
                             LogMsg(mInvioSmsFal & MySms.ExMessage)
-                            If ID = 0 Then
-                                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-                            Else
-                                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-                            End If
+                            RiprogrammaAzione(ID, Az)
                         End If
                     End If
                     Exit Select
             End Select
         Catch ex As Exception
             LogMsg(mInvioSmsFal & ex.Message)
-            If ID = 0 Then
-                ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
-            Else
-                ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
-            End If
+            RiprogrammaAzione(ID, Az)
         Finally
             mSmsMutex.ReleaseMutex()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Retry queue: ID 0 means the action is not queued yet, so a failure inserts it; ID > 0 is
+    ''' an existing queue entry, which is removed on success and pushed forward on failure. A send
+    ''' failing at 14:05 is due again at 14:15.
+    ''' </summary>
+    Private Sub RiprogrammaAzione(ByVal ID As Integer, ByVal Az As cEventoAzione)
+        If ID = 0 Then
+            ModuloAllarmi.InsertAzione(Az, Now.AddMinutes(10))
+        Else
+            ModuloAllarmi.AggiornaAzione(ID, Now.AddMinutes(10))
+        End If
     End Sub
 
 #End Region
