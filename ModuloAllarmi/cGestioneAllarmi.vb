@@ -1,4 +1,4 @@
-Imports System.Data.SqlClient
+﻿Imports System.Data.SqlClient
 Imports System.Threading
 Imports ClassiBase
 Imports ConfigurazioneCanali
@@ -66,9 +66,11 @@ Partial Public Class cGestioneAllarmi
     Private mFine() As Boolean = {False, False}
     Public Property CodaAzioni() As Queue(Of cEventoAzione)
         Get
-            ' The live queue itself is returned. EventoAzione enqueues to it under mMutQue.
+            ' The queued actions are handed over in a new queue and the live one is emptied, both
+            ' under mMutQue, so the caller never shares a queue with EventoAzione.
             Me.mMutQue.WaitOne()
-            Dim myqueue As Queue(Of cEventoAzione) = mCodaAzioni
+            Dim myqueue As New Queue(Of cEventoAzione)(mCodaAzioni)
+            mCodaAzioni.Clear()
             Me.mMutQue.ReleaseMutex()
             Return myqueue
         End Get

@@ -618,9 +618,10 @@ Partial Public Class MainForm
         Finally
             ' Launches whatever is still queued when the thread stops or fails, so no queued
             ' action is left behind.
-            If ModuloAllarmi.CodaAzioni.Count > 0 Then
-                While ModuloAllarmi.CodaAzioni.Count > 0
-                    Dim Az As cEventoAzione = ModuloAllarmi.CodaAzioni.Dequeue
+            Dim Coda As Queue(Of cEventoAzione) = ModuloAllarmi.CodaAzioni
+            If Coda.Count > 0 Then
+                While Coda.Count > 0
+                    Dim Az As cEventoAzione = Coda.Dequeue
                     Dim antFunz As New AzioneDelegate(AddressOf EseguiAzione)
                     antFunz.BeginInvoke(0, Az, Nothing, Nothing)
                 End While
@@ -637,9 +638,10 @@ Partial Public Class MainForm
             ' Drains the whole queue each pass. Every action runs through EseguiAzione via
             ' BeginInvoke on a thread-pool thread, so this loop never waits for one to finish.
             ' Queued actions get ID 0.
-            If ModuloAllarmi.CodaAzioni.Count > 0 Then
-                While ModuloAllarmi.CodaAzioni.Count > 0
-                    Dim Az As cEventoAzione = ModuloAllarmi.CodaAzioni.Dequeue
+            Dim Coda As Queue(Of cEventoAzione) = ModuloAllarmi.CodaAzioni
+            If Coda.Count > 0 Then
+                While Coda.Count > 0
+                    Dim Az As cEventoAzione = Coda.Dequeue
                     Dim antFunz As New AzioneDelegate(AddressOf EseguiAzione)
                     antFunz.BeginInvoke(0, Az, Nothing, Nothing)
                 End While
