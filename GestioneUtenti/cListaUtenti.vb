@@ -209,9 +209,9 @@ Fine:
         ' queries must keep the same range.
         SelectQuery = "SELECT * FROM Utenti where US_ID>0 order by US_Nome"
         CaricaDati = MyBase.CaricaDati
-        ' Master reset: with no users loaded, an administrator is added in memory so someone can
-        ' still log in.
-        If Tipi.Count = 0 Then
+        ' Master reset: when the users table is read and holds no users, an administrator is added
+        ' in memory so someone can still log in. A failed read adds none.
+        If CaricaDati AndAlso Tipi.Count = 0 Then
             'Master reset: creo virtualmente un utente Administrator
             Dim NuovoUtente As New cUtente
             With NuovoUtente

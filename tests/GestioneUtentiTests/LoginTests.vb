@@ -99,6 +99,19 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub OnlyAnEmptyUsersTableOffersTheBuiltInAdministrator()
+        Using db As New DbFixture
+            Dim l As New cListaUtenti With {.ConnectionString = db.ConnStr}
+            Assert.True(l.CaricaDati(), l.ExMessage)
+            Assert.True(l.Tipi.Contains("Administrator"))
+            db.Esegui("DROP TABLE Utenti")
+            l = New cListaUtenti With {.ConnectionString = db.ConnStr}
+            Assert.False(l.CaricaDati())
+            Assert.Equal(0, l.Tipi.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RightsComeFromTheGroupsStoredForTheUser()
         Dim mario As cUtente = Ricarica().Tipi("Mario")
         Assert.Equal(New Object() {"3"}, mario.Gruppi.Keys.Cast(Of Object).ToArray())
