@@ -81,9 +81,10 @@ Imports System.Diagnostics
         End If
 
         Try
-            'Autorizzazioni alla cartella Images, anche sotto Vista!!!
-            Dim everyone As String = New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing).Translate(GetType(NTAccount)).Value
-            AddDirectorySecurity(pathDLL.ToString + "Images\", everyone, FileSystemRights.FullControl, AccessControlType.Allow)
+            'Autorizzazioni alla cartella Images, anche sotto Vista!!! Only the web server's worker
+            ' processes (the IIS_IUSRS group, S-1-5-32-568) may change what the folder holds.
+            Dim iisUsers As String = New SecurityIdentifier("S-1-5-32-568").Translate(GetType(NTAccount)).Value
+            AddDirectorySecurity(pathDLL.ToString + "Images\", iisUsers, FileSystemRights.Modify, AccessControlType.Allow)
         Catch ex As Exception
             MsgBox("Unable to set permissions for the Images folder. " + ex.Message, MsgBoxStyle.Exclamation)
         End Try
