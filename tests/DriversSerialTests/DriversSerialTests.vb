@@ -144,6 +144,18 @@ Public Class Lorrotec1400Tests
         End Using
     End Sub
 
+    ' A block that cannot be parsed is dropped, and the block after it is read.
+    <Fact>
+    Public Sub FrameAfterABadFrameIsRead()
+        Dim f As String = Frames("32.13.2024")
+        File.AppendAllText(f, File.ReadAllText(Frames("15.03.2024")))
+        Using d As New SerialDevice("lorrotec", f)
+            Dim o2 As Var = d.AddVar(Library, "Model1400", "1", "VAR_O2")
+            d.Nodes.Online = True
+            Assert.True(SerialDevice.WaitFor(Function() Equals(o2.Value, 3.2)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FrameWithABadDateIsTracedAndSetsNothing()
         Dim lines As New List(Of String)

@@ -170,10 +170,11 @@ using Peldedor.Adranon.ValueTypes;
                      }
                      else break;
 
-                     CreateBlock(endStream.SubstringEx(startByte, stopByte));
                      // The buffer keeps everything from the stop mark on, so a closing "-->" is
-                     // found again as the start of the next block.
+                     // found again as the start of the next block. It is cut before the block is
+                     // parsed, so a block that fails to parse is not parsed again on the next call.
                      _stream = new StringBuilder(endStream.SubstringEx(stopByte, endStream.Length));
+                     CreateBlock(endStream.SubstringEx(startByte, stopByte));
                   }
                }
             }
