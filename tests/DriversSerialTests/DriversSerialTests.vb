@@ -205,6 +205,27 @@ Public Class Lorrotec1400Tests
         End Using
     End Sub
 
+    ' The export line holds Losses, Excess Air and Eta in the header's order.
+    <Fact>
+    Public Sub ExportLineFollowsTheHeader()
+        Dim export As String = Path.GetTempFileName()
+        Using d As New SerialDevice("lorrotec", Frames("15.03.2024"))
+            Dim p As Object = Parser(d.AddVar(Library, "Model1400", "1", "VAR_O2"))
+            p.ExportFileName = export
+            p.AppendData1400(File.ReadAllBytes(Frames("15.03.2024")))
+            p.ExportFileName = ""
+        End Using
+        Dim lines As String() = File.ReadAllLines(export)
+        Assert.EndsWith("Losses" & vbTab & "Excess Air" & vbTab & "Eta", lines(0))
+        Assert.EndsWith(vbTab & "6.5" & vbTab & "17.9" & vbTab & "93.5", lines(1))
+    End Sub
+
+    ' The driver's parser, fed here without the port.
+    Private Shared Function Parser(ByVal v As Var) As Object
+        Dim drv As Object = v.Parent.Parent.Parent.Driver
+        Return drv.GetType().GetProperty("Parser1400", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(drv, Nothing)
+    End Function
+
     Private Class Listener
         Inherits TraceListener
         Private ReadOnly _lines As List(Of String)

@@ -292,15 +292,15 @@ using Peldedor.Adranon.ValueTypes;
                         losses = ConvertField(field);
                         _varLosses.SetVarValue(losses);
                         // Eta is derived from Losses rather than read: losses 7.5 gives Eta 92.5,
-                        // and zero or negative losses give Eta 0. Its value is also written into
-                        // the log line right after Losses.
+                        // and zero or negative losses give Eta 0. Its value is written into the
+                        // log line right after Excess Air, as the header lists it.
                         losses = losses > 0 ? 100 - losses : 0;
-                        sb.Append(losses.ToString() + _TAB);
                         _varEta.SetVarValue(losses);
                         break;
                      case LORROTEC1400Fields.ExcessAir:
                         field = streamFields[oexcessAir].Trim();
                         sb.Append(field + _TAB);
+                        sb.Append(losses.ToString() + _TAB);
                         _varExcessAir.SetVarValue(ConvertField(field));
                         break;
                   }
