@@ -220,6 +220,19 @@ Public Class Lorrotec1400Tests
         Assert.EndsWith(vbTab & "6.5" & vbTab & "17.9" & vbTab & "93.5", lines(1))
     End Sub
 
+    ' An export name that cannot be opened leaves the export off, and the next block is still read.
+    <Fact>
+    Public Sub UnopenableExportNameTurnsTheExportOff()
+        Using d As New SerialDevice("lorrotec", Frames("15.03.2024"))
+            Dim o2 As Var = d.AddVar(Library, "Model1400", "1", "VAR_O2")
+            Dim p As Object = Parser(o2)
+            p.ExportFileName = Path.GetTempFileName()
+            Assert.ThrowsAny(Of Exception)(Sub() p.ExportFileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "x.txt"))
+            p.AppendData1400(File.ReadAllBytes(Frames("15.03.2024")))
+            Assert.Equal(3.2, o2.Value)
+        End Using
+    End Sub
+
     ' The driver's parser, fed here without the port.
     Private Shared Function Parser(ByVal v As Var) As Object
         Dim drv As Object = v.Parent.Parent.Parent.Driver

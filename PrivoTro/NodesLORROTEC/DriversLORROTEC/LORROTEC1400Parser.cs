@@ -94,12 +94,14 @@ using Peldedor.Adranon.ValueTypes;
                get => _exportFileName;
                set
                {
-                  // The old writer is always closed first. A blank or whitespace-only name turns
-                  // logging off, and a null value throws in Trim.
+                  // The old writer is always closed and dropped first, so a name that cannot be
+                  // opened leaves logging off. A blank or whitespace-only name turns logging off,
+                  // and a null value throws in Trim.
                   using (_oLock.WaitToWrite())
                   {
                      if (_sw != null)
                         _sw.Close();
+                     _sw = null;
 
                      string name = value.Trim();
                      if (name.Length == 0)
