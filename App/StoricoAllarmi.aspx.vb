@@ -286,6 +286,10 @@ Partial Public Class StoricoAllarmi
                     If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIngre.Gruppi) Then
                         ScriviElementoColl(MyAll, MyColl)
                     End If
+                ElseIf MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And MyMaster.MyGlobal.gUtente.ForzaGruppo = False Then
+                    ' An input no longer configured is listed by the grid only for a group "1" user
+                    ' not forced to a group, who gets no input filter (see CaricaDati); so here too.
+                    ScriviElementoColl(MyAll, MyColl)
                 End If
             Else
                 ScriviElementoColl(MyAll, MyColl)

@@ -144,4 +144,31 @@ Public Class EsportaStoricoTests
         Assert.StartsWith("text/html", b.ContentType)
         Assert.Contains("alert('Data di Inizio non valida!')", html)
     End Sub
+
+    <Fact>
+    Public Sub StoricoAllarmi_EsportaConGruppiTieneGliIngressiTolti()
+        mSite.Esegui("INSERT INTO StoricoAllarmi (SA_DataOra, SA_IDIngresso, SA_TipoAll, SA_Codice, SA_Descr, SA_Utente) VALUES (DATEADD(hour, -1, GETDATE()), 'TOLTO8', 'H', 0, 'Alta', 7)")
+        Dim g As New ClassiGen.cGen With {.ConnectionString = mSite.ConnStr("CEAMTF_CONFIG")}
+        Dim prima As String = ""
+        g.LeggiProprieta("AbilitaGruppi", prima)
+        g.ScriviProprieta("AbilitaGruppi", "Si")
+        Try
+            ' mario has no group rows, so he is in group "1": the grid lists the alarm of the input
+            ' no longer configured, and so must the report.
+            Dim b As New Browser(mSite.Url)
+            b.Login("mario", "pw1")
+            Dim campi As New Dictionary(Of String, String) From {
+                {"ctl00$ContentPlaceHolder2$ddlEsporta", "Excel"},
+                {"ctl00$ContentPlaceHolder2$bEsporta.x", "1"}, {"ctl00$ContentPlaceHolder2$bEsporta.y", "1"}}
+            For Each m As Match In Regex.Matches(b.Get("StoricoAllarmi.aspx"), "value=""([^""]*)""[^>]*name=""(ctl00\$ContentPlaceHolder2\$tb(?:Da|A))""")
+                campi(m.Groups(2).Value) = m.Groups(1).Value
+            Next
+            Assert.Equal(5, campi.Count)
+            b.Post("StoricoAllarmi.aspx", campi)
+            Assert.StartsWith("application/vnd.ms-excel", b.ContentType)
+            Assert.Contains("TOLTO8", b.Html)
+        Finally
+            g.ScriviProprieta("AbilitaGruppi", If(prima = "", "No", prima))
+        End Try
+    End Sub
 End Class
