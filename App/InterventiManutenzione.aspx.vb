@@ -727,6 +727,8 @@ Public Class InterventiManutenzione
         End If
         mNumElemento = 1
         For Each MyManut In MyLista.Tipi.Values
+            ' A channel no longer configured is listed by the grid only for a group "1" user not
+            ' forced to a group, who gets no ID filter (see CaricaDati); so here too.
             If MyMaster.MyGlobal.gAbGruppi Then
                 If MyManut.TipoSonda = 0 Then
                     If mListaIngressi.Tipi.ContainsKey(MyManut.ID) Then
@@ -734,6 +736,8 @@ Public Class InterventiManutenzione
                         If MyMaster.MyGlobal.gUtente.AppartieneForza(MyIng.Gruppi) Then
                             ScriviElementoColl(MyManut, MyColl)
                         End If
+                    ElseIf MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo Then
+                        ScriviElementoColl(MyManut, MyColl)
                     End If
                 Else
                     If mListaUscite.Tipi.ContainsKey(MyManut.ID) Then
@@ -741,6 +745,8 @@ Public Class InterventiManutenzione
                         If MyMaster.MyGlobal.gUtente.AppartieneForza(MyUsc.Gruppi) Then
                             ScriviElementoColl(MyManut, MyColl)
                         End If
+                    ElseIf MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo Then
+                        ScriviElementoColl(MyManut, MyColl)
                     End If
                 End If
             Else

@@ -599,7 +599,8 @@ Partial Public Class StatoManutenzione
         mNumElemento = 1
         For Each mStato In mStatoColl.Tipi.Values
             ' With groups enabled, a row is exported only if the user belongs to the groups of its
-            ' input or output.
+            ' input or output. A sensor no longer configured is listed by the grid only for a group
+            ' "1" user not forced to a group, who gets no ID filter (see CaricaDati); so here too.
             If MyMaster.MyGlobal.gAbGruppi Then
                 If mStato.TipoSonda = ManutenzioneSonde.VariabiliGlobali.TIPO_SONDA.TS_INPUT Then
                     If mListaIngressi.Tipi.ContainsKey(mStato.ID) Then
@@ -607,6 +608,8 @@ Partial Public Class StatoManutenzione
                         If MyMaster.MyGlobal.gUtente.AppartieneForza(mIng.Gruppi) Then
                             ScriviElementoColl(mStato, MyColl)
                         End If
+                    ElseIf MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo Then
+                        ScriviElementoColl(mStato, MyColl)
                     End If
                 Else
                     If mListaUscite.Tipi.ContainsKey(mStato.ID) Then
@@ -614,6 +617,8 @@ Partial Public Class StatoManutenzione
                         If MyMaster.MyGlobal.gUtente.AppartieneForza(mUsc.Gruppi) Then
                             ScriviElementoColl(mStato, MyColl)
                         End If
+                    ElseIf MyMaster.MyGlobal.gUtente.Gruppi.Contains("1") And Not MyMaster.MyGlobal.gUtente.ForzaGruppo Then
+                        ScriviElementoColl(mStato, MyColl)
                     End If
                 End If
             Else
