@@ -244,8 +244,8 @@ Public Class cWebCam
         Try
             isContinue = True
 
-            ' mClient is shared, so when the flag is False any credentials set by an earlier
-            ' call remain in effect.
+            ' mClient is shared, so when the flag is False the credentials of an earlier call
+            ' are cleared and none are sent.
             If mAbilitaCredenziali = True Then
                 ' An empty domain selects the two-argument credential; a Nothing domain also
                 ' equals "" in VB.
@@ -254,6 +254,8 @@ Public Class cWebCam
                 Else
                     mClient.Credentials = New System.Net.NetworkCredential(mUserName, mPassword, mDomain)
                 End If
+            Else
+                mClient.Credentials = Nothing
             End If
 
             ' The same WebClient serves synchronous and background downloads, and a WebClient
@@ -301,6 +303,8 @@ Public Class cWebCam
                 Else
                     mClient.Credentials = New System.Net.NetworkCredential(mUserName, mPassword, mDomain)
                 End If
+            Else
+                mClient.Credentials = Nothing
             End If
 
             ms = New System.IO.MemoryStream(mClient.DownloadData(New Uri(iImage)))

@@ -44,9 +44,18 @@ Public Class WebCamTests
         Dim cam As New cWebCam
         Dim ms1 As MemoryStream = Nothing, ms2 As MemoryStream = Nothing
         Assert.True(cam.GetImageFromNetwork(mUrl, True, "cam", "secret", "", ms1))
-        Assert.True(cam.GetImageFromNetwork(mUrl, False, "", "", "", ms2))
+        Assert.True(cam.GetImageFromNetwork(mUrl, True, "cam", "secret", "", ms2))
         Assert.Equal(New Size(320, 240), Image.FromStream(ms1).Size)
         Assert.NotEqual(ms1.ToArray(), ms2.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CredentialsOfAnEarlierCallAreNotSentWithTheFlagOff()
+        Dim cam As New cWebCam
+        Dim ms As MemoryStream = Nothing
+        Assert.True(cam.GetImageFromNetwork(mUrl, True, "cam", "secret", "", ms))
+        Assert.False(cam.GetImageFromNetwork(mUrl, False, "", "", "", ms))
+        Assert.Contains("401", cam.ExMessage)
     End Sub
 
     <Fact>
