@@ -234,9 +234,10 @@ Public Class fWebCam
                     If mIsNetwork Then
                         PictureBox1.Image.Save(sImageName, System.Drawing.Imaging.ImageFormat.Bmp)
                     Else
-                        mWebCam.SaveImageWindow(mHwnd, sImageName)
+                        If Not mWebCam.SaveImageWindow(mHwnd, sImageName) Then MsgBox(mWebCam.ExMessage, MsgBoxStyle.Exclamation, Me.Text)
                     End If
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
                 End Try
             End If
         End If
