@@ -690,7 +690,7 @@ End Class
     Public mReportEtichette As Boolean = False
 
     Public Sub New()
-        For i As Integer = 0 To 2
+        For i As Integer = 0 To 3
             mEtichette(i) = New cListaLabel
             mCanali(i) = New Canale
         Next
