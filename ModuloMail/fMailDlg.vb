@@ -62,11 +62,6 @@ Public Class fMailDlg
             MsgBox(mIndNullo, MsgBoxStyle.Information, Me.Text)
             ValidaCampi = False
         Else
-            ' The address and description are stored before the group check. If that check fails,
-            ' these two fields keep the new values while Gruppi keeps the old ones.
-            Me.mSingleMail.Indirizzo = Me.tbMail.Text.Trim
-            Me.mSingleMail.Nome = Me.tDescr.Text.Trim
-
             ' ListaGruppi has no default value, so it must be assigned before the dialog is shown.
             ' Both this check and Load read it.
             If Me.mListaGruppi.AbilitaGruppi Then
@@ -77,6 +72,10 @@ Public Class fMailDlg
                 End If
                 Me.mSingleMail.Gruppi = Me.ctlGruppi.GruppiModificati
             End If
+            ' The address and description are stored only after the group check has passed, so a
+            ' refused entry leaves the object unchanged.
+            Me.mSingleMail.Indirizzo = Me.tbMail.Text.Trim
+            Me.mSingleMail.Nome = Me.tDescr.Text.Trim
             If mAbilitaOrario Then
                 Me.myOrario.PrendiValori()
                 Me.mSingleMail.Orario = Me.myOrario.Orario

@@ -93,4 +93,36 @@ Public Class MailTests
             db.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EditRefusedForNoGroupThenCancelledLeavesTheEntryUnchanged()
+        Dim m As New cSingleMail With {.ID = 1, .Indirizzo = "turno@example.com", .Nome = "Turno"}
+        Dim msg As New List(Of String)
+        Using dlg As New fMailDlg With {.CustomObj = m, .ListaGruppi = New GestioneUtenti.cListaGruppi With {.AbilitaGruppi = True}}
+            ' A timer changes the address and presses OK with no group, closes the message box that
+            ' refuses it and keeps its text, then presses Cancel.
+            Dim passo As Integer = 0
+            Dim t As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim box As Windows.Forms.Form = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                   If box IsNot Nothing Then
+                                       msg.Add(String.Join(" ", box.Controls.Cast(Of Windows.Forms.Control)().Select(Function(c) c.Text)))
+                                       box.DialogResult = Windows.Forms.DialogResult.OK
+                                   ElseIf dlg.Visible AndAlso passo = 0 Then
+                                       passo = 1
+                                       dlg.Controls.Find("tbMail", True)(0).Text = "notte@example.com"
+                                       dlg.Controls.Find("tDescr", True)(0).Text = "Notte"
+                                       dlg.BeginInvoke(Sub() CType(dlg.Controls.Find("OK_Button", True)(0), Windows.Forms.Button).PerformClick())
+                                   ElseIf dlg.Visible AndAlso msg.Count > 0 Then
+                                       t.Stop()
+                                       CType(dlg.Controls.Find("Cancel_Button", True)(0), Windows.Forms.Button).PerformClick()
+                                   End If
+                               End Sub
+            t.Start()
+            Assert.Equal(Windows.Forms.DialogResult.Cancel, dlg.MyShowDialog(False))
+            t.Stop()
+        End Using
+        Assert.Single(msg)
+        Assert.Equal({"turno@example.com", "Turno"}, {m.Indirizzo, m.Nome})
+    End Sub
 End Class
