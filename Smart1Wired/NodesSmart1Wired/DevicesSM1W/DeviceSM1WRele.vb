@@ -412,12 +412,12 @@ Public Class DeviceSM1WRele
 
         _deviceType = DEVICE_TYPE.DEVICE_TYPE_DIGITAL
         With EnumsEx.Value
-            _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_DIGITAL_7_IN)
-            _enumDeviceModel = CInt(DEVICE_MODEL_SM1W.DM_DIGITAL_7_IN)
+            _deviceModel = .EnumItemToString(DEVICE_MODEL_SM1W.DM_RELE)
+            _enumDeviceModel = CInt(DEVICE_MODEL_SM1W.DM_RELE)
             _deviceOrigin = .EnumItemToString(DEVICE_ORIGIN_SM1W.DO_FIELD)
         End With
         MyBase.InitBase(TheParent, TheVarAddress)
-        Me.Name = "Smart1 Wired Digital 7 Inputs " & TheVarAddress.FullFriendlyAddress
+        Me.Name = "Smart1 Wired Relay " & TheVarAddress.FullFriendlyAddress
 
     End Sub
 
