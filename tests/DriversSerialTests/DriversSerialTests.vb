@@ -86,6 +86,15 @@ Public Class Smart1WiredTests
     End Sub
 
     <Fact>
+    Public Sub RelayModuleIsTheRelayModel()
+        Using d As New SerialDevice("sm1w", "RECORD")
+            Dim dev As CALRAVEL.Nodes.Devices.Device = d.AddVar(Library, "DM_RELE", "7", "VAR_RELE_1").Parent
+            Assert.Equal("DM_RELE", dev.DeviceModel)
+            Assert.Equal(3, dev.EnumDeviceModel)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InputByteReadGivesTheByteItself()
         Using d As New SerialDevice("sm1w", "RECORD")
             Dim b As Var = d.AddVar(Library, "DM_DIGITAL_7_IN", "9", "VAR_INPUTBYTE")
