@@ -119,6 +119,22 @@ Public Class Smart1WiredTests
             Assert.Equal(CALRAVEL_ERR.ERR_DRIVER_TIMEOUT, CType(ar.Error, CALRAVELException).ErrCode)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BusGoneWhileAwaitingTheReplyFailsTheRead()
+        Using d As New SerialDevice("sm1w", "RECORD", "mute")
+            Dim fw As Var = d.AddVar(Library, "DM_ANALOG_PROBE", "5", "VAR_FIRMWARE_VERSION")
+            fw.ProtocolConfig.Timeouts.ReadTimeoutMsecs = 10000
+            fw.ProtocolConfig.Timeouts.Retry = 0
+            d.Nodes.Online = True
+            Dim ar As TaskAsyncResult = fw.Read(Nothing)
+            ' By then the request is out and its reply awaited.
+            Threading.Thread.Sleep(2000)
+            d.Unplug()
+            Assert.True(ar.AsyncWaitHandle.WaitOne(15000))
+            Assert.False(ar.Success)
+        End Using
+    End Sub
 End Class
 
 ' LORROTEC1400 (PrivoTro) through the analyser stand-in streaming frames.

@@ -53,6 +53,12 @@ Public Class SerialDevice
         Return If(File.Exists(Record), File.ReadAllLines(Record), New String() {})
     End Function
 
+    ' Ends the stand-in, as if the adapter were pulled out: its pseudo-terminal goes away.
+    Public Sub Unplug()
+        _stub.Kill()
+        _stub.WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim files = Nodes.Cast(Of CALRAVEL.Nodes.Node).Select(Function(n) n.Address & ".xml").ToList()
         Nodes.Dispose()

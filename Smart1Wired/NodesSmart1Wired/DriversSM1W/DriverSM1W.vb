@@ -283,6 +283,10 @@ Public Class DriverSM1W
 							_errDescr = "Errore di timeout"
 							Return CALRAVEL_ERR.ERR_DRIVER_TIMEOUT
 						End If
+					Else
+						' Any other failure, a closed port or an I/O error, would throw again on
+						' every read; it goes to the outer handler.
+						Throw
 					End If
 
 				End Try
