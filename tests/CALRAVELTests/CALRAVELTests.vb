@@ -148,6 +148,21 @@ Public Class CALRAVELTests
         Assert.Equal(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED, devA.Vars.ItemFromID(CShort(1)).Exception.ErrCode)
         Assert.Equal(0, devA.Requests)
     End Sub
+
+    <Fact>
+    Public Sub QueueAbortGoesOnWhenATaskIsDequeuedMidWay()
+        Dim dev As TestDevice = LoneDevice()
+        Dim q As New CALRAVEL.Nodes.Tasks.TaskQueue
+        Dim tasks As TestTask() = {1S, 2S, 3S}.Select(Function(id) New TestTask(CALRAVEL.Nodes.Tasks.TASK_ACTION.TA_GET_VAR, dev, dev.Vars.ItemFromID(id), Nothing)).ToArray()
+        For Each t As TestTask In tasks
+            q.Enqueue(New CALRAVEL.Nodes.Tasks.TaskExecution(t, TASK_PRIORITY.TASK_PRIORITY_NORMAL, 0, True))
+        Next
+        ' Cancelling the last task takes the first one off the queue while the abort walks it.
+        AddHandler tasks(2).Complete, Sub(args) q.Dequeue()
+        q.AbortTasks(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED, "5")
+        Assert.Equal(0, q.Count)
+        Assert.Equal(CALRAVEL_ERR.ERR_DEVICE_DISCONNECTED, dev.Vars.ItemFromID(CShort(2)).Exception.ErrCode)
+    End Sub
 End Class
 
 ' One node loaded from this assembly, the way the main program adds a channel.
