@@ -1,4 +1,4 @@
-﻿Imports System.Data.SqlClient
+Imports System.Data.SqlClient
 Imports System.Threading
 Imports ClassiBase
 Imports ConfigurazioneCanali
