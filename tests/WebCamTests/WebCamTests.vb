@@ -108,22 +108,9 @@ Public Class WebCamTests
         Dim pic As PictureBox = f.Controls.OfType(Of PictureBox)().Single()
         f.StartNetwork(mUrl, 50, True, "cam", "wrong", "") ' every request is refused, so no frame arrives
 
-        ' A timer presses OK on the save dialog, then closes the message box and keeps its text.
+        ' The save dialog is confirmed, and the message box closed with its text kept.
         Dim msg As New List(Of String)
-        Dim ok As New Timer With {.Interval = 300}
-        AddHandler ok.Tick, Sub()
-                                For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                    If d.GetType().Name = "MessageBoxForm" Then
-                                        msg.Add(String.Join(" ", d.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                                        d.DialogResult = DialogResult.OK
-                                    ElseIf d.Modal AndAlso d.AcceptButton IsNot Nothing Then
-                                        d.AcceptButton.PerformClick()
-                                    End If
-                                Next
-                            End Sub
-        ok.Start()
-        pic.ContextMenuStrip.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Shot").PerformClick()
-        ok.Stop()
+        ConDialoghi(Sub() pic.ContextMenuStrip.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Shot").PerformClick(), Path.Combine(dir, "Shot.bmp"), msg)
         Assert.Null(pic.Image)
         Assert.False(File.Exists(Path.Combine(dir, "Shot.bmp")))
         Assert.Single(msg)
