@@ -74,6 +74,9 @@ Public Class Smart1WiredTests
     Public Sub RelayWriteReachesTheBusAndReadsBack()
         Using d As New SerialDevice("sm1w", "RECORD")
             Dim r2 As Var = d.AddVar(Library, "DM_RELE", "7", "VAR_RELE_2")
+            ' The module registers as the relay model.
+            Assert.Equal("DM_RELE", r2.Parent.DeviceModel)
+            Assert.Equal(3, r2.Parent.EnumDeviceModel)
             d.Nodes.Online = True
             Dim ar As TaskAsyncResult = r2.Write(New ArrayList From {True, False, 0})
             Assert.True(ar.AsyncWaitHandle.WaitOne(15000))
@@ -82,15 +85,6 @@ Public Class Smart1WiredTests
             ar = d.AddVar(Library, "DM_RELE", "7", "VAR_RELE_1").Read(Nothing)
             Assert.True(ar.AsyncWaitHandle.WaitOne(15000))
             Assert.Equal(True, r2.Value)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub RelayModuleIsTheRelayModel()
-        Using d As New SerialDevice("sm1w", "RECORD")
-            Dim dev As CALRAVEL.Nodes.Devices.Device = d.AddVar(Library, "DM_RELE", "7", "VAR_RELE_1").Parent
-            Assert.Equal("DM_RELE", dev.DeviceModel)
-            Assert.Equal(3, dev.EnumDeviceModel)
         End Using
     End Sub
 
