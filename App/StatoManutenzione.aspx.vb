@@ -440,8 +440,8 @@ Partial Public Class StatoManutenzione
             Dim i As Integer
             Dim mUtente As New GestioneUtenti.cUtente
 
-            ' Only a check box that differs from the state loaded in SelID is sent; an unchanged
-            ' one leaves its two slots empty.
+            ' Only a check box that differs from the stored state (loaded in SelID or last sent) is
+            ' sent; an unchanged one leaves its two slots empty.
             If cbManut.Checked <> iManut Then
                 Manut = True
             End If
@@ -498,6 +498,9 @@ Partial Public Class StatoManutenzione
                         MyMaster.MyGlobal.VisMessMan(Me, mCommNonEs)
                         Exit Sub
                 End Select
+                ' The sent states become the stored ones, so OK again without a change sends nothing.
+                iManut = cbManut.Checked
+                iCalibr = cbCal.Checked
                 ' The end of the range is moved to now so the history includes entries up to this
                 ' moment.
                 tbA.Text = Format(Now, MyMaster.MyGlobal.mDateFormat & " HH:mm:ss")
